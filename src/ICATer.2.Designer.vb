@@ -1,0 +1,50 @@
+Partial Public Class ICATer
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents Text名称入力 As System.Windows.Forms.TextBox
+    Friend WithEvents MenuStrip1 As System.Windows.Forms.MenuStrip
+    Friend WithEvents Menuファイル As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Menu読み込み As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Menu保存 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Menu名前付保存 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Menu編集 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Menu箱作成 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Menu関係 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Menuメモ追記 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Menu印刷 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Menu印刷プレビュー As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Print画板 As System.Drawing.Printing.PrintDocument
+    Friend WithEvents Preview画板 As System.Windows.Forms.PrintPreviewDialog
+    Friend WithEvents Dialog画板 As System.Windows.Forms.PrintDialog
+    Friend WithEvents PageSetup画板 As System.Windows.Forms.PageSetupDialog
+    Friend WithEvents 印刷設定ToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Picture箱 As System.Windows.Forms.PictureBox
+    Friend WithEvents L原点表示 As System.Windows.Forms.Label
+    Friend WithEvents MenuStrip2 As System.Windows.Forms.MenuStrip
+    Friend WithEvents ToolStripMenuItemファイル As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem編集 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem表示 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem設定 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItemツール As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItemヘルプ As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem開く As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem新規作成 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem上書き保存 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem名前を付けて保存 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem実装強調表示 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem箱物理名表示 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem物理名表示 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItemメモ表示非表示 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem画板サイズ変更 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItemR無条件継承OnOff As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItemヘルプ表示 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItemバージョン情報 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents エクスポートToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItemアトリビュート一覧出力 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem箱一覧出力 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItemDDL出力 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem楽々連携FD出力 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents インポートToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem物理リスト一括読込 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItemファイル統合 As System.Windows.Forms.ToolStripMenuItem
+End Class

@@ -615,21 +615,32 @@ skip:
         Dim strBf  As String
 
         filen = FreeFile()
+        ' One script per table, <outputPath><fileName>.sql; writeCrIndex appends to it.
+        FileOpen( filen, para.outputPath & tbl.fileName & ".sql", OpenMode.Output )
 
         If para.dropTblFlg Then
-
+            PrintLine( filen, "DROP TABLE " & tbl.tblName.p & ";" )
         End If
+        PrintLine( filen, "CREATE TABLE " & tbl.tblName.p )
+        PrintLine( filen, "(" )
         For i = 0 To tbl.colCnt - 1
             'col name and data type
             strBf = vbTab & IIf( i = 0 , " " , "," ) & tbl.col(i).colName.p & vbTab & tbl.col(i).dataType
             If tbl.col(i).notNullFlg Then strBf = strBf & vbTab & "NOT NULL"
+            PrintLine( filen, strBf )
         Next i
+        PrintLine( filen, ")" )
         Select Case para.dbType
             Case 0 'Oracle
+                strBf = "PCTFREE " & tbl.PCTFREE & " STORAGE ( INITIAL " & tbl.initSize & " NEXT " & tbl.nextSize
                 If para.maxExtents = 0 Then
+                    PrintLine( filen, strBf & " MAXEXTENTS UNLIMITED )" )
                 Else
+                    PrintLine( filen, strBf & " MAXEXTENTS " & para.maxExtents & " )" )
                 End If
             Case 1 'Postgres
+                ' Postgres takes no storage clause, so the computed size is kept as a comment.
+                PrintLine( filen, "-- INITIAL " & tbl.initSize )
         End Select
         ' Tablespace
         If ( para.tblspcUseFlg Or tbl.tblspcName = "" ) Then
@@ -638,8 +649,12 @@ skip:
         Else
             strBf = tbl.tblspcName
         End If
+        PrintLine( filen, "TABLESPACE " & strBf & ";" )
+        ' The logical names become column comments.
         For i = 0 To tbl.colCnt - 1
+            PrintLine( filen, "COMMENT ON COLUMN " & tbl.tblName.p & "." & tbl.col(i).colName.p & " IS '" & tbl.col(i).colName.l & "';" )
         Next i
+        FileClose( filen )
     End Sub
 
     '******************************************************************
@@ -653,6 +668,7 @@ skip:
         Dim idxName As String
 
         filen = FreeFile()
+        FileOpen( filen, para.outputPath & tbl.fileName & ".sql", OpenMode.Append )
         For i = 0 To tbl.indexCnt - 1
             If Trim( tbl.index(i).indexName ) = "" Then
                 If tbl.index(i).indexPKFlag Then
@@ -675,23 +691,34 @@ skip:
                 If tbl.index(i).indexPKFlag Then
                     Select Case para.dbType
                         Case 0 'Oracle
+                            PrintLine( filen, "ALTER TABLE " & tbl.tblName.p & " DROP PRIMARY KEY;" )
                         Case 1 'Postgres
+                            PrintLine( filen, "ALTER TABLE " & tbl.tblName.p & " DROP CONSTRAINT " & idxName & ";" )
                     End Select
                 Else
+                    PrintLine( filen, "DROP INDEX " & idxName & ";" )
                 End If
             End If
 
             If tbl.index(i).indexPKFlag Then
+                strBf = "ALTER TABLE " & tbl.tblName.p & " ADD CONSTRAINT " & idxName & " PRIMARY KEY"
             Else
+                strBf = "CREATE " & IIf( tbl.index(i).indexUniqueFlg , "UNIQUE " , "" ) & "INDEX " & idxName & " ON " & tbl.tblName.p
             End If
             For i2 = 0 To tbl.index(i).colCnt - 1
+                strBf = strBf & IIf( i2 = 0 , " ( " , ", " ) & tbl.col( tbl.index(i).colPos(i2) ).colName.p
             Next i2
+            PrintLine( filen, strBf & " )" )
             Select Case para.dbType
                 Case 0 'Oracle
                     If tbl.index(i).indexPKFlag Then
+                        PrintLine( filen, "USING INDEX" )
                     End If
+                    PrintLine( filen, "PCTFREE " & tbl.PCTFREE & " STORAGE ( INITIAL " & tbl.index(i).initSize & " NEXT " & tbl.index(i).nextSize & " )" )
                 Case 1 'Postgres
+                    PrintLine( filen, "-- INITIAL " & tbl.index(i).initSize )
                     If tbl.index(i).indexPKFlag Then
+                        PrintLine( filen, "USING INDEX" )
                     End If
             End Select
 
@@ -702,7 +729,9 @@ skip:
             Else
                 strBf = tbl.idxspcName
             End If
+            PrintLine( filen, "TABLESPACE " & strBf & ";" )
         Next i
+        FileClose( filen )
 
     End Sub
 

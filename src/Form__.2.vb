@@ -232,7 +232,7 @@ Public Class Form印刷
 
 
                 'シンボル用
-                If .bget_pr_Pt(i, fct, PX, PY, pr_max) Then
+                If .bget_pr_Pt(i, fct, PX, PY, pr_max, False) Then
                     For j = 1 To pr_max
                         e.Graphics.DrawLine(pen_tkr, PX(j - 1), PY(j - 1), PX(j), PY(j))
                     Next

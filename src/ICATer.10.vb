@@ -6,8 +6,6 @@ Imports System.Text.RegularExpressions
 Partial Public Class ICATer
     Inherits System.Windows.Forms.Form
 
-    Public Const ic_導出 As Integer = &H21
-    Public Const ic_複写 As Integer = &H22
 
 #Region "【ドメイン場所】"
 

@@ -1,7 +1,6 @@
 Partial Public Class ICATer
     Inherits Form
 
-    Public Const c_改行 As String = vbCr & vbLf
 #Region "データ"
     '===  Dataを格納
 #End Region

@@ -185,6 +185,7 @@ Partial Public Class ICATer
         AddHandler Psm_幅合わせ.Click, AddressOf Psm_幅合わせClicked
         AddHandler Psm_高さ合わせ.Click, AddressOf Psm_高さ合わせClicked
         AddHandler Psm_最適化.Click, AddressOf Psm_最適化Clicked
+        AddHandler Psm_最適化整列.Click, AddressOf Psm_最適化整列Clicked
 
 
     End Sub

@@ -679,7 +679,7 @@ Partial Public Class ICATer
         Call set_開始終了日(c_終日)
     End Sub
     Private Sub set_表示状態()
-        If ICATer_SYSTEM And 8 Then
+        If ICATer_SYSTEM And 32 Then
             ToolStripMenuItem実装強調表示.Text = "実装強調表示 ON          Shift+X"
         Else
             ToolStripMenuItem実装強調表示.Text = "実装強調表示 OFF         Shift+X"

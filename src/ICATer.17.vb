@@ -130,7 +130,7 @@ Partial Public Class ICATer
     Private Sub Menuミニマップ_Click(sender As Object, e As EventArgs)
         Formミニマップ.Show()
     End Sub
-    Private Sub ICATer_FormClosing(sender As Object, e As FormClosingEventArgs)
+    Private Sub ICATer_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
         If bchk_保存() Then
         Else
             ' Closing is cancelled whenever bchk_保存 returns False.

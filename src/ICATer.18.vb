@@ -322,7 +322,7 @@ nxt_i:
 	End Sub
 
 
-	Private Sub ICATer_KeyDown(sender As Object, e As KeyEventArgs)
+	Private Sub ICATer_KeyDown(sender As Object, e As KeyEventArgs) Handles Me.KeyDown
 		If e.Control Then
 			bkey_Ctl = True
 		ElseIf e.Shift Then
@@ -402,7 +402,7 @@ nxt_i:
 		End If
 	End Sub
 
-	Private Sub ICATer_KeyUp(sender As Object, e As KeyEventArgs)
+	Private Sub ICATer_KeyUp(sender As Object, e As KeyEventArgs) Handles Me.KeyUp
 		' Each flag is cleared only when the event no longer carries its modifier.
 		If e.Control Then
 		Else
@@ -496,7 +496,7 @@ nxt_i:
 		Loop Until i > 1
 	End Sub
 
-	Private Sub ICATer_MouseWheel(sender As Object, e As MouseEventArgs)
+	Private Sub ICATer_MouseWheel(sender As Object, e As MouseEventArgs) Handles Me.MouseWheel
 		chg_表示変更倍率(e.Delta)
 
 	End Sub
@@ -784,7 +784,7 @@ nxt_i:
 		set_印刷用紙()
 		ReSize_画面()
 	End Sub
-	Private Sub ICATer_Load(sender As Object, e As EventArgs)
+	Private Sub ICATer_Load(sender As Object, e As EventArgs) Handles MyBase.Load
 		get_env_File()
 		S_印刷.iPsz = 1 '定形A3　add 2022/07/08
 		S_印刷.i方向 = 0 '縦　add 2022/07/08

@@ -138,15 +138,15 @@ Partial Public Class ICATer
         Psm_F統合Clicked(sender, e)
     End Sub
 
-    Private Sub ToolStripMenuItemメモ作成_Click(sender As Object, e As EventArgs) Handles ToolStripMenuItemメモ作成.Click
+    Private Sub ToolStripMenuItemメモ作成_Click(sender As Object, e As EventArgs) Handles ToolStripMenuItemメモ作成.Click, Menuメモ追記.Click
         Psm_メモClicked(sender, e)
     End Sub
 
-    Private Sub ToolStripMenuItem箱作成_Click(sender As Object, e As EventArgs) Handles ToolStripMenuItem箱作成.Click
+    Private Sub ToolStripMenuItem箱作成_Click(sender As Object, e As EventArgs) Handles ToolStripMenuItem箱作成.Click, Menu箱作成.Click
         Psm_箱作成Clicked(sender, e)
     End Sub
 
-    Private Sub ToolStripMenuItem関係接続_Click(sender As Object, e As EventArgs) Handles ToolStripMenuItem関係接続.Click
+    Private Sub ToolStripMenuItem関係接続_Click(sender As Object, e As EventArgs) Handles ToolStripMenuItem関係接続.Click, Menu関係.Click
         Psm_関係接続Clicked(sender, e)
     End Sub
 
@@ -262,7 +262,7 @@ Partial Public Class ICATer
 
     End Sub
     Private Sub ToolStripMenuItemバージョン情報_Click(sender As Object, e As EventArgs) Handles ToolStripMenuItemバージョン情報.Click
-
+        MsgBox(get_タイトル(), MsgBoxStyle.Information, "バージョン情報")
     End Sub
 
     Private Sub ToolStripMenuItem物理表示切替_Click(sender As Object, e As EventArgs) Handles ToolStripMenuItem物理表示切替.Click

@@ -170,6 +170,52 @@ Partial Public Class ICATer
 		
 	End Sub
 	
+    ''' <summary>
+    ''' A left press records the point the drags measure from and, unless a command's mode waits for
+    ''' the click, picks what the press is on in the order of the right-click menus: a box, a memo, a
+    ''' relation line, or empty space for the rubber band. A press on the name of the box already
+    ''' selected opens the inline rename.
+    ''' </summary>
+    Private Sub Picture箱_MouseDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Picture箱.MouseDown
+        Dim L_NO, L_loc As Integer
+        If e.Button <> MouseButtons.Left Then Exit Sub
+        Call init_マウス()
+        Call get_箱(L_NO, L_loc)
+        Select Case i_Comモード
+            Case 1 To 8, 28 To 30
+                Exit Sub
+            Case j_箱名修, j_属性修
+                Call upd_属性()
+            Case 9
+                If L_NO > 0 AndAlso bchk_箱選択(L_NO) Then
+                    ID_選辺 = L_loc
+                    Exit Sub
+                End If
+        End Select
+        If L_NO > 0 Then
+            Dim b選択済 As Boolean = (N_選箱A(0) = 1 AndAlso N_選箱A(1) = L_NO)
+            Call set_箱モード(L_NO, L_loc)
+            If b選択済 And i_Comモード = j_clik名 Then
+                i_Comモード = j_箱名修
+                Call edt_箱名(L_NO)
+                Text名称入力.Focus()
+            End If
+            Exit Sub
+        End If
+        Call get_メモ(L_NO)
+        If L_NO > -1 Then
+            If Not bchk_メモ選択(L_NO) Then Call set_メモ(L_NO)
+            i_Comモード = j_clikAA
+            Exit Sub
+        End If
+        Call get_関係線(L_選関係, L_選箱, L_選線, S_選Node)
+        If L_選関係 > -1 Then
+            i_Comモード = j_clik線
+        Else
+            i_Comモード = 21
+        End If
+    End Sub
+
     Private Sub Picture箱_MouseClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Picture箱.MouseClick
 		i_スクロール = 0
 		i_Comマウス = e.Button
@@ -709,14 +755,14 @@ Partial Public Class ICATer
             For TLngCount = 0 To n_関係
                 Select Case S_関係(TLngCount).key
                     Case 2 '1位提
-                        Call reset_node(S_関係(TLngCount), S_関係(TLngCount).Node)
+                        Call reset_node(S_関係(TLngCount), S_関係(TLngCount).Node, 0, 1)
                         Select Case S_関係(TLngCount).i関係タイプ
                             '2-1 1対1 3-1多対1 
                             Case ICATer関係_サブセット, ICATer関係_同一
                                 Call create_新箱関係(TLngCount, S_関係(TLngCount).i箱情報(2).Nobox)
                         End Select
                     Case 3 '1位被
-                        Call reset_node(S_関係(TLngCount), S_関係(TLngCount).Node)
+                        Call reset_node(S_関係(TLngCount), S_関係(TLngCount).Node, 0, 1)
                         Select Case S_関係(TLngCount).i関係タイプ
                             '1-2 1対1 1-3 1対多
                             Case ICATer関係_サブセット, ICATer関係_同一
@@ -731,10 +777,10 @@ Partial Public Class ICATer
 
                     Case 5 '多位被
                     Case 6 '2位提
-                        Call reset_node(S_関係(TLngCount), S_関係(TLngCount).Node)
+                        Call reset_node(S_関係(TLngCount), S_関係(TLngCount).Node, 0, 1)
                         Call create_新箱関係(TLngCount, S_関係(TLngCount).i箱情報(2).Nobox)
                     Case 7 '2位被
-                        Call reset_node(S_関係(TLngCount), S_関係(TLngCount).Node)
+                        Call reset_node(S_関係(TLngCount), S_関係(TLngCount).Node, 0, 1)
                         Call create_新箱関係(TLngCount, S_関係(TLngCount).i箱情報(2).Nobox)
                 End Select
 

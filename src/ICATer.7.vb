@@ -11,7 +11,6 @@ Partial Public Class ICATer
 
 #End Region
 
-    Private Const io_終了 As Integer = 255
     Public Const ic_後続 As Integer = 31
 
     ''' <summary>

@@ -2,15 +2,11 @@ Imports System.IO
 Partial Public Class ICATer		'2.13
 	Inherits System.Windows.Forms.Form
 
-	Private Const ICATer_FWMD_CHK As Int32 = &H400000		'FW mode 2.121
 
 	Private Const c_ST_font As String = "MS ゴシック"
 
-	Private Const c_Box_lst_Hdr As String = "箱名,箱物理名,実装,タイプ,箱ID,タイプID,箱備考,FDオプション,区分根拠" & c_改行		'2.17
 	'V1.07n,箱名,箱物理名,実装,タイプ,箱ID,タイプID,箱備考,FDオプション --> ,区分根拠 add 2.219
-	Private Const c_Atr個別_lst_Hdr As String = "箱名,箱物理名,アトリビュート名,アトリビュート物理名,ドメイン名,データサイズ,少数桁,UniqueIndex,NotNull,属性,箱ID,AtrID,タイプ,実装,備考,前提,ロック,計算式,箱備考,FDオプション" & c_改行	'2.17
 	'V1.07n,箱名,箱物理名,アトリビュート名,アトリビュート物理名,ドメイン名,データサイズ,少数桁,UniqueIndex,NotNull,属性,箱ID,AtrID,タイプ,実装,備考,前提,ロック,計算式,箱備考
-	Private Const c_Atr共通_lst_Hdr As String = "アトリビュート名,データサイズ,少数桁,AtrID,ドメインID" & c_改行					'2.17
 	'2.219
 
 	Private Const j_clik空 As Integer = 21			'2.14

@@ -37,7 +37,7 @@ Public Class form関係付け
     Const ilv2 As Integer = 50
 
 
-    Private Sub form関係付け_Load(sender As Object, e As EventArgs)
+    Private Sub form関係付け_Load(sender As Object, e As EventArgs) Handles MyBase.Load
 
     End Sub
 

@@ -1,0 +1,18 @@
+Namespace My
+    'The start of the program: the main form is ICATer.
+    Partial Friend Class MyApplication
+        <Global.System.Diagnostics.DebuggerStepThrough()>
+        Public Sub New()
+            MyBase.New(Global.Microsoft.VisualBasic.ApplicationServices.AuthenticationMode.Windows)
+            Me.IsSingleInstance = False
+            Me.EnableVisualStyles = True
+            Me.SaveMySettingsOnExit = False
+            Me.ShutdownStyle = Global.Microsoft.VisualBasic.ApplicationServices.ShutdownMode.AfterMainFormCloses
+        End Sub
+
+        <Global.System.Diagnostics.DebuggerStepThrough()>
+        Protected Overrides Sub OnCreateMainForm()
+            Me.MainForm = Global.MODEBI2.ICATer
+        End Sub
+    End Class
+End Namespace

@@ -627,6 +627,7 @@ Partial Public Class ICATer
 #End Region
     Private Sub ICATer_初期化()
         ifacter = 100
+        facter = ifacter / 100
 
         bWクリック = False
         cMetext = get_タイトル()

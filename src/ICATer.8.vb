@@ -97,50 +97,15 @@ Partial Public Class ICATer
     End Function
 
     Private Sub Re印刷_項目名(ByVal sBox As S箱, ByVal f As Drawing.Font, ByVal b As Drawing.SolidBrush, ByVal e As System.Drawing.Printing.PrintPageEventArgs)
-        Dim iL As Integer, ckey As String, [ctype] As String
+        Dim iL As Integer
         With sBox
-            ' L
+            ' Left column at x+4, right column at x+4+iV, one row every 16 px below ih.
             For iL = 0 To .nL - 1
-                ' "*" marks an item with iUix > 0.
-                If (.L_細属性(iL).iUix > 0) Then
-                    ckey = "*"
-                Else
-                    ckey = ""
-                End If
-                If (.L_細属性(iL).i属性区分 = 1) Then
-                    [ctype] = "(R)"
-                    ' A class-1 item flagged ic_強制 prints "+(R)" instead of "(R)".
-                    If (.L_細属性(iL).i強制Flg = ic_強制) Then
-                        [ctype] = "+(R)"
-                    End If
-                Else
-                    [ctype] = ""
-                End If
-                If (.L_細属性(iL).bNotNull) Then
-                    [ctype] = [ctype] + "(N)"
-                End If
-                ' Left column at x+4, right column at x+4+iV, one row every 16 px below ih.
-                e.Graphics.DrawString(ckey + S_属性(.L_細属性(iL).No属性).c属性名 + [ctype], f, b, _
+                e.Graphics.DrawString(cget_項目名(.L_細属性(iL), False), f, b, _
                      l_P印刷X(.lP(0)) + 4, l_P印刷Y(.lP(1)) + .ih + 4 + (16 * iL))
             Next iL
-            ' R
             For iL = 0 To .nR - 1
-                If (.R_細属性(iL).iUix > 0) Then
-                    ckey = "*"
-                Else
-                    ckey = ""
-                End If
-                If (.R_細属性(iL).i拡張属性 = ic_導出) Then
-                    [ctype] = "(D)"
-                ElseIf (.R_細属性(iL).i拡張属性 = ic_複写) Then
-                    [ctype] = "(C)"
-                Else
-                    [ctype] = ""
-                End If
-                If (.R_細属性(iL).bNotNull) Then
-                    [ctype] = [ctype] + "(N)"
-                End If
-                e.Graphics.DrawString(ckey + S_属性(.R_細属性(iL).No属性).c属性名 + [ctype], f, b, _
+                e.Graphics.DrawString(cget_項目名(.R_細属性(iL), True), f, b, _
                     l_P印刷X(.lP(0)) + 4 + .iV, l_P印刷Y(.lP(1)) + .ih + 4 + (16 * iL))
             Next iL
         End With

@@ -5,9 +5,9 @@ Partial Public Class ICATer
     '------------------------------------------------------------------------------------------
     Const File_Format_Ver = 0  'Ver.0.xx~
     Const File_Format_rev = 14
-    Private cLipborde_Ver As String
+    Private cLipborde_Ver As String = "ICATer Clipboard " & ICATer_Ver
     Private cICATer_Ver As String
-    Private cenvFILE As String
+    Private cenvFILE As String = System.IO.Path.DirectorySeparatorChar & "MODEBI2.env"
     Private b_DBG As Boolean
     Private ICATer_env As Integer
     ''' <summary>
@@ -22,12 +22,12 @@ Partial Public Class ICATer
     Private Const ICATer_DDL_FKEY = &H100000 '2^20
     Private Const ICATer_DDL_非実 = &H200000 '2^21
 
-    Private ICATer_env_URLアクション As Dictionary(Of String, ClassEnvURLアクション)
+    Private ICATer_env_URLアクション As New Dictionary(Of String, ClassEnvURLアクション)
     '=========================================================================
     Const ix_ver = 18
     Const ix_rev = 2
-    Private ix_len() As Integer
-    Private ix_rand() As Integer
+    Private ix_len() As Integer = {0, 1, 3, 4, 5, 6, 7, 8, 9, 10}
+    Private ix_rand() As Integer = {11, 12, 13, 14, 15, 16, 17, 19}
 
 
     ''' <summary>
@@ -38,14 +38,14 @@ Partial Public Class ICATer
     Const b_無効 = False
 
 
-    Dim cMyname As String
+    Dim cMyname As String = "ICATer"
     Dim c_filename As String
 
 
     Public c_ID As String   'ID文字列
     Private cMetext As String    'メッセージ用文字列
-    Private c_DqM As String
-    Private fm_関係付 As form関係付け   '2021-10-21  β音対策 関係_相関付け
+    Private c_DqM As String = ControlChars.Quote
+    Private fm_関係付 As New form関係付け   '2021-10-21  β音対策 関係_相関付け
     Private ICATer_SYSTEM As Integer '表示切替
     ''' <summary>
     ''' Display switches held together in ICATer_SYSTEM as single bits, so several can be on at
@@ -64,8 +64,8 @@ Partial Public Class ICATer
     Private bkey_Ctl As Boolean
     Private bkey_Sft As Boolean
     Private bkey_Alt As Boolean
-    Private MAX_図X As Long
-    Private MAX_図Y As Long
+    Private MAX_図X As Long = 3 * 1654
+    Private MAX_図Y As Long = 2 * 1169
     Private MAX_用紙縦 As Integer
     Private MAX_用紙横 As Integer
     Public i_行追加 As Integer
@@ -88,36 +88,36 @@ Partial Public Class ICATer
     Const MIN_df = 0.05!
     Const MAX_df = 2.0!
     '------------------------------------------------------------------------------------------
-    Private Font_区分 As Font
-    Private Font_Box As Font
-    Private Font_非強調 As Font
-    Private Font_印刷Box名 As Font
-    Private Font_Box名 As Font
-    Private Font_DBG As Font
-    Private Font_印刷区分 As Font
-    Private Brush_区分 As SolidBrush
-    Private Brush_Box As SolidBrush
-    Private Brush_Box白黒 As SolidBrush
-    Private Brush_対応表 As SolidBrush
-    Private Brush_反転 As SolidBrush
-    Private Brush_DBG As SolidBrush
-    Private Brush_印刷区分 As SolidBrush
-    Private Brush_白黒 As SolidBrush
-    Private Brush_非強調 As SolidBrush
+    Private Font_区分 As New Font(c_ST_font, 9, FontStyle.Regular)
+    Private Font_Box As New Font(c_ST_font, 9, FontStyle.Regular)
+    Private Font_非強調 As New Font(c_ST_font, 9, FontStyle.Regular)
+    Private Font_印刷Box名 As New Font(c_ST_font, 10, FontStyle.Regular)
+    Private Font_Box名 As New Font(c_ST_font, 10, FontStyle.Bold)
+    Private Font_DBG As New Font(c_ST_font, 9, FontStyle.Regular)
+    Private Font_印刷区分 As New Font(c_ST_font, 9, FontStyle.Regular)
+    Private Brush_区分 As New SolidBrush(Color.Black)
+    Private Brush_Box As New SolidBrush(Color.Black)
+    Private Brush_Box白黒 As New SolidBrush(Color.Black)
+    Private Brush_対応表 As New SolidBrush(Color.Black)
+    Private Brush_反転 As New SolidBrush(Color.White)
+    Private Brush_DBG As New SolidBrush(Color.Black)
+    Private Brush_印刷区分 As New SolidBrush(Color.Black)
+    Private Brush_白黒 As New SolidBrush(Color.White)
+    Private Brush_非強調 As New SolidBrush(Color.Gray)
     Private Brush_NULL可 As SolidBrush
     Private Brush_導出 As SolidBrush
     Private Brush_複写 As SolidBrush
-    Private pen_線 As Pen
-    Private pen_L色初期値 As Pen
-    Private pen_非強調線 As Pen  'メモ
-    Private pen_非実装 As Pen
-    Private pen_非実装白黒 As Pen
-    Private pen_物理非実装 As Pen
-    Private pen_色線 As Pen    '線
+    Private pen_線 As New Pen(Color.Black, 1)
+    Private pen_L色初期値 As New Pen(iget_Color(c_L色初期値), 1)
+    Private pen_非強調線 As New Pen(Color.Gray, 1)  'メモ
+    Private pen_非実装 As New Pen(Color.Black, 1)
+    Private pen_非実装白黒 As New Pen(Color.Black, 1)
+    Private pen_物理非実装 As New Pen(Color.Black, 1)
+    Private pen_色線 As New Pen(Color.Black, 1)    '線
     Private pen_字 As Pen    '線
-    Private pen_fd As Pen    'FD
-    Private pen_紙 As Pen    '紙
-    Private pen_赤線 As Pen
+    Private pen_fd As New Pen(Color.Black, 1)    'FD
+    Private pen_紙 As New Pen(Color.Gray, 1)    '紙
+    Private pen_赤線 As New Pen(Color.Red, 3)
     ''' <summary>
     ''' 8421504 is &amp;H808080, which is 128 in each of the three colour bytes, so it stays the
     ''' same gray whichever byte order reads it.
@@ -127,8 +127,8 @@ Partial Public Class ICATer
     Const i_tol = 4     'ノードの精度
     Const i_1A高 = 16
     Const i_1A幅 = 14 * 1
-    Public c_開日 As String
-    Public c_終日 As String
+    Public c_開日 As String = "適用開始日"
+    Public c_終日 As String = "適用終了日"
     Public Const c_nkey As String = "_nk"
     Public Const c_nocp As String = "_nc"
     Public Const c_nost As String = "_ns"
@@ -139,8 +139,8 @@ Partial Public Class ICATer
     Private Const MAX_buf = 50
     Private IX_buf As Integer   'buf数
     Private MAX_処理 As Integer   'mdi処理 for save/load
-    Private i_ix() As Integer
-    Private S_buf() As Sbuf
+    Private i_ix(MAX_buf) As Integer
+    Private S_buf(MAX_buf) As Sbuf
     ''' <summary>
     ''' These are plain sequential codes, not bit flags: io_関係 (3) equals io_箱 Or io_属性, so they
     ''' must be compared with = and never tested with And. io_終了 (&amp;HFF) sits well above the data
@@ -157,16 +157,16 @@ Partial Public Class ICATer
     Private iwin_Y As Integer   'Y焦点
     Private P表示原点 As S絶対座標系        '今の焦点x,y～表示(ux)ベース
     Private P表示範囲 As S絶対座標系        '表示画面(ux)
-    Private n_原点保存 As Integer
+    Private n_原点保存 As Integer = -1
     Private P原点保存() As S絶対座標系
-    Private facter As Single         '倍率f=1.0が100%(初期)
+    Private facter As Single = 1.0!         '倍率f=1.0が100%(初期)
     Private ifacter As Single         '倍率f=1.0が100%(初期)
     Private bWクリック As Boolean
 
-    Public c検索文字() As String
+    Public c検索文字() As String = {}
     Public S_印刷 As S印刷
-    Private L_mi範囲() As Long
-    Private L_mx範囲() As Long
+    Private L_mi範囲(1) As Long
+    Private L_mx範囲(1) As Long
     Private L_印刷X As Long
     Private L_印刷Y As Long
     Public b_map印刷(,) As Boolean
@@ -192,11 +192,11 @@ Partial Public Class ICATer
     ''' </summary>
     Const ip_横 = 0
     Const ip_縦 = 1
-    Private i_サイズ(,,) As Integer
+    Private i_サイズ(,,) As Integer = {{{1169, 827}, {827, 1169}}, {{1654, 1169}, {1169, 1654}}, {{2339, 1654}, {1654, 2339}}, {{3311, 2339}, {2339, 3311}}, {{4681, 3311}, {3311, 4681}}}
     '------------------------------------------------------------------------------------------
     '         -箱
     '------------------------------------------------------------------------------------------
-    Public S_箱() As S箱
+    Public S_箱(0) As S箱
     Public n_箱 As Integer
     Private n_削除箱 As Integer     '2020-11-28
     Private i_属性区分 As Integer
@@ -332,7 +332,7 @@ Partial Public Class ICATer
     Public n_関係 As Integer
     Private n_削関係 As Integer   '2020-11-28
     Private L_関係 As S関係
-    Private L_選関係 As Integer
+    Private L_選関係 As Integer = -1
     Private L_選箱 As Integer
     Private S_選Node() As Sノード
     Private L_選線 As Integer
@@ -381,7 +381,7 @@ Partial Public Class ICATer
     Const iv_高 = 3
     Const iv_Dx = 4
     Const iv_Dy = 5
-    Dim i_足方向(,) As Integer
+    Dim i_足方向(,) As Integer = {{1, 0, 1, 0, 0, 1}, {0, -1, 0, 0, 1, 0}, {-1, 0, 0, 0, 0, 1}, {0, 1, 0, 1, 1, 0}}
     '------------------------------------------------------------------------------------------
     '         -タイプ 2021-05-14c
     '                                    +--これ以降３個追加　総足す
@@ -437,10 +437,10 @@ Partial Public Class ICATer
     Public Const ic_関係 = 32
     Private i_タイプ() As Integer
     Private e_タイプ() As Integer
-    Public c_タイプ名称() As String
-    Public c_表記号() As String
-    Private c_FD記号() As String  'タイプの辞書をここへ。
-    Private c_FDタイプ() As String
+    Public c_タイプ名称() As String = {"リソース", "イベント", "対照表", "対応表", "再帰", "イベントヘッダ", "イベントディテール", "リソース的VE", "イベント的VE", "VE", "スーパーセット", "サブセット", "MO", "導出テーブル", "クラス", "未分類", "未定義", "名称ファイル", "リソースヘッダ", "リソースディテール"}
+    Public c_表記号() As String = {"R", "E", "対照表", "対応表", "再帰", "HDR", "DTL", "VER", "VEE", "VE", "SP", "SB", "MO", "ターボ", "概念", "未分類", "未定義", "名称", "R_HDR", "R_DTL"}
+    Private c_FD記号() As String = c_タイプ名称  'タイプの辞書をここへ。
+    Private c_FDタイプ() As String = {"リソース", "イベント", "その他"}
     ''' <summary>
     ''' Presence flags for node names: 0 for none and 1 for present.
     ''' </summary>
@@ -455,8 +455,8 @@ Partial Public Class ICATer
     Public Const ic_m = 9
     Private i_nm() As Integer    'Node名字熊份類
     Public i_色(,) As Integer   '元の色
-    Public i_色_標準(,) As Integer   '標準色
-    Public i_色_白黒(,) As Integer   'printer  R,G,B,R,G,B,...番、 Node名、の順
+    Public i_色_標準(,) As Integer = {{255, 255, 255}, {255, 255, 255}, {255, 255, 255}, {255, 255, 255}, {255, 255, 255}, {255, 255, 255}, {255, 255, 255}, {255, 255, 255}, {255, 255, 255}, {255, 255, 255}, {128, 128, 128}, {255, 255, 255}, {255, 255, 255}, {255, 255, 255}, {255, 255, 255}, {255, 255, 255}, {255, 255, 255}, {255, 255, 255}, {255, 255, 255}, {255, 255, 255}}   '標準色
+    Public i_色_白黒(,) As Integer = {{255, 255, 255}, {255, 255, 255}, {255, 255, 255}, {255, 255, 255}, {255, 255, 255}, {255, 255, 255}, {255, 255, 255}, {255, 255, 255}, {255, 255, 255}, {255, 255, 255}, {255, 255, 255}, {255, 255, 255}, {255, 255, 255}, {255, 255, 255}, {255, 255, 255}, {255, 255, 255}, {255, 255, 255}, {255, 255, 255}, {255, 255, 255}, {255, 255, 255}}   'printer  R,G,B,R,G,B,...番、 Node名、の順
     '------------------------------------------------------------------------------------------
     '         -メモ
     '------------------------------------------------------------------------------------------
@@ -488,8 +488,8 @@ Partial Public Class ICATer
     Private S_新関係() As S関係, n_新関係 As Integer, ID_新関係() As S新旧ID
     Private S_新メモ() As Sメモ, n_新メモ As Integer
 
-    Private L_mi() As Long
-    Private L_mx() As Long
+    Private L_mi(1) As Long
+    Private L_mx(1) As Long
 
     '-----------------------------------------------------------------------------------------
     '       MODE      Const
@@ -576,136 +576,136 @@ Partial Public Class ICATer
 
     '------------------------------------------------------------------------------------------
 
-    Private Pm_セパレータ1 As ToolStripSeparator
-    Private Pm_セパレータ2 As ToolStripSeparator
-    Private Pm_セパレータ3 As ToolStripSeparator
-    Private Pm_セパレータ4 As ToolStripSeparator
-    Private Pm_プロパティ As ToolStripMenuItem
-    Private Pm_VE作成 As ToolStripMenuItem
+    Private Pm_セパレータ1 As New ToolStripSeparator
+    Private Pm_セパレータ2 As New ToolStripSeparator
+    Private Pm_セパレータ3 As New ToolStripSeparator
+    Private Pm_セパレータ4 As New ToolStripSeparator
+    Private Pm_プロパティ As New ToolStripMenuItem("プロパティ")
+    Private Pm_VE作成 As New ToolStripMenuItem("クラス作成")
     Private Psm_VEV As ToolStripMenuItem
-    Private Pm_MO作成 As ToolStripMenuItem
-    Private Pm_サブセット As ToolStripMenuItem
-    Private Pm_再帰作成 As ToolStripMenuItem
-    Private Pm_HDRDTL作成 As ToolStripMenuItem
-    Private Pm_ATRLIST As ToolStripMenuItem
-    Private Pm_箱削除 As ToolStripMenuItem
-    Private Pm_AListCSV As ToolStripMenuItem
-    Private Pm_DDLCSV As ToolStripMenuItem
-    Private Pm_FDオプション As ToolStripMenuItem
-    Private Pm_FD出力 As ToolStripMenuItem
-    Private Pm_強制入力 As ToolStripMenuItem
-    Private Psm_Re再生RP As ToolStripMenuItem
-    Private Psm_Re再生AD As ToolStripMenuItem
-    Private Psm_Re再生CL As ToolStripMenuItem
-    Private Psm_ID全てCL As ToolStripMenuItem
-    Private Pm_非実装 As ToolStripMenuItem
-    Private Pm_強制実装非実装 As ToolStripMenuItem
-    Private Psm_非実装 As ToolStripMenuItem
-    Private Psm_実装 As ToolStripMenuItem
-    Private Psm_物理非実装 As ToolStripMenuItem
-    Private Psm_物理実装 As ToolStripMenuItem
-    Private Pm_タイプ As ToolStripMenuItem
-    Private Psm_リソース As ToolStripMenuItem
-    Private Psm_イベント As ToolStripMenuItem
-    Private Psm_未分類 As ToolStripMenuItem
-    Private Psm_ターボ As ToolStripMenuItem
-    Private Psm_後で決 As ToolStripMenuItem
-    Private Psm_スーパ As ToolStripMenuItem
-    Private Psm_名称 As ToolStripMenuItem
-    Private Pm_T中心 As ToolStripMenuItem
-    Private Pm_線整列 As ToolStripMenuItem
-    Private Pm_整列 As ToolStripMenuItem
-    Private Pm_極X整列 As ToolStripMenuItem
-    Private Pm_極Y整列 As ToolStripMenuItem
-    Private Pm_X整列 As ToolStripMenuItem
-    Private Pm_Y整列 As ToolStripMenuItem
-    Private Pm_等間隔 As ToolStripMenuItem
-    Private Pm_箱サイズ As ToolStripMenuItem
-    Private Psm_最適化 As ToolStripMenuItem
-    Private Psm_最適化整列 As ToolStripMenuItem
-    Private Psm_幅合わせ As ToolStripMenuItem
-    Private Psm_高さ合わせ As ToolStripMenuItem
-    Private Psm_最小化 As ToolStripMenuItem
-    Private Psm_箱名最大化 As ToolStripMenuItem
-    Private Psm_箱名最小化 As ToolStripMenuItem
-    Private Pm_箱名 As ToolStripMenuItem
-    Private Pm_箱名付与 As ToolStripMenuItem
-    Private Pm_一括箱名 As ToolStripMenuItem
-    Private Pm_繋ぎ変え As ToolStripMenuItem
-    Private Pm_画面生成 As ToolStripMenuItem
-    Private Pm_URLアクション As ToolStripMenuItem
-    Private Psm_URLアクション1 As ToolStripMenuItem
-    Private Psm_URLアクション2 As ToolStripMenuItem
-    Private Psm_URLアクション3 As ToolStripMenuItem
-    Private Pm_属プロパティ As ToolStripMenuItem
-    Private Pm_属一般切替 As ToolStripMenuItem
-    Private Pm_属導出切替 As ToolStripMenuItem
-    Private Pm_属複写切替 As ToolStripMenuItem
-    Private Pm_NOTNULL切替 As ToolStripMenuItem
-    Private Pm_ファイル As ToolStripMenuItem
-    Private Pm_編集 As ToolStripMenuItem
-    Private Pm_印刷 As ToolStripMenuItem
-    Private Pm_ツール As ToolStripMenuItem
-    Private Pm_インポート As ToolStripMenuItem
-    Private Pm_エクスポート As ToolStripMenuItem
-    Private Pm_設定 As ToolStripMenuItem
-    Private Pm_表示 As ToolStripMenuItem
-    Private Psm_読み込み As ToolStripMenuItem
-    Private Psm_再読込 As ToolStripMenuItem   ' 2022-05-08
-    Private Psm_保存 As ToolStripMenuItem
-    Private Psm_名付保存 As ToolStripMenuItem
-    Private Psm_新規作成 As ToolStripMenuItem
-    Private Psm_AListCSV As ToolStripMenuItem
-    Private Psm_EListCSV As ToolStripMenuItem
-    Private Psm_F統合 As ToolStripMenuItem
-    Private Psm_メモ As ToolStripMenuItem
-    Private Psm_箱作成 As ToolStripMenuItem
-    Private Psm_関係接続 As ToolStripMenuItem
-    Private Psm_検索 As ToolStripMenuItem
-    Private Psm_印刷 As ToolStripMenuItem
-    Private Psm_印刷プレビュー As ToolStripMenuItem
-    Private Psm_印刷設定 As ToolStripMenuItem
-    Private Psm_ミニマップ As ToolStripMenuItem
-    Private Psm_物理チェック As ToolStripMenuItem
-    Private Psm_Get_PhysicalListCSV As ToolStripMenuItem
-    Private Psm_DDLCSV As ToolStripMenuItem
-    Private Psm_FD出力 As ToolStripMenuItem
-    Private Psm_強調表示 As ToolStripMenuItem
-    Private Psm_物名表示 As ToolStripMenuItem
-    Private Psm_物理表示 As ToolStripMenuItem
-    Private Psm_メモ表示 As ToolStripMenuItem
-    Private Psm_NULL色表示 As ToolStripMenuItem
-    Private Psm_箱色表示 As ToolStripMenuItem
+    Private Pm_MO作成 As New ToolStripMenuItem("MO作成")
+    Private Pm_サブセット As New ToolStripMenuItem("サブセット作成")
+    Private Pm_再帰作成 As New ToolStripMenuItem("再帰作成")
+    Private Pm_HDRDTL作成 As New ToolStripMenuItem("MA作成")
+    Private Pm_ATRLIST As New ToolStripMenuItem("アトリビュートリスト")
+    Private Pm_箱削除 As New ToolStripMenuItem("削除")
+    Private Pm_AListCSV As New ToolStripMenuItem("アトリビュート一覧出力")
+    Private Pm_DDLCSV As New ToolStripMenuItem("DDL出力")
+    Private Pm_FDオプション As New ToolStripMenuItem("FDオプション")
+    Private Pm_FD出力 As New ToolStripMenuItem("楽々連携FD出力")
+    Private Pm_強制入力 As New ToolStripMenuItem("強制入力")
+    Private Psm_Re再生RP As New ToolStripMenuItem("(R)再生：置換")
+    Private Psm_Re再生AD As New ToolStripMenuItem("(R)再生：追加")
+    Private Psm_Re再生CL As New ToolStripMenuItem("(R)再生：クリア")
+    Private Psm_ID全てCL As New ToolStripMenuItem("ID全てクリア")
+    Private Pm_非実装 As New ToolStripMenuItem("実装⇔非実装")
+    Private Pm_強制実装非実装 As New ToolStripMenuItem("強制実装非実装")
+    Private Psm_非実装 As New ToolStripMenuItem("非実装")
+    Private Psm_実装 As New ToolStripMenuItem("実装")
+    Private Psm_物理非実装 As New ToolStripMenuItem("物理非実装")
+    Private Psm_物理実装 As New ToolStripMenuItem("物理実装")
+    Private Pm_タイプ As New ToolStripMenuItem("タイプ")
+    Private Psm_リソース As New ToolStripMenuItem("リソース")
+    Private Psm_イベント As New ToolStripMenuItem("イベント")
+    Private Psm_未分類 As New ToolStripMenuItem("未分類")
+    Private Psm_ターボ As New ToolStripMenuItem("導出テーブル")
+    Private Psm_後で決 As New ToolStripMenuItem("後で決める")
+    Private Psm_スーパ As New ToolStripMenuItem("クラス")
+    Private Psm_名称 As New ToolStripMenuItem("名称")
+    Private Pm_T中心 As New ToolStripMenuItem("T線中心固定")
+    Private Pm_線整列 As New ToolStripMenuItem("線整列")
+    Private Pm_整列 As New ToolStripMenuItem("整列")
+    Private Pm_極X整列 As New ToolStripMenuItem("極整列：左←")
+    Private Pm_極Y整列 As New ToolStripMenuItem("極整列：上↑")
+    Private Pm_X整列 As New ToolStripMenuItem("左揃え")
+    Private Pm_Y整列 As New ToolStripMenuItem("上揃え")
+    Private Pm_等間隔 As New ToolStripMenuItem("等間隔")
+    Private Pm_箱サイズ As New ToolStripMenuItem("サイズ変更")
+    Private Psm_最適化 As New ToolStripMenuItem("最適化")
+    Private Psm_最適化整列 As New ToolStripMenuItem("最適化＆整列")
+    Private Psm_幅合わせ As New ToolStripMenuItem("最大幅合わせ")
+    Private Psm_高さ合わせ As New ToolStripMenuItem("最大高さ合わせ")
+    Private Psm_最小化 As New ToolStripMenuItem("最小化")
+    Private Psm_箱名最大化 As New ToolStripMenuItem("箱名最大化")
+    Private Psm_箱名最小化 As New ToolStripMenuItem("箱名最小化")
+    Private Pm_箱名 As New ToolStripMenuItem("箱名")
+    Private Pm_箱名付与 As New ToolStripMenuItem("箱名付与")
+    Private Pm_一括箱名 As New ToolStripMenuItem("クリップボードから箱名一括設定")
+    Private Pm_繋ぎ変え As New ToolStripMenuItem("繋ぎ変え")
+    Private Pm_画面生成 As New ToolStripMenuItem("画面生成")
+    Private Pm_URLアクション As New ToolStripMenuItem("URLアクション")
+    Private Psm_URLアクション1 As New ToolStripMenuItem
+    Private Psm_URLアクション2 As New ToolStripMenuItem
+    Private Psm_URLアクション3 As New ToolStripMenuItem
+    Private Pm_属プロパティ As New ToolStripMenuItem("プロパティ")
+    Private Pm_属一般切替 As New ToolStripMenuItem("一般項目")
+    Private Pm_属導出切替 As New ToolStripMenuItem("計算項目(D)")
+    Private Pm_属複写切替 As New ToolStripMenuItem("重複項目(C)")
+    Private Pm_NOTNULL切替 As New ToolStripMenuItem("NotNull切替")
+    Private Pm_ファイル As New ToolStripMenuItem("ファイル")
+    Private Pm_編集 As New ToolStripMenuItem("編集")
+    Private Pm_印刷 As New ToolStripMenuItem("印刷")
+    Private Pm_ツール As New ToolStripMenuItem("ツール")
+    Private Pm_インポート As New ToolStripMenuItem("インポート")
+    Private Pm_エクスポート As New ToolStripMenuItem("エクスポート")
+    Private Pm_設定 As New ToolStripMenuItem("設定")
+    Private Pm_表示 As New ToolStripMenuItem("表示")
+    Private Psm_読み込み As New ToolStripMenuItem("開く")
+    Private Psm_再読込 As New ToolStripMenuItem("再読込")   ' 2022-05-08
+    Private Psm_保存 As New ToolStripMenuItem("上書き保存")
+    Private Psm_名付保存 As New ToolStripMenuItem("名前を付けて保存")
+    Private Psm_新規作成 As New ToolStripMenuItem("新規作成")
+    Private Psm_AListCSV As New ToolStripMenuItem("アトリビュート一覧出力")
+    Private Psm_EListCSV As New ToolStripMenuItem("箱一覧出力")
+    Private Psm_F統合 As New ToolStripMenuItem("ファイル統合")
+    Private Psm_メモ As New ToolStripMenuItem("メモ作成")
+    Private Psm_箱作成 As New ToolStripMenuItem("箱作成")
+    Private Psm_関係接続 As New ToolStripMenuItem("関係接続")
+    Private Psm_検索 As New ToolStripMenuItem("検索")
+    Private Psm_印刷 As New ToolStripMenuItem("印刷")
+    Private Psm_印刷プレビュー As New ToolStripMenuItem("印刷プレビュー")
+    Private Psm_印刷設定 As New ToolStripMenuItem("印刷設定")
+    Private Psm_ミニマップ As New ToolStripMenuItem("ミニマップ")
+    Private Psm_物理チェック As New ToolStripMenuItem("物理チェック")
+    Private Psm_Get_PhysicalListCSV As New ToolStripMenuItem("物理リスト一括読込")
+    Private Psm_DDLCSV As New ToolStripMenuItem("DDL出力")
+    Private Psm_FD出力 As New ToolStripMenuItem("楽々連携FD出力")
+    Private Psm_強調表示 As New ToolStripMenuItem("実装強調切替")
+    Private Psm_物名表示 As New ToolStripMenuItem("箱物理名表示")
+    Private Psm_物理表示 As New ToolStripMenuItem("物理名表示")
+    Private Psm_メモ表示 As New ToolStripMenuItem("メモ表示切替")
+    Private Psm_NULL色表示 As New ToolStripMenuItem("NULL可項目強調切替")
+    Private Psm_箱色表示 As New ToolStripMenuItem("箱色表示切替")
 
-    Private Psm_画板拡大 As ToolStripMenuItem
-    Private Psm_kR継承 As ToolStripMenuItem
-    Private Psm_SYSTEM As ToolStripMenuItem
-    Private Psm_箱No表示 As ToolStripMenuItem
-    Private Psm_線No表示 As ToolStripMenuItem
-    Private Psm_Node表示 As ToolStripMenuItem
-    Private Psm_m座標表示 As ToolStripMenuItem
-    Private Psm_clar表示 As ToolStripMenuItem
-    Private Psm_DBG As ToolStripMenuItem
-    Private Pm_直線 As ToolStripMenuItem
-    Private Pm_結線再 As ToolStripMenuItem
-    Private Pm_極結線再 As ToolStripMenuItem
-    Private Pm_関係箱表示 As ToolStripMenuItem
-    Private Psm_箱名先 As ToolStripMenuItem
-    Private Psm_箱名後 As ToolStripMenuItem
-    Private Psm_箱名生 As ToolStripMenuItem
-    Private Pm_線プロパティ As ToolStripMenuItem
-    Private Pm_線色 As ToolStripMenuItem
-    Private Pm_メモ編集 As ToolStripMenuItem
-    Private Pm_メモ色 As ToolStripMenuItem
-    Private Pm_メモフォント As ToolStripMenuItem
-    Private Pm_メモ整列 As ToolStripMenuItem
-    Private Psm_メモ整列上 As ToolStripMenuItem
-    Private Psm_メモ整列左 As ToolStripMenuItem
-    Private cms箱右 As ContextMenuStrip
-    Private cms属右 As ContextMenuStrip
-    Private cms線右 As ContextMenuStrip
-    Private cmsメモ右 As ContextMenuStrip
-    Private cms空右 As ContextMenuStrip
+    Private Psm_画板拡大 As New ToolStripMenuItem("画板サイズ変更")
+    Private Psm_kR継承 As New ToolStripMenuItem
+    Private Psm_SYSTEM As New ToolStripMenuItem("SYSTEM")
+    Private Psm_箱No表示 As New ToolStripMenuItem("箱No表示")
+    Private Psm_線No表示 As New ToolStripMenuItem("線No表示")
+    Private Psm_Node表示 As New ToolStripMenuItem("Node表示")
+    Private Psm_m座標表示 As New ToolStripMenuItem("座標表示")
+    Private Psm_clar表示 As New ToolStripMenuItem("表示クリア")
+    Private Psm_DBG As New ToolStripMenuItem("DBG")
+    Private Pm_直線 As New ToolStripMenuItem("直線")
+    Private Pm_結線再 As New ToolStripMenuItem("結線再計算")
+    Private Pm_極結線再 As New ToolStripMenuItem("極結線再計算")
+    Private Pm_関係箱表示 As New ToolStripMenuItem("関係箱表示")
+    Private Psm_箱名先 As New ToolStripMenuItem
+    Private Psm_箱名後 As New ToolStripMenuItem
+    Private Psm_箱名生 As New ToolStripMenuItem
+    Private Pm_線プロパティ As New ToolStripMenuItem("プロパティ")
+    Private Pm_線色 As New ToolStripMenuItem("線色")
+    Private Pm_メモ編集 As New ToolStripMenuItem("メモ編集")
+    Private Pm_メモ色 As New ToolStripMenuItem("メモ色")
+    Private Pm_メモフォント As New ToolStripMenuItem("メモフォント")
+    Private Pm_メモ整列 As New ToolStripMenuItem("整列")
+    Private Psm_メモ整列上 As New ToolStripMenuItem("上揃え")
+    Private Psm_メモ整列左 As New ToolStripMenuItem("左揃え")
+    Private cms箱右 As New ContextMenuStrip
+    Private cms属右 As New ContextMenuStrip
+    Private cms線右 As New ContextMenuStrip
+    Private cmsメモ右 As New ContextMenuStrip
+    Private cms空右 As New ContextMenuStrip
 
     Const if_Ver = 0           'Version file
     Const if_ウインドウ = 11   '
@@ -730,11 +730,11 @@ Partial Public Class ICATer
     Const ic_CH形式 = 0
     Const ic_TS形式 = 3
 
-    Public cDD_Sドメイン記号() As String    'ドメインの辞書をここへ。
-    Public iDD_Sドメイン記号(,) As Integer
-    Public cDD_形式() As String
-    Private cFD_DD記号() As String
-    Private cDD_対応形式(,) As String
+    Public cDD_Sドメイン記号() As String = {"文字列", "コード", "整数", "日付", "長整数", "実数", "タイムスタンプ", "日時", "長文字列", "バイナリ"}    'ドメインの辞書をここへ。
+    Public iDD_Sドメイン記号(,) As Integer = {{100, 110, 200, 300, 210, 220, 320, 310, 400, 410}, {0, 0, 1, 2, 1, 1, 3, 2, 4, 5}}
+    Public cDD_形式(n_DD形式) As String
+    Private cFD_DD記号() As String = {"C", "N", "D", "DT", "C", "B", "N"}
+    Private cDD_対応形式(,) As String = {{"VARCHAR2", "NUMBER", "DATE", "TIMESTAMP", "CLOB", "BLOB", "INTEGER"}, {"NVARCHAR", "NUMBER", "DATE", "TIMESTAMP", "CLOB", "BLOB", "INTEGER"}}
 
     Private components As System.ComponentModel.IContainer
 

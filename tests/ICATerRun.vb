@@ -1,0 +1,83 @@
+''' <summary>
+''' Opens the main window as the program does (Show raises its Load event) and reaches its private
+''' routines and fields by name, as the tests drive them.
+''' </summary>
+Public Class ICATerRun
+    Implements IDisposable
+
+    Private Const bf As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance
+    Public ReadOnly F As ICATer
+
+    Public Sub New()
+        F = New ICATer()
+        F.Show()
+        Application.DoEvents()
+    End Sub
+
+    ''' <summary>Calls a routine; ByRef arguments come back in args.</summary>
+    Public Function Run(name As String, ParamArray args() As Object) As Object
+        Return GetType(ICATer).GetMethod(name, bf).Invoke(F, args)
+    End Function
+
+    Public Function [Get](name As String) As Object
+        Return GetType(ICATer).GetField(name, bf).GetValue(F)
+    End Function
+
+    Public Sub [Set](name As String, value As Object)
+        GetType(ICATer).GetField(name, bf).SetValue(F, value)
+    End Sub
+
+    ''' <summary>A field of a structure (boxed).</summary>
+    Public Shared Function Fld(o As Object, name As String) As Object
+        Return o.GetType().GetField(name, bf).GetValue(o)
+    End Function
+
+    ''' <summary>Sets a field of a boxed structure. ValueType keeps Visual Basic from copying the box.</summary>
+    Public Shared Sub SetFld(ByRef o As Object, name As String, value As Object)
+        Dim v As ValueType = CType(o, ValueType)
+        v.GetType().GetField(name, bf).SetValue(v, value)
+        o = v
+    End Sub
+
+    Public Function Item(array As String, i As Integer) As Object
+        Return CType([Get](array), Array).GetValue(i)
+    End Function
+
+    Public Sub PutItem(array As String, i As Integer, value As Object)
+        CType([Get](array), Array).SetValue(value, i)
+    End Sub
+
+    ''' <summary>A new box made as the program makes one: a slot from get_箱No, then init_Box.</summary>
+    Public Function NewBox(name As String, x As Integer, y As Integer, iタイプ As Integer) As Integer
+        Dim n As Integer = Run("get_箱No")
+        Dim a() As Object = {Item("S_箱", n), name, iタイプ, Run("iget_箱タイプ", n)}
+        SetFld(a(0), "i幅高", New Integer() {200, 100})
+        Run("init_Box", a)
+        SetFld(a(0), "lP", New Long() {x, y})
+        PutItem("S_箱", n, a(0))
+        Return n
+    End Function
+
+    ''' <summary>Adds an attribute to the left (identifier) list of a box, through set_属性 and add_細属性.</summary>
+    Public Sub AddAttribute(nobox As Integer, name As String)
+        Dim a() As Object = {name, 0, 32}
+        Run("set_属性", a)
+        Dim box As Object = Item("S_箱", nobox)
+        Dim b() As Object = {Fld(box, "nL"), Fld(box, "L_細属性"), a(1), "", 0, 0, 32, 0, False}
+        Run("add_細属性", b)
+        SetFld(box, "nL", b(0))
+        SetFld(box, "L_細属性", b(1))
+        PutItem("S_箱", nobox, box)
+    End Sub
+
+    ''' <summary>The default instance of a dialog, which the main window's routines read.</summary>
+    Public Shared Function DefaultForm(name As String) As Object
+        Dim forms As Object = GetType(ICATer).Assembly.GetType("MODEBI2.My.MyProject").GetProperty("Forms", BindingFlags.NonPublic Or BindingFlags.Static).GetValue(Nothing)
+        Return forms.GetType().GetProperty(name).GetValue(forms)
+    End Function
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        [Set]("i_保存", 0)
+        F.Dispose()
+    End Sub
+End Class

@@ -27,6 +27,11 @@ Public Class ICATerRun
         GetType(ICATer).GetField(name, bf).SetValue(F, value)
     End Sub
 
+    ''' <summary>A control of the window (the designer's WithEvents fields are properties).</summary>
+    Public Function Prop(name As String) As Object
+        Return GetType(ICATer).GetProperty(name, bf).GetValue(F)
+    End Function
+
     ''' <summary>A field of a structure (boxed).</summary>
     Public Shared Function Fld(o As Object, name As String) As Object
         Return o.GetType().GetField(name, bf).GetValue(o)

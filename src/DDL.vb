@@ -615,7 +615,7 @@ skip:
         Dim strBf  As String
 
         filen = FreeFile()
-        ' One script per table, <outputPath><fileName>.sql; writeCrIndex appends to it.
+        ' The table's script is <outputPath><fileName>.sql; writeCrIndex writes <fileName>_idx.sql.
         FileOpen( filen, para.outputPath & tbl.fileName & ".sql", OpenMode.Output )
 
         If para.dropTblFlg Then
@@ -668,7 +668,7 @@ skip:
         Dim idxName As String
 
         filen = FreeFile()
-        FileOpen( filen, para.outputPath & tbl.fileName & ".sql", OpenMode.Append )
+        FileOpen( filen, para.outputPath & tbl.fileName & "_idx.sql", OpenMode.Output )
         For i = 0 To tbl.indexCnt - 1
             If Trim( tbl.index(i).indexName ) = "" Then
                 If tbl.index(i).indexPKFlag Then

@@ -63,7 +63,7 @@ Public Class DDLTests
         For Each name As String In {"calcSize", "writeScripts"}
             GetType(DDL).GetMethod(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(New DDL(), args)
         Next
-        runScript = File.ReadAllText(dir & "T100.sql", Text.Encoding.Default)
+        runScript = File.ReadAllText(dir & "T100.sql", Text.Encoding.Default) & File.ReadAllText(dir & "T100_idx.sql", Text.Encoding.Default)
         Directory.Delete(dir, True)
     End Function
 

@@ -714,9 +714,9 @@ Partial Public Class ICATer
         With S_箱(Nobox)
             Me.Text名称入力.Text = .cBox名
             Me.Text名称入力.Size = New Point(.i幅高(0) - 4, 16)
-            ' Model coordinates are converted to window coordinates so the text box covers the
-            ' name band.
-            Me.Text名称入力.Location = New Point(LgetX_Z2W(.lP(0) + 4), LgetY_Z2W(.lP(1)))
+            ' Model coordinates are converted to the board's coordinates and moved by the board's place
+            ' on the window, so the text box covers the name band.
+            Me.Text名称入力.Location = New Point(Picture箱.Left + LgetX_Z2W(.lP(0) + 4), Picture箱.Top + LgetY_Z2W(.lP(1)))
             Me.Text名称入力.Visible = True
         End With
     End Sub

@@ -4,15 +4,6 @@
 ''' </summary>
 Public Class EditTests
 
-    Private Shared Function Board(w As ICATerRun) As PictureBox
-        Return w.Prop("Picture箱")
-    End Function
-
-    Private Shared Sub Mouse(w As ICATerRun, routine As String, button As MouseButtons, x As Integer, y As Integer)
-        Cursor.Position = Board(w).PointToScreen(New Point(x, y))
-        w.Run(routine, Board(w), New MouseEventArgs(button, 1, x, y, 0))
-    End Sub
-
     Private Shared Sub SelectBox(w As ICATerRun, nobox As Integer)
         w.Run("set_箱", nobox, 1)
         w.Set("i_Comモード", 22)
@@ -25,8 +16,8 @@ Public Class EditTests
             SelectBox(w, n1)
             w.Run("cmd_MA作成")
             Assert.Equal(6, w.Get("i_Comモード"))
-            Mouse(w, "Picture箱_MouseMove", MouseButtons.None, 500, 300)
-            Mouse(w, "Picture箱_MouseClick", MouseButtons.Left, 500, 300)
+            w.Mouse("Picture箱_MouseMove", MouseButtons.None, 500, 300)
+            w.Mouse("Picture箱_MouseClick", MouseButtons.Left, 500, 300)
             Assert.Equal(2, w.Get("n_箱"))
             Dim b2 As Object = w.Item("S_箱", 2)
             Assert.Equal("受注.Dtl", ICATerRun.Fld(b2, "cBox名"))
@@ -45,9 +36,7 @@ Public Class EditTests
         Using w As New ICATerRun()
             Dim n1 As Integer = w.NewBox("顧客", 100, 100, 0)
             Dim n2 As Integer = w.NewBox("受注", 500, 100, 1)
-            Dim fm As Object = w.Get("fm_関係付")
-            fm.im_先 = 1 : fm.im_後 = 9
-            w.Run("create_関係", New Object() {n1, n2, 0})
+            w.Relate(n1, n2)
             w.Run("get_箱ALL")
             w.Run("cmd_複製")
             Assert.Equal(4, w.Get("n_箱"))
@@ -69,10 +58,10 @@ Public Class EditTests
             w.AddAttribute(n1, "顧客番号")
             w.AddAttribute(n1, "顧客名")
             w.Run("i処理_PUSH", True)
-            Mouse(w, "Picture箱_MouseDown", MouseButtons.Left, 110, 100 + 24 + 4 + 16 + 4)
+            w.Mouse("Picture箱_MouseDown", MouseButtons.Left, 110, 100 + 24 + 4 + 16 + 4)
             Assert.Equal(24, w.Get("i_Comモード"))
-            Mouse(w, "Picture箱_MouseMove", MouseButtons.Left, 510, 130)
-            Mouse(w, "Picture箱_MouseClick", MouseButtons.Left, 510, 130)
+            w.Mouse("Picture箱_MouseMove", MouseButtons.Left, 510, 130)
+            w.Mouse("Picture箱_MouseClick", MouseButtons.Left, 510, 130)
             Assert.Equal(1, ICATerRun.Fld(w.Item("S_箱", n1), "nL"))
             Dim b2 As Object = w.Item("S_箱", n2)
             Assert.Equal(1, ICATerRun.Fld(b2, "nL"))
@@ -91,8 +80,8 @@ Public Class EditTests
             w.Run("cmd_コピー")
             w.Run("cmd_貼り付け")
             Assert.Equal(28, w.Get("i_Comモード"))
-            Mouse(w, "Picture箱_MouseMove", MouseButtons.None, 600, 300)
-            Mouse(w, "Picture箱_MouseClick", MouseButtons.Left, 600, 300)
+            w.Mouse("Picture箱_MouseMove", MouseButtons.None, 600, 300)
+            w.Mouse("Picture箱_MouseClick", MouseButtons.Left, 600, 300)
             Assert.Equal(2, w.Get("n_箱"))
             Dim b2 As Object = w.Item("S_箱", 2)
             Assert.Equal("顧客", ICATerRun.Fld(b2, "cBox名"))

@@ -75,6 +75,30 @@ Public Class ICATerRun
         PutItem("S_箱", nobox, box)
     End Sub
 
+    ''' <summary>A relation of one to many from box n1 to box n2, as create_関係 makes it after the relation dialog.</summary>
+    Public Sub Relate(n1 As Integer, n2 As Integer)
+        Dim fm As Object = [Get]("fm_関係付")
+        fm.im_先 = 1 : fm.im_後 = 9
+        Run("create_関係", New Object() {n1, n2, 0})
+    End Sub
+
+    ''' <summary>A memo placed at a point of the board, as a click of mode 7 does after the memo dialog.</summary>
+    Public Sub AddMemo(text As String, x As Integer, y As Integer)
+        Dim memo As Object = DefaultForm("Formメモ")
+        memo.c_メモ = text : memo.i_Font = New Font("Arial", 9) : memo.i_色 = Color.Black
+        Run("create_メモ", Run("get_W2Z", New Point(x, y)))
+    End Sub
+
+    Public Function Board() As PictureBox
+        Return Prop("Picture箱")
+    End Function
+
+    ''' <summary>Puts the cursor on a point of the board, where the routines read it, and raises a mouse event there.</summary>
+    Public Sub Mouse(routine As String, button As MouseButtons, x As Integer, y As Integer)
+        Cursor.Position = Board().PointToScreen(New Point(x, y))
+        Run(routine, Board(), New MouseEventArgs(button, 1, x, y, 0))
+    End Sub
+
     ''' <summary>The default instance of a dialog, which the main window's routines read.</summary>
     Public Shared Function DefaultForm(name As String) As Object
         Dim forms As Object = GetType(ICATer).Assembly.GetType("MODEBI2.My.MyProject").GetProperty("Forms", BindingFlags.NonPublic Or BindingFlags.Static).GetValue(Nothing)

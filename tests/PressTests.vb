@@ -4,18 +4,8 @@
 ''' </summary>
 Public Class PressTests
 
-    Private Shared Function Board(w As ICATerRun) As PictureBox
-        Return w.Prop("Picture箱")
-    End Function
-
-    ''' <summary>Puts the cursor on a point of the board, as the routines read it from there.</summary>
-    Private Shared Sub MoveTo(w As ICATerRun, x As Integer, y As Integer)
-        Cursor.Position = Board(w).PointToScreen(New Point(x, y))
-    End Sub
-
     Private Shared Sub Press(w As ICATerRun, x As Integer, y As Integer)
-        MoveTo(w, x, y)
-        w.Run("Picture箱_MouseDown", Board(w), New MouseEventArgs(MouseButtons.Left, 1, x, y, 0))
+        w.Mouse("Picture箱_MouseDown", MouseButtons.Left, x, y)
     End Sub
 
     Private Shared Function Mode(w As ICATerRun) As Integer
@@ -27,12 +17,8 @@ Public Class PressTests
         Using w As New ICATerRun()
             Dim n1 As Integer = w.NewBox("顧客", 100, 100, 0)
             Dim n2 As Integer = w.NewBox("受注", 500, 100, 1)
-            Dim fm As Object = w.Get("fm_関係付")
-            fm.im_先 = 1 : fm.im_後 = 9
-            w.Run("create_関係", New Object() {n1, n2, 0})
-            Dim memo As Object = ICATerRun.DefaultForm("Formメモ")
-            memo.c_メモ = "メモ" : memo.i_Font = New Font("Arial", 9) : memo.i_色 = Color.Black
-            w.Run("create_メモ", w.Run("get_W2Z", New Point(300, 400)))
+            w.Relate(n1, n2)
+            w.AddMemo("メモ", 300, 400)
             w.Run("i処理_PUSH", True)
 
             Press(w, 700, 600)
@@ -43,7 +29,7 @@ Public Class PressTests
             Assert.Equal(14, Mode(w))
             Dim edit As TextBox = w.Prop("Text名称入力")
             Assert.True(edit.Visible)
-            Assert.True(edit.Bounds.Contains(w.F.PointToClient(Board(w).PointToScreen(New Point(110, 104)))))
+            Assert.True(edit.Bounds.Contains(w.F.PointToClient(w.Board().PointToScreen(New Point(110, 104)))))
             Press(w, 305, 405)
             Assert.Equal(26, Mode(w))
             Assert.Equal(1, CType(w.Get("N_選メA"), Integer())(0))
@@ -61,9 +47,8 @@ Public Class PressTests
             w.NewBox("A", 100, 100, 0)
             w.NewBox("B", 600, 100, 0)
             Press(w, 50, 50)
-            MoveTo(w, 400, 300)
-            w.Run("Picture箱_MouseMove", Board(w), New MouseEventArgs(MouseButtons.Left, 0, 400, 300, 0))
-            w.Run("Picture箱_MouseClick", Board(w), New MouseEventArgs(MouseButtons.Left, 1, 400, 300, 0))
+            w.Mouse("Picture箱_MouseMove", MouseButtons.Left, 400, 300)
+            w.Mouse("Picture箱_MouseClick", MouseButtons.Left, 400, 300)
             Assert.Equal(9, Mode(w))
             Dim sel() As Integer = w.Get("N_選箱A")
             Assert.Equal(1, sel(0))

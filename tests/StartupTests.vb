@@ -12,13 +12,8 @@ Public Class StartupTests
         Dim n2 As Integer = w.NewBox("受注", 500, 100, 1)
         w.AddAttribute(n1, "顧客番号")
         w.AddAttribute(n2, "受注番号")
-        Dim fm As Object = w.Get("fm_関係付")
-        fm.im_先 = 1 : fm.im_後 = 9
-        Dim a() As Object = {n1, n2, 0}
-        w.Run("create_関係", a)
-        Dim memo As Object = ICATerRun.DefaultForm("Formメモ")
-        memo.c_メモ = "備考メモ" : memo.i_Font = New Font("Arial", 9) : memo.i_色 = Color.Black
-        w.Run("create_メモ", w.Run("get_W2Z", New Point(300, 400)))
+        w.Relate(n1, n2)
+        w.AddMemo("備考メモ", 300, 400)
         w.Run("i処理_PUSH", True)
     End Sub
 

@@ -44,6 +44,29 @@ Public Class StartupTests
     End Sub
 
     <Fact>
+    Public Sub MergedFileJoinsTheDiagramAsTheSelection()
+        Dim file As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".itd")
+        Using w As New ICATerRun()
+            MakeDiagram(w)
+            w.Set("c_filename", file)
+            w.Run("file_保存")
+            w.Run("Psm_新規作成Clicked", Nothing, EventArgs.Empty)
+            w.NewBox("商品", 100, 100, 0)
+            w.Run("i処理_PUSH", True)
+
+            w.Run("File_Read_clip", file)
+            Assert.Equal(3, w.Get("n_箱"))
+            Assert.Equal(9, w.Get("i_Comモード"))
+            Dim sel() As Integer = w.Get("N_選箱A")
+            Assert.Equal({2, 2, 3}, sel.Take(3).ToArray())
+            Dim ends As Array = ICATerRun.Fld(w.Item("S_関係", 0), "i箱情報")
+            Assert.Equal(2, ICATerRun.Fld(ends.GetValue(0), "Nobox"))
+            Assert.Equal(3, ICATerRun.Fld(ends.GetValue(1), "Nobox"))
+        End Using
+        IO.File.Delete(file)
+    End Sub
+
+    <Fact>
     Public Sub UndoAndRedo()
         Using w As New ICATerRun()
             w.NewBox("A", 100, 100, 0)

@@ -63,10 +63,8 @@ Public Class EditTests
             w.Mouse("Picture箱_MouseMove", MouseButtons.Left, 510, 130)
             w.Mouse("Picture箱_MouseClick", MouseButtons.Left, 510, 130)
             Assert.Equal(1, ICATerRun.Fld(w.Item("S_箱", n1), "nL"))
-            Dim b2 As Object = w.Item("S_箱", n2)
-            Assert.Equal(1, ICATerRun.Fld(b2, "nL"))
-            Dim item As Object = CType(ICATerRun.Fld(b2, "L_細属性"), Array).GetValue(0)
-            Assert.Equal("顧客名", ICATerRun.Fld(w.Item("S_属性", ICATerRun.Fld(item, "No属性")), "c属性名"))
+            Assert.Equal(1, ICATerRun.Fld(w.Item("S_箱", n2), "nL"))
+            Assert.Equal("顧客名", w.LeftAttributeName(n2, 0))
         End Using
     End Sub
 
@@ -86,8 +84,7 @@ Public Class EditTests
             Dim b2 As Object = w.Item("S_箱", 2)
             Assert.Equal("顧客", ICATerRun.Fld(b2, "cBox名"))
             Assert.InRange(CType(ICATerRun.Fld(b2, "lP"), Long())(0), 580, 620)
-            Dim item As Object = CType(ICATerRun.Fld(b2, "L_細属性"), Array).GetValue(0)
-            Assert.Equal("顧客番号", ICATerRun.Fld(w.Item("S_属性", ICATerRun.Fld(item, "No属性")), "c属性名"))
+            Assert.Equal("顧客番号", w.LeftAttributeName(2, 0))
         End Using
     End Sub
 

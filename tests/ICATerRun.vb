@@ -89,6 +89,12 @@ Public Class ICATerRun
         Run("create_メモ", Run("get_W2Z", New Point(x, y)))
     End Sub
 
+    ''' <summary>The name of the attribute that item i of a box's left list points to.</summary>
+    Public Function LeftAttributeName(nobox As Integer, i As Integer) As String
+        Dim w細属性 As Object = CType(Fld(Item("S_箱", nobox), "L_細属性"), Array).GetValue(i)
+        Return Fld(Item("S_属性", Fld(w細属性, "No属性")), "c属性名")
+    End Function
+
     Public Function Board() As PictureBox
         Return Prop("Picture箱")
     End Function

@@ -17,22 +17,26 @@ Public Class StartupTests
         w.Run("i処理_PUSH", True)
     End Sub
 
+    ''' <summary>Saves the diagram of MakeDiagram to file, then starts a new one.</summary>
+    Private Shared Sub SaveDiagramThenNew(w As ICATerRun, file As String)
+        MakeDiagram(w)
+        w.Set("c_filename", file)
+        w.Run("file_保存")
+        w.Run("Psm_新規作成Clicked", Nothing, EventArgs.Empty)
+    End Sub
+
     <Fact>
     Public Sub SavedDiagramOpensAgain()
         Dim file As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".itd")
         Using w As New ICATerRun()
-            MakeDiagram(w)
-            w.Set("c_filename", file)
-            w.Run("file_保存")
-            w.Run("Psm_新規作成Clicked", Nothing, EventArgs.Empty)
+            SaveDiagramThenNew(w, file)
             Assert.Equal(0, w.Get("n_箱"))
 
             w.Run("TMD_Load", file)
             Assert.Equal(2, w.Get("n_箱"))
             Dim b2 As Object = w.Item("S_箱", 2)
             Assert.Equal("受注", ICATerRun.Fld(b2, "cBox名"))
-            Dim item As Object = CType(ICATerRun.Fld(b2, "L_細属性"), Array).GetValue(0)
-            Assert.Equal("受注番号", ICATerRun.Fld(w.Item("S_属性", ICATerRun.Fld(item, "No属性")), "c属性名"))
+            Assert.Equal("受注番号", w.LeftAttributeName(2, 0))
             Assert.Equal(0, w.Get("n_関係"))
             Dim rel As Object = w.Item("S_関係", 0)
             Dim ends As Array = ICATerRun.Fld(rel, "i箱情報")
@@ -47,10 +51,7 @@ Public Class StartupTests
     Public Sub MergedFileJoinsTheDiagramAsTheSelection()
         Dim file As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".itd")
         Using w As New ICATerRun()
-            MakeDiagram(w)
-            w.Set("c_filename", file)
-            w.Run("file_保存")
-            w.Run("Psm_新規作成Clicked", Nothing, EventArgs.Empty)
+            SaveDiagramThenNew(w, file)
             w.NewBox("商品", 100, 100, 0)
             w.Run("i処理_PUSH", True)
 

@@ -43,6 +43,7 @@ Public Class Form検索
         With ListV検索
             ' Clear also removes the columns, so they are re-added on every search.
             .Clear()
+            .ListViewItemSorter = Nothing
             .CheckBoxes = True      'チェクボックスを付ける
             .FullRowSelect = True   '行全体を選択する
             .GridLines = True

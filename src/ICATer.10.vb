@@ -485,9 +485,9 @@ Lb_found:
         For i = 1 To N_選箱A(0)
             w_wL = 0
             ' Boxes 24 high and boxes with no left list are skipped. The widest left label
-            ' from index 2 on becomes the shared column width w_us.
+            ' becomes the shared column width w_us.
             If Not IsNothing(S_箱(N_選箱A(i)).L_細属性) And Not S_箱(N_選箱A(i)).i幅高(1) = 24 Then
-                For IX_1 = 2 To S_箱(N_選箱A(i)).L_細属性.Length - 1
+                For IX_1 = 0 To S_箱(N_選箱A(i)).L_細属性.Length - 1
                     w_cdt = S_属性(S_箱(N_選箱A(i)).L_細属性(IX_1).No属性).c属性名
                     ' Labels are measured with their suffixes appended, so the size covers
                     ' them.
@@ -508,6 +508,7 @@ Lb_found:
             w_wR = 0
             w_hs = 0
             w_hR = 0
+            w_wL = 0
 
             If Not IsNothing(S_箱(N_選箱A(i)).L_細属性) And Not S_箱(N_選箱A(i)).i幅高(1) = 24 Then
                 For IX_1 = 0 To S_箱(N_選箱A(i)).L_細属性.Length - 1
@@ -517,6 +518,7 @@ Lb_found:
                     If S_箱(N_選箱A(i)).L_細属性(IX_1).bNotNull Then w_cdt += "(N)"
                     w_fnt = fget_項目名Font(S_箱(N_選箱A(i)).L_細属性(IX_1), Font_Box)
                     w_size = picture_GRPH.MeasureString(w_cdt, w_fnt)
+                    If w_wL < w_size.Width Then w_wL = w_size.Width
                     w_ftL = w_size.Height
                     w_hs = w_hs + w_ftL
                 Next
@@ -559,9 +561,9 @@ Lb_found:
                     w_vc = w_wB - S_箱(N_選箱A(i)).i幅高(0) + icolWIDTH
                 End If
             End If
-            ' Height becomes the taller column plus 10: sums 54 and 36 at height 50 give 54 -
-            ' 50 + 10 = 14.
-            w_vs = Math.Max(w_hs, w_hR) - S_箱(N_選箱A(i)).i幅高(1) + irowGUTTER
+            ' Height becomes the name band plus the taller column plus 10: band 24, sums 54 and
+            ' 36 at height 50 give 24 + 54 - 50 + 10 = 38.
+            w_vs = S_箱(N_選箱A(i)).ih + Math.Max(w_hs, w_hR) - S_箱(N_選箱A(i)).i幅高(1) + irowGUTTER
             ' b中心 is cleared because iV is now set from the text; the centre command sets the
             ' two together.
             S_箱(N_選箱A(i)).b中心 = False
@@ -737,7 +739,7 @@ Lb_found:
 
     Private Sub Pm_プロパティClicked(sender As Object, e As EventArgs)
         If Formプロパティ.ShowDialog(Me, S_箱(N_選箱A(1)), 4, chk_関係有無(N_選箱A(1)), N_選箱A(1)) = Windows.Forms.DialogResult.OK Then
-            S_箱(N_選箱A(N_選箱A(0))) = Formプロパティ.s箱
+            S_箱(N_選箱A(1)) = Formプロパティ.s箱
             Call clear_箱()
             Call i処理_PUSH(True)
         Else

@@ -192,6 +192,11 @@ Partial Public Class ICATer
                     Exit Sub
                 End If
         End Select
+        If L_NO > 0 AndAlso bkey_Ctl AndAlso (i_Comモード = 9 Or i_Comモード = 22) AndAlso Not bchk_箱選択(L_NO) Then
+            Call add_箱(L_NO)
+            i_Comモード = 9
+            Exit Sub
+        End If
         If L_NO > 0 Then
             Dim b選択済 As Boolean = (N_選箱A(0) = 1 AndAlso N_選箱A(1) = L_NO)
             Call set_箱モード(L_NO, L_loc)
@@ -433,11 +438,12 @@ Partial Public Class ICATer
                         End If
                     Case Else
                         ' Hit order is a box, then selected memos, then a relation line, then
-                        ' empty space. A box hit shows the attribute menu if set_箱 picked an
+                        ' empty space. A box hit shows the attribute menu if set_箱モード picked an
                         ' attribute.
                         Call get_箱(L_NO, L_loc)
                         If L_NO > 0 Then
-                            Call set_箱(L_NO, L_loc)
+                            i_属 = -1
+                            Call set_箱モード(L_NO, L_loc)
                             If i_属 > -1 Then
                                 Call PopUp_属右click()
                             Else

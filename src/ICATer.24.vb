@@ -64,17 +64,17 @@ Partial Public Class ICATer
 
     ''' <summary>
     ''' The screen twin of Re印刷_項目名: the same labels in model coordinates, each in the font
-    ''' fget_項目名Font gives it.
+    ''' fget_項目名Font gives it; with bit 8 of ICATer_SYSTEM a NULL-able item (bNotNull) in Brush_NULL可.
     ''' </summary>
     Private Sub ReDraw_項目名(ByVal sBox As S箱, ByVal f As Drawing.Font, ByVal b As Drawing.SolidBrush, ByVal e As System.Windows.Forms.PaintEventArgs)
         Dim iL As Integer
         With sBox
             For iL = 0 To .nL - 1
-                Paint_DrawString(e, cget_項目名(.L_細属性(iL), False), fget_項目名Font(.L_細属性(iL), f), b, _
+                Paint_DrawString(e, cget_項目名(.L_細属性(iL), False), fget_項目名Font(.L_細属性(iL), f), If((ICATer_SYSTEM And 8) <> 0 And .L_細属性(iL).bNotNull, Brush_NULL可, b), _
                      .lP(0) + 4, .lP(1) + .ih + 4 + (16 * iL))
             Next iL
             For iL = 0 To .nR - 1
-                Paint_DrawString(e, cget_項目名(.R_細属性(iL), True), fget_項目名Font(.R_細属性(iL), f), b, _
+                Paint_DrawString(e, cget_項目名(.R_細属性(iL), True), fget_項目名Font(.R_細属性(iL), f), If((ICATer_SYSTEM And 8) <> 0 And .R_細属性(iL).bNotNull, Brush_NULL可, b), _
                      .lP(0) + 4 + .iV, .lP(1) + .ih + 4 + (16 * iL))
             Next iL
         End With

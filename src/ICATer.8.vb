@@ -51,9 +51,9 @@ Partial Public Class ICATer
             Paint_DrawString(e, cdt, F2, b, _
                .lP(0) + 4 + ((.i幅高(0) - ph - 16) / 2), _
                .lP(1) + 4) ' Entity名
-            ' With bit 1 and b実装区分 the name is also drawn 20 px above the box.
+            ' With bit 1 and b実装区分 the physical name is also drawn 20 px above the box.
             If (ICATer_SYSTEM And 1 And .b実装区分) Then
-                Paint_DrawString(e, cdt, f, Brush_Box, _
+                Paint_DrawString(e, .c表箱名, f, Brush_Box, _
                   .lP(0) + 4, _
                   .lP(1) - 16 - 4) ' Entity名(物理名称表示)
             End If

@@ -1,6 +1,6 @@
 ''' <summary>
-''' Opens the main window as the program does (Show raises its Load event) and reaches its private
-''' routines and fields by name, as the tests drive them.
+''' Opens the main window as the program does (its default instance, which the dialogs read; Show
+''' raises its Load event) and reaches its private routines and fields by name, as the tests drive them.
 ''' </summary>
 Public Class ICATerRun
     Implements IDisposable
@@ -9,7 +9,7 @@ Public Class ICATerRun
     Public ReadOnly F As ICATer
 
     Public Sub New()
-        F = New ICATer()
+        F = DefaultForm("ICATer")
         F.Show()
         Application.DoEvents()
     End Sub
@@ -107,12 +107,30 @@ Public Class ICATerRun
 
     ''' <summary>The default instance of a dialog, which the main window's routines read.</summary>
     Public Shared Function DefaultForm(name As String) As Object
-        Dim forms As Object = GetType(ICATer).Assembly.GetType("MODEBI2.My.MyProject").GetProperty("Forms", BindingFlags.NonPublic Or BindingFlags.Static).GetValue(Nothing)
-        Return forms.GetType().GetProperty(name).GetValue(forms)
+        Return MyForms().GetType().GetProperty(name).GetValue(MyForms())
+    End Function
+
+    ''' <summary>Acts on a modal dialog once it is shown, as its user would (set a text, press OK).</summary>
+    Public Shared Sub WhenShown(dialog As Form, act As Action)
+        Dim h As EventHandler = Nothing
+        h = Sub(o, e)
+                RemoveHandler dialog.Shown, h
+                act()
+            End Sub
+        AddHandler dialog.Shown, h
+    End Sub
+
+    ''' <summary>A control of a dialog.</summary>
+    Public Shared Function Control(dialog As Form, name As String) As Object
+        Return dialog.GetType().GetProperty(name, bf).GetValue(dialog)
+    End Function
+
+    Private Shared Function MyForms() As Object
+        Return GetType(ICATer).Assembly.GetType("MODEBI2.My.MyProject").GetProperty("Forms", BindingFlags.NonPublic Or BindingFlags.Static).GetValue(Nothing)
     End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose
         [Set]("i_保存", 0)
-        F.Dispose()
+        MyForms().GetType().GetProperty("ICATer").SetValue(MyForms(), Nothing)
     End Sub
 End Class

@@ -171,15 +171,15 @@ Partial Public Class ICATer
 	End Sub
 	
     ''' <summary>
-    ''' A left press records the point the drags measure from and, unless a command's mode waits for
-    ''' the click, picks what the press is on in the order of the right-click menus: a box, a memo, a
-    ''' relation line, or empty space for the rubber band. A press on the name of the box already
-    ''' selected opens the inline rename.
+    ''' Any press records the point the drags and the right-drag scroll measure from. A left press,
+    ''' unless a command's mode waits for the click, also picks what it is on in the order of the
+    ''' right-click menus: a box, a memo, a relation line, or empty space for the rubber band. A press
+    ''' on the name of the box already selected opens the inline rename.
     ''' </summary>
     Private Sub Picture箱_MouseDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Picture箱.MouseDown
         Dim L_NO, L_loc As Integer
-        If e.Button <> MouseButtons.Left Then Exit Sub
         Call init_マウス()
+        If e.Button <> MouseButtons.Left Then Exit Sub
         Call get_箱(L_NO, L_loc)
         Select Case i_Comモード
             Case 1 To 8, 28 To 30

@@ -325,6 +325,7 @@ nxt_i:
 	Private Sub ICATer_KeyDown(sender As Object, e As KeyEventArgs) Handles Me.KeyDown
 		If e.Control Then
 			bkey_Ctl = True
+			ReDraw_タイトル()
 		ElseIf e.Shift Then
 			Select Case e.KeyCode
 				Case Keys.S
@@ -407,6 +408,7 @@ nxt_i:
 		If e.Control Then
 		Else
 			bkey_Ctl = False
+			ReDraw_タイトル()
 		End If
 		If e.Alt Then
 		Else

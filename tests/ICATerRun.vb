@@ -1,15 +1,17 @@
 ''' <summary>
-''' Opens the main window as the program does (Show raises its Load event) and reaches its private
-''' routines and fields by name, as the tests drive them.
+''' Opens the main window as the program does (the default instance, which the dialogs read; Show raises
+''' its Load event) and reaches its private routines and fields by name, as the tests drive them.
 ''' </summary>
 Public Class ICATerRun
     Implements IDisposable
 
     Private Const bf As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance
     Public ReadOnly F As ICATer
+    Private pending As Queue(Of Func(Of Form, DialogResult))
+    Private answerTimer As Timer
 
     Public Sub New()
-        F = New ICATer()
+        F = DefaultForm("ICATer")
         F.Show()
         Application.DoEvents()
     End Sub
@@ -111,7 +113,36 @@ Public Class ICATerRun
         Return forms.GetType().GetProperty(name).GetValue(forms)
     End Function
 
+    ''' <summary>
+    ''' Answers the modal dialogs that the next job opens, one answer each in turn, as a user would: a timer on the
+    ''' window's thread finds each dialog once it shows and closes it with what its answer returns (an answer may set
+    ''' the dialog's fields first). A dialog left without an answer is cancelled.
+    ''' </summary>
+    Public Sub Answer(ParamArray answers() As Func(Of Form, DialogResult))
+        pending = New Queue(Of Func(Of Form, DialogResult))(answers)
+        If answerTimer Is Nothing Then
+            answerTimer = New Timer() With {.Interval = 50}
+            AddHandler answerTimer.Tick, AddressOf AnswerShownDialog
+            answerTimer.Start()
+        End If
+    End Sub
+
+    Private Sub AnswerShownDialog(sender As Object, e As EventArgs)
+        Dim dialog As Form = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(f) f.Modal AndAlso f.Visible AndAlso f.DialogResult = DialogResult.None)
+        If dialog IsNot Nothing Then dialog.DialogResult = If(pending.Count > 0, pending.Dequeue()(dialog), DialogResult.Cancel)
+    End Sub
+
+    ''' <summary>The answer to a file dialog: the name typed into its file name box, then its Save or Open button.</summary>
+    Public Shared Function FileAnswer(name As String) As Func(Of Form, DialogResult)
+        Return Function(dialog)
+                   dialog.Controls.OfType(Of ComboBox)().First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = name
+                   CType(dialog.AcceptButton, Button).PerformClick()
+                   Return dialog.DialogResult
+               End Function
+    End Function
+
     Public Sub Dispose() Implements IDisposable.Dispose
+        answerTimer?.Dispose()
         [Set]("i_保存", 0)
         F.Dispose()
     End Sub

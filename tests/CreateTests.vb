@@ -25,9 +25,9 @@ Public Class CreateTests
 
     ''' <summary>Name, type and position of a box.</summary>
     Private Shared Function Placed(w As ICATerRun, nobox As Integer) As Object()
-        Dim b As Object = w.Item("S_箱", nobox)
-        Dim p() As Long = ICATerRun.Fld(b, "lP")
-        Return {ICATerRun.Fld(b, "cBox名"), ICATerRun.Fld(b, "iタイプ"), p(0), p(1)}
+        Dim box As Object = w.Item("S_箱", nobox)
+        Dim position() As Long = ICATerRun.Fld(box, "lP")
+        Return {ICATerRun.Fld(box, "cBox名"), ICATerRun.Fld(box, "iタイプ"), position(0), position(1)}
     End Function
 
     ''' <summary>The label of item i of a box's left list, as the board shows it.</summary>
@@ -46,8 +46,8 @@ Public Class CreateTests
     Public Sub BoxIsMadeAtTheCursorAsThePropertiesDialogLeavesIt()
         Using w As New ICATerRun()
             Cursor.Position = w.Board().PointToScreen(New Point(305, 207))
-            w.Answer(Function(d)
-                         Dim properties As Formプロパティ = d
+            w.Answer(Function(dialog)
+                         Dim properties As Formプロパティ = dialog
                          properties.s箱.cBox名 = "受注"
                          properties.s箱.iタイプ = 1
                          Return DialogResult.OK
@@ -63,21 +63,21 @@ Public Class CreateTests
     <Fact>
     Public Sub MemoIsPlacedWhereClicked()
         Using w As New ICATerRun()
-            w.Answer(Function(d)
-                         Dim memo As Formメモ = d
-                         memo.c_メモ = "備考"
-                         memo.i_Font = New Font("Arial", 9)
-                         memo.i_色 = Color.Blue
+            w.Answer(Function(dialog)
+                         Dim memoDialog As Formメモ = dialog
+                         memoDialog.c_メモ = "備考"
+                         memoDialog.i_Font = New Font("Arial", 9)
+                         memoDialog.i_色 = Color.Blue
                          Return DialogResult.OK
                      End Function)
             Click(w, "ToolStripMenuItemメモ作成")
             Assert.Equal(7, w.Get("i_Comモード"))
             ClickBoard(w, 300, 400)
             Assert.Equal(0, w.Get("n_メモ"))
-            Dim m As Object = w.Item("S_メモ", 0)
-            Assert.Equal("備考", ICATerRun.Fld(m, "cメモ"))
-            Assert.Equal({300L, 400L}, ICATerRun.Fld(m, "lP"))
-            Assert.Equal(Color.Blue, ICATerRun.Fld(m, "i色"))
+            Dim memo As Object = w.Item("S_メモ", 0)
+            Assert.Equal("備考", ICATerRun.Fld(memo, "cメモ"))
+            Assert.Equal({300L, 400L}, ICATerRun.Fld(memo, "lP"))
+            Assert.Equal(Color.Blue, ICATerRun.Fld(memo, "i色"))
         End Using
     End Sub
 
@@ -91,8 +91,8 @@ Public Class CreateTests
             w.Run("i処理_PUSH", True)
             Click(w, "ToolStripMenuItem関係接続")
             ClickBoard(w, 150, 150)
-            w.Answer(Function(d)
-                         Dim cardinality As form関係付け = d
+            w.Answer(Function(dialog)
+                         Dim cardinality As form関係付け = dialog
                          cardinality.im_先 = 1
                          cardinality.im_後 = 9
                          Return DialogResult.OK
@@ -123,8 +123,8 @@ Public Class CreateTests
         Using w As New ICATerRun()
             Dim n1 As Integer = SelectedBox(w, "顧客")
             Clipboard.SetText("個人" & vbCrLf & "法人")
-            w.Answer(Function(d)
-                         Dim subset As Formサブセット = d
+            w.Answer(Function(dialog)
+                         Dim subset As Formサブセット = dialog
                          subset.isb_箱数 = 2
                          subset.bsb_クリップ = True
                          subset.csb_区分根拠 = "顧客区分"
@@ -147,7 +147,7 @@ Public Class CreateTests
         Using w As New ICATerRun()
             Dim n1 As Integer = SelectedBox(w, "商品")
             Click(w, "ToolStripMenuItemクラス作成")
-            w.Answer(Function(d) DialogResult.OK)
+            w.Answer(Function(dialog) DialogResult.OK)
             ClickBoard(w, 500, 300)
             Assert.Equal({"商品.クラス", 9, 500L, 300L}, Placed(w, 2))
             Assert.Equal({n1, 2}, Joined(w, 0).Skip(1))

@@ -4,7 +4,7 @@
 ''' </summary>
 Public Class FileTests
 
-    Private Shared ReadOnly sjis As Text.Encoding = Text.Encoding.GetEncoding(932)
+    Private Shared ReadOnly shiftJis As Text.Encoding = Text.Encoding.GetEncoding(932)
 
     Private Shared Function NewFolder() As String
         Dim dir As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"))
@@ -22,14 +22,15 @@ Public Class FileTests
         w.Set("c_filename", Path.Combine(dir, "model.itd"))
     End Sub
 
-    Private Shared Sub SetPhysicalNames(w As ICATerRun, nobox As Integer, box As String, attribute As String)
-        Dim b As Object = w.Item("S_箱", nobox)
-        Dim list As Array = ICATerRun.Fld(b, "L_細属性")
-        Dim a As Object = list.GetValue(0)
-        ICATerRun.SetFld(a, "c物理名称", attribute)
-        list.SetValue(a, 0)
-        ICATerRun.SetFld(b, "c表箱名", box)
-        w.PutItem("S_箱", nobox, b)
+    ''' <summary>Physical names of a box and of its first identifier.</summary>
+    Private Shared Sub SetPhysicalNames(w As ICATerRun, nobox As Integer, boxName As String, attributeName As String)
+        Dim box As Object = w.Item("S_箱", nobox)
+        Dim items As Array = ICATerRun.Fld(box, "L_細属性")
+        Dim first As Object = items.GetValue(0)
+        ICATerRun.SetFld(first, "c物理名称", attributeName)
+        items.SetValue(first, 0)
+        ICATerRun.SetFld(box, "c表箱名", boxName)
+        w.PutItem("S_箱", nobox, box)
     End Sub
 
     Private Shared Sub Click(w As ICATerRun, item As String)
@@ -38,15 +39,15 @@ Public Class FileTests
 
     ''' <summary>Runs an export from its menu item, naming file in the save dialog and not opening it after; returns the lines written.</summary>
     Private Shared Function Export(w As ICATerRun, item As String, file As String) As String()
-        w.Answer(ICATerRun.FileAnswer(file), Function(d) DialogResult.Cancel)
+        w.Answer(ICATerRun.FileAnswer(file), Function(dialog) DialogResult.Cancel)
         Click(w, item)
-        Return IO.File.ReadAllLines(file, sjis)
+        Return IO.File.ReadAllLines(file, shiftJis)
     End Function
 
     ''' <summary>Writes lines to file in Shift-JIS and reads them in with the physical list import.</summary>
     Private Shared Sub Import(w As ICATerRun, file As String, ParamArray lines() As String)
-        IO.File.WriteAllText(file, String.Join(vbCrLf, lines) & vbCrLf, sjis)
-        w.Answer(ICATerRun.FileAnswer(file), Function(d) DialogResult.OK)
+        IO.File.WriteAllText(file, String.Join(vbCrLf, lines) & vbCrLf, shiftJis)
+        w.Answer(ICATerRun.FileAnswer(file), Function(dialog) DialogResult.OK)
         Click(w, "ToolStripMenuItem物理リスト一括読込")
     End Sub
 
@@ -122,24 +123,25 @@ Public Class FileTests
     End Sub
 
     <Fact>
-    Public Sub DdlAfterTheCheckListsTheBoxWithoutPhysicalName()
+    Public Sub DdlIsWrittenPastTheCheckThatListsTheBoxWithoutPhysicalName()
         Dim dir As String = NewFolder()
         Dim file As String = Path.Combine(dir, "model.sql")
         Using w As New ICATerRun()
             MakeDiagram(w, dir)
             SetPhysicalNames(w, 1, "CUSTOMER", "CUST_NO")
             SetPhysicalNames(w, 2, "", "ORDER_NO")
-            w.Answer(Function(d) DialogResult.Yes, ICATerRun.FileAnswer(file), Function(d) DialogResult.Cancel)
+            ' Yes to output despite the check, the file name, then no to opening it.
+            w.Answer(Function(dialog) DialogResult.Yes, ICATerRun.FileAnswer(file), Function(dialog) DialogResult.Cancel)
             Click(w, "ToolStripMenuItemDDL出力")
 
             Dim check As Form = ICATerRun.DefaultForm("Form物理チェック一覧")
             Dim listed As ListViewItem = check.Controls.OfType(Of ListView)().Single().Items.Cast(Of ListViewItem)().Single()
-            Assert.Equal({"", "受注", "0", "箱", "2"}, listed.SubItems.Cast(Of ListViewItem.ListViewSubItem)().Select(Function(s) s.Text).Take(5))
+            Assert.Equal({"", "受注", "0", "箱", "2"}, listed.SubItems.Cast(Of ListViewItem.ListViewSubItem)().Select(Function(column) column.Text).Take(5))
             check.Close()
-            Dim ddl As String = IO.File.ReadAllText(file, sjis)
+            Dim ddl As String = IO.File.ReadAllText(file, shiftJis)
             Assert.Contains("create table CUSTOMER" & vbCrLf & "(" & vbCrLf & vbTab & "  CUST_NO ", ddl)
             Assert.Contains("comment on column CUSTOMER.CUST_NO ", ddl)
-            Assert.Contains("drop table CUSTOMER;  -- 顧客", IO.File.ReadAllText(Path.Combine(dir, "model_drop.sql"), sjis))
+            Assert.Contains("drop table CUSTOMER;  -- 顧客", IO.File.ReadAllText(Path.Combine(dir, "model_drop.sql"), shiftJis))
         End Using
         Directory.Delete(dir, True)
     End Sub
@@ -152,7 +154,7 @@ Public Class FileTests
             SetPhysicalNames(w, 1, "CUSTOMER", "CUST_NO")
             SetPhysicalNames(w, 2, "ORDERS", "ORDER_NO")
             Dim lines() As String = Export(w, "ToolStripMenuItem楽々連携FD出力", Path.Combine(dir, "model.fd"))
-            Assert.Equal({"リソース", "イベント", "その他"}, lines.Where(Function(l) l.StartsWith("' 楽々Framework 3")).Select(Function(l) l.Split(" "c).Last()))
+            Assert.Equal({"リソース", "イベント", "その他"}, lines.Where(Function(line) line.StartsWith("' 楽々Framework 3")).Select(Function(line) line.Split(" "c).Last()))
             Dim customer As Integer = Array.IndexOf(lines, "/FILE   = CUSTOMER , 顧客 , リソース")
             Assert.Equal("顧客番号                 ,CUST_NO             ,C20.20    ,NOT NULL  ,     ,", lines(customer + 4))
             Assert.Equal("/END", lines(customer + 5))
@@ -174,10 +176,10 @@ Public Class FileTests
                    "アトリビュート名,データサイズ,少数桁,AtrID,ドメインID", "顧客番号,10,0,2,100", "受注番号,8,0,3,100")
             Assert.Equal("CUSTOMER", ICATerRun.Fld(w.Item("S_箱", 1), "c表箱名"))
             Assert.Equal("ORDERS", ICATerRun.Fld(w.Item("S_箱", 2), "c表箱名"))
-            Dim a1 As Object = CType(ICATerRun.Fld(w.Item("S_箱", 1), "L_細属性"), Array).GetValue(0)
-            Assert.Equal({"CUST_NO", 1, True}, {ICATerRun.Fld(a1, "c物理名称"), ICATerRun.Fld(a1, "iUix"), ICATerRun.Fld(a1, "bNotNull")})
-            Dim a2 As Object = CType(ICATerRun.Fld(w.Item("S_箱", 2), "L_細属性"), Array).GetValue(0)
-            Assert.Equal({"ORDER_NO", 0, False}, {ICATerRun.Fld(a2, "c物理名称"), ICATerRun.Fld(a2, "iUix"), ICATerRun.Fld(a2, "bNotNull")})
+            Dim customerNumber As Object = CType(ICATerRun.Fld(w.Item("S_箱", 1), "L_細属性"), Array).GetValue(0)
+            Assert.Equal({"CUST_NO", 1, True}, {ICATerRun.Fld(customerNumber, "c物理名称"), ICATerRun.Fld(customerNumber, "iUix"), ICATerRun.Fld(customerNumber, "bNotNull")})
+            Dim orderNumber As Object = CType(ICATerRun.Fld(w.Item("S_箱", 2), "L_細属性"), Array).GetValue(0)
+            Assert.Equal({"ORDER_NO", 0, False}, {ICATerRun.Fld(orderNumber, "c物理名称"), ICATerRun.Fld(orderNumber, "iUix"), ICATerRun.Fld(orderNumber, "bNotNull")})
             Assert.Equal(8, ICATerRun.Fld(w.Item("S_属性", 3), "iサイズ"))
         End Using
         Directory.Delete(dir, True)
@@ -192,13 +194,13 @@ Public Class FileTests
             w.Run("i処理_PUSH", True)
             w.Run("get_印刷範囲")
             Dim bounds As New Rectangle(0, 0, 1654, 1169)
-            For Each p In {(True, 100), (False, 2000 - 1654)}
+            For Each expected In {(True, 100), (False, 2000 - 1654)}
                 Using page As New Bitmap(bounds.Width, bounds.Height), g As Graphics = Graphics.FromImage(page)
                     g.Clear(Color.White)
                     Dim e As New Printing.PrintPageEventArgs(g, bounds, bounds, New Printing.PageSettings())
                     w.Run("Print画板_PrintPage", w.Prop("Print画板"), e)
-                    Assert.Equal(p.Item1, e.HasMorePages)
-                    Assert.Equal(Color.Black.ToArgb(), page.GetPixel(p.Item2, 150).ToArgb())
+                    Assert.Equal(expected.Item1, e.HasMorePages)
+                    Assert.Equal(Color.Black.ToArgb(), page.GetPixel(expected.Item2, 150).ToArgb())
                 End Using
             Next
         End Using

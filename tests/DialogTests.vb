@@ -12,11 +12,10 @@ Public Class DialogTests
             ICATerRun.SetFld(box, "iサイズ", 1000)
             w.PutItem("S_箱", n1, box)
             w.Run("set_箱", n1, 1)
-            Dim fd As Form = ICATerRun.DefaultForm("FormFDオプション")
-            ICATerRun.WhenShown(fd, Sub()
-                                        ICATerRun.Control(fd, "Btnサイズ").PerformClick()
-                                        ICATerRun.Control(fd, "BtnOK").PerformClick()
-                                    End Sub)
+            w.Answer(Function(fd)
+                         ICATerRun.Control(fd, "Btnサイズ").PerformClick()
+                         Return DialogResult.OK
+                     End Function)
             w.Run("Pm_FDオプション_Clicked", Nothing, EventArgs.Empty)
             box = w.Item("S_箱", n1)
             Assert.Equal(1000, ICATerRun.Fld(box, "iサイズ"))
@@ -57,11 +56,10 @@ Public Class DialogTests
             Dim n1 As Integer = w.NewBox("顧客", 100, 100, 0)
             Dim n2 As Integer = w.NewBox("受注", 500, 100, 1)
             w.Set("N_選箱A", New Integer() {2, n1, n2})
-            Dim pr As Form = ICATerRun.DefaultForm("Formプロパティ")
-            ICATerRun.WhenShown(pr, Sub()
-                                        ICATerRun.Control(pr, "Txt名称").Text = "得意先"
-                                        ICATerRun.Control(pr, "BtnOK").PerformClick()
-                                    End Sub)
+            w.Answer(Function(pr)
+                         ICATerRun.Control(pr, "Txt名称").Text = "得意先"
+                         Return DialogResult.OK
+                     End Function)
             w.Run("Pm_プロパティClicked", Nothing, EventArgs.Empty)
             Assert.Equal("得意先", ICATerRun.Fld(w.Item("S_箱", n1), "cBox名"))
             Assert.Equal("受注", ICATerRun.Fld(w.Item("S_箱", n2), "cBox名"))

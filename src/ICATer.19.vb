@@ -303,7 +303,7 @@ Partial Public Class ICATer
                 Clipboard.Clear()
                 ' The buffer bytes are decoded as code page 932 (Shift_JIS), so text added to
                 ' clipbuf must be in that encoding.
-                cBuf = System.Text.Encoding.GetEncoding(932).GetString(clipbuf.buf)
+                cBuf = System.Text.Encoding.GetEncoding(932).GetString(clipbuf.buf, 0, clipbuf.nbyt)
                 My.Computer.Clipboard.SetText(cBuf)
             End If
         End If
@@ -368,7 +368,7 @@ Partial Public Class ICATer
 
             If b Then
                 Clipboard.Clear()
-                cBuf = System.Text.Encoding.GetEncoding(932).GetString(clipbuf.buf)
+                cBuf = System.Text.Encoding.GetEncoding(932).GetString(clipbuf.buf, 0, clipbuf.nbyt)
                 My.Computer.Clipboard.SetText(cBuf)
             End If
         End If

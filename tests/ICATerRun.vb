@@ -111,7 +111,45 @@ Public Class ICATerRun
         Return forms.GetType().GetProperty(name).GetValue(forms)
     End Function
 
+    ''' <summary>Sets a field of item i of a box's left list.</summary>
+    Public Sub SetLeftItem(nobox As Integer, i As Integer, name As String, value As Object)
+        Dim items As Array = Fld(Item("S_箱", nobox), "L_細属性")
+        Dim w細属性 As Object = items.GetValue(i)
+        SetFld(w細属性, name, value)
+        items.SetValue(w細属性, i)
+    End Sub
+
+    ''' <summary>Makes this window the program's default instance, the ICATer that the dialogs read and write.</summary>
+    Public Sub MakeDefaultInstance()
+        Dim forms As Object = GetType(ICATer).Assembly.GetType("MODEBI2.My.MyProject").GetProperty("Forms", BindingFlags.NonPublic Or BindingFlags.Static).GetValue(Nothing)
+        forms.GetType().GetField("m_ICATer").SetValue(forms, F)
+    End Sub
+
+    Private answering As Timer
+
+    ''' <summary>
+    ''' Answers the next modal dialog (message box, InputBox, colour dialog or a form's ShowDialog) as the
+    ''' user would: answer fills it in, then it closes with OK (also when answer fails, so no dialog is left open).
+    ''' </summary>
+    Public Sub Answer(answer As Action(Of Form))
+        Dim ticks As New Timer() With {.Interval = 50}
+        answering = ticks
+        AddHandler ticks.Tick,
+            Sub()
+                Dim dialog As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.Modal)
+                If dialog Is Nothing Then Return
+                ticks.Stop()
+                Try
+                    answer(dialog)
+                Finally
+                    dialog.DialogResult = DialogResult.OK
+                End Try
+            End Sub
+        ticks.Start()
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
+        If answering IsNot Nothing Then answering.Dispose()
         [Set]("i_保存", 0)
         F.Dispose()
     End Sub

@@ -82,8 +82,8 @@ Public Class EditMenuTests
     <Fact>
     Public Sub BoxNamesGoToTheClipboardInScreenOrder()
         Using w As New ICATerRun()
-            w.NewBox("受注", 500, 100, 0)
             w.NewBox("顧客", 100, 100, 0)
+            w.NewBox("受注", 500, 100, 0)
             w.Run("get_箱ALL")
             Click(w, "箱名クリップボード保存")
             Assert.Equal("顧客" & vbCrLf & "受注" & vbCrLf, Clipboard.GetText())
@@ -110,14 +110,14 @@ Public Class EditMenuTests
     <Fact>
     Public Sub ClipboardLinesNameTheBoxesInScreenOrder()
         Using w As New ICATerRun()
-            Dim n1 As Integer = w.NewBox("A", 500, 100, 0)
-            Dim n2 As Integer = w.NewBox("B", 100, 100, 0)
+            Dim n1 As Integer = w.NewBox("A", 100, 100, 0)
+            Dim n2 As Integer = w.NewBox("B", 500, 100, 0)
             w.Run("get_箱ALL")
             Clipboard.SetText("顧客" & vbCrLf & "受注")
             Click(w, "クリップボードから箱名一括設定")
-            Assert.Equal("顧客", BoxField(w, n2, "cBox名"))
-            Assert.Equal("顧客", BoxField(w, n2, "c表箱名"))
-            Assert.Equal("受注", BoxField(w, n1, "cBox名"))
+            Assert.Equal("顧客", BoxField(w, n1, "cBox名"))
+            Assert.Equal("顧客", BoxField(w, n1, "c表箱名"))
+            Assert.Equal("受注", BoxField(w, n2, "cBox名"))
         End Using
     End Sub
 

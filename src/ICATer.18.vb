@@ -154,6 +154,7 @@ nxt_i:
 		Dim ib_new() As Integer '複製箱番号テーブル
 		Dim numBox%
 
+		set_関係Key(N_選箱A)
 		'箱複写
 		If N_選箱A(0) > 0 Then
 			ReDim ib_new(N_選箱A(0))

@@ -62,20 +62,25 @@ Public Class EditMenuTests
     End Sub
 
     <Fact>
-    Public Sub TurboDuplicateIsADerivedTableBesideTheBox()
+    Public Sub TurboDuplicatesAreDerivedTablesJoinedAsTheOriginals()
         Using w As New ICATerRun()
             Dim n1 As Integer = w.NewBox("顧客", 100, 100, 0)
+            Dim n2 As Integer = w.NewBox("受注", 500, 100, 1)
             w.AddAttribute(n1, "顧客番号")
-            w.Run("set_箱", n1, 1)
+            w.Relate(n1, n2)
+            w.Run("get_箱ALL")
             Click(w, "箱複製ターボ化")
-            Assert.Equal(2, w.Get("n_箱"))
-            Assert.Equal("顧客", BoxField(w, 2, "cBox名"))
-            Assert.Equal(13, BoxField(w, 2, "iタイプ"))
-            Assert.Equal(New Long() {120, 120}, BoxField(w, 2, "lP"))
-            Assert.Equal("顧客番号", w.LeftAttributeName(2, 0))
+            Assert.Equal(4, w.Get("n_箱"))
+            Assert.Equal(1, w.Get("n_関係"))
+            Dim ends As Array = ICATerRun.Fld(w.Item("S_関係", 1), "i箱情報")
+            Dim copy As Integer = ICATerRun.Fld(ends.GetValue(0), "Nobox")
+            Assert.Equal("顧客", BoxField(w, copy, "cBox名"))
+            Assert.Equal("受注", BoxField(w, ICATerRun.Fld(ends.GetValue(1), "Nobox"), "cBox名"))
+            Assert.Equal(13, BoxField(w, copy, "iタイプ"))
+            Assert.Equal(New Long() {120, 120}, BoxField(w, copy, "lP"))
+            Assert.Equal("顧客番号", w.LeftAttributeName(copy, 0))
             Assert.Equal(0, BoxField(w, n1, "iタイプ"))
-            Assert.Equal(2, CType(w.Get("N_選箱A"), Integer())(1))
-            Assert.Equal(9, w.Get("i_Comモード"))
+            Assert.Equal(copy, CType(w.Get("N_選箱A"), Integer())(2))
         End Using
     End Sub
 

@@ -9,6 +9,7 @@ Public Class ICATerRun
     Public ReadOnly F As ICATer
     Private pending As Queue(Of Func(Of Form, DialogResult))
     Private answerTimer As Timer
+    Private answered As Form
 
     Public Sub New()
         F = DefaultForm("ICATer")
@@ -136,8 +137,9 @@ Public Class ICATerRun
     End Sub
 
     Private Sub AnswerShownDialog(sender As Object, e As EventArgs)
-        Dim dialog As Form = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(f) f.Modal AndAlso f.Visible AndAlso f.DialogResult = DialogResult.None)
-        If dialog IsNot Nothing Then dialog.DialogResult = If(pending.Count > 0, pending.Dequeue()(dialog), DialogResult.Cancel)
+        If answered IsNot Nothing AndAlso answered.Visible Then Return
+        answered = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(f) f.Modal AndAlso f.Visible)
+        If answered IsNot Nothing Then answered.DialogResult = If(pending.Count > 0, pending.Dequeue()(answered), DialogResult.Cancel)
     End Sub
 
     ''' <summary>The answer to a file dialog: the name typed into its file name box, then its Save or Open button.</summary>
@@ -148,6 +150,14 @@ Public Class ICATerRun
                    Return dialog.DialogResult
                End Function
     End Function
+
+    ''' <summary>Sets a field of item i of a box's left list.</summary>
+    Public Sub SetLeftItem(nobox As Integer, i As Integer, name As String, value As Object)
+        Dim items As Array = Fld(Item("S_箱", nobox), "L_細属性")
+        Dim w細属性 As Object = items.GetValue(i)
+        SetFld(w細属性, name, value)
+        items.SetValue(w細属性, i)
+    End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
         answerTimer?.Dispose()

@@ -17,21 +17,6 @@ Public Class MemoMenuTests
         w.Mouse("Picture箱_MouseClick", MouseButtons.Left, x, y)
     End Sub
 
-    ''' <summary>Answers the next modal dialog with OK as soon as it shows, leaving its values as they are.</summary>
-    Private Shared Sub AnswerNextDialog()
-        Dim answer As EventHandler = Nothing
-        answer = Sub(sender, e)
-                     For Each f As Form In Application.OpenForms
-                         If f.Modal AndAlso f.Visible Then
-                             RemoveHandler Application.Idle, answer
-                             f.DialogResult = DialogResult.OK
-                             Exit For
-                         End If
-                     Next
-                 End Sub
-        AddHandler Application.Idle, answer
-    End Sub
-
     Private Shared Function Memo(w As ICATerRun, i As Integer, field As String) As Object
         Return ICATerRun.Fld(w.Item("S_メモ", i), field)
     End Function
@@ -43,7 +28,7 @@ Public Class MemoMenuTests
             w.Mouse("Picture箱_MouseDown", MouseButtons.Left, 102, 302)
             Dim width As Integer = CType(Memo(w, 0, "i幅高"), Integer())(0)
             ICATerRun.DefaultForm("Formメモ").c_メモ = "ずっと長いメモの本文"
-            AnswerNextDialog()
+            w.Answer(Function(dialog) DialogResult.OK)
             CType(w.Get("Pm_メモ編集"), ToolStripMenuItem).PerformClick()
             Assert.Equal("ずっと長いメモの本文", Memo(w, 0, "cメモ"))
             Assert.True(CType(Memo(w, 0, "i幅高"), Integer())(0) > width * 3)
@@ -62,9 +47,9 @@ Public Class MemoMenuTests
             Next
             SelectBand(w, 350, 450)
             Assert.Equal(2, CType(w.Get("N_選メA"), Integer())(0))
-            AnswerNextDialog()
+            w.Answer(Function(dialog) DialogResult.OK)
             CType(w.Get("Pm_メモ色"), ToolStripMenuItem).PerformClick()
-            AnswerNextDialog()
+            w.Answer(Function(dialog) DialogResult.OK)
             CType(w.Get("Pm_メモフォント"), ToolStripMenuItem).PerformClick()
             ' The dialogs answer with what they opened with: black, and the font of B (14), the first
             ' of the selection, which the band gathers from the last memo down.

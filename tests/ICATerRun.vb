@@ -11,6 +11,15 @@ Public Class ICATerRun
     Private answerTimer As Timer
     Private answered As Form
 
+    ''' <summary>
+    ''' Mono's file dialog opens in the folder it keeps in ~/.mono/mwf_config and stops with a message box
+    ''' where that folder is gone, so the tests start it afresh.
+    ''' </summary>
+    Shared Sub New()
+        Dim config As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Personal), ".mono", "mwf_config")
+        If IO.File.Exists(config) Then IO.File.Delete(config)
+    End Sub
+
     Public Sub New()
         F = DefaultForm("ICATer")
         F.Show()

@@ -62,6 +62,20 @@ Public Class ContextMenuTests
         Assert.Contains(New Point(265, 220), LinePoints(w))
     End Sub
 
+    ''' <summary>The main window opened with a settings file that turns the debug items on.</summary>
+    Private Shared Function DebugWindow() As ICATerRun
+        Dim dir As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"))
+        Dim keep As String = Environment.CurrentDirectory
+        Directory.CreateDirectory(dir)
+        IO.File.WriteAllText(Path.Combine(dir, "MODEBI2.env"), "デバッグ:ON" & vbCrLf, Text.Encoding.GetEncoding(932))
+        Environment.CurrentDirectory = dir
+        Try
+            Return New ICATerRun()
+        Finally
+            Environment.CurrentDirectory = keep
+        End Try
+    End Function
+
     <Fact>
     Public Sub NameFromTheFirstIdentifier()
         Using w As New ICATerRun()
@@ -126,6 +140,36 @@ Public Class ContextMenuTests
             Assert.Equal("受注番号", w.LeftAttributeName(n2, 0))
             Click(w, "Psm_ID全てCL")
             Assert.Equal(0, Box(w, n2, "nL"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ScreenPrototypeOfABox()
+        Using w As ICATerRun = DebugWindow()
+            Dim n1 As Integer = w.NewBox("顧客", 100, 100, 0)
+            AddRightAttribute(w, n1, "顧客名", "")
+            AddRightAttribute(w, n1, "住所", "")
+            Dim file As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".html")
+            w.Answer(ICATerRun.FileAnswer(file), Function(d) DialogResult.Cancel)
+            RightClick(w, 150, 110)
+            Click(w, "Pm_画面生成")
+            Dim html As String = IO.File.ReadAllText(file, Text.Encoding.GetEncoding(932))
+            Assert.Contains("<title>顧客</title>", html)
+            Assert.Contains("顧客登録画面", html)
+            Assert.Contains("住所" & vbCrLf & "<textarea", html)
+            Assert.Equal(2, html.Split({"</textarea>"}, StringSplitOptions.None).Length - 1)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub LineEndsMovedToTheMiddleOfTheEdge()
+        Using w As ICATerRun = DebugWindow()
+            w.Relate(w.NewBox("顧客", 100, 400, 0), w.NewBox("受注", 150, 100, 1))
+            Assert.Equal(New Point(225, 200), LinePoints(w).Last())
+            RightClick(w, 200, 110)
+            Click(w, "Pm_線整列")
+            Assert.Equal(New Point(250, 200), LinePoints(w).Last())
+            Assert.Equal(RGB(255, 0, 0), ICATerRun.Fld(w.Item("S_関係", 0), "L色"))
         End Using
     End Sub
 
@@ -238,6 +282,19 @@ Public Class ContextMenuTests
             Dim ends As Array = ICATerRun.Fld(w.Item("S_関係", 0), "i箱情報")
             Assert.Equal(1, ICATerRun.Fld(ends.GetValue(0), "iUMN"))
             Assert.Equal(1, ICATerRun.Fld(ends.GetValue(1), "iUMN"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub LineColour()
+        Using w As New ICATerRun()
+            StraightLine(w)
+            w.Answer(ICATerRun.ColorAnswer(Color.FromArgb(200, 10, 20)))
+            RightClick(w, 225, 275)
+            Click(w, "Pm_線色")
+            Dim rel As Object = w.Item("S_関係", 0)
+            Assert.Equal(200 * 65536 + 10 * 256 + 20, ICATerRun.Fld(rel, "L色"))
+            Assert.Equal(200 * 65536 + 10 * 256 + 20, ICATerRun.Fld(rel, "Ls色"))
         End Using
     End Sub
 

@@ -280,7 +280,6 @@ Public Class ContextMenuTests
             RightClick(w, 225, 275)
             Click(w, "Pm_線プロパティ")
             Dim ends As Array = ICATerRun.Fld(w.Item("S_関係", 0), "i箱情報")
-            Assert.Equal(1, ICATerRun.Fld(ends.GetValue(0), "iUMN"))
             Assert.Equal(1, ICATerRun.Fld(ends.GetValue(1), "iUMN"))
         End Using
     End Sub

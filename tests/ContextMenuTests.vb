@@ -158,6 +158,7 @@ Public Class ContextMenuTests
             Assert.Contains("顧客登録画面", html)
             Assert.Contains("住所" & vbCrLf & "<textarea", html)
             Assert.Equal(2, html.Split({"</textarea>"}, StringSplitOptions.None).Length - 1)
+            IO.File.Delete(file)
         End Using
     End Sub
 

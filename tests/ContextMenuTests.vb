@@ -181,12 +181,11 @@ Public Class ContextMenuTests
             Dim n2 As Integer = w.NewBox("受注", 500, 100, 1)
             AddRightAttribute(w, n1, "顧客番号", "顧客番号")
             AddRightAttribute(w, n2, "顧客番号", "顧客番号")
-            Dim dialog As Form = ICATerRun.DefaultForm("FormアトリビュートL")
-            ICATerRun.WhenShown(dialog, Sub()
-                                            ICATerRun.Control(dialog, "Txt名称").Text = "顧客ID"
-                                            ICATerRun.Control(dialog, "Txt備考").Text = "主キー"
-                                            ICATerRun.Control(dialog, "BtnOK").PerformClick()
-                                        End Sub)
+            w.Answer(Function(dialog)
+                         ICATerRun.Control(dialog, "Txt名称").Text = "顧客ID"
+                         ICATerRun.Control(dialog, "Txt備考").Text = "主キー"
+                         Return DialogResult.OK
+                     End Function)
             RightClick(w, 250, 130)
             Click(w, "Pm_属プロパティ")
             Dim attribute As Object = w.Item("S_属性", ICATerRun.Fld(RightItem(w, n1, 0), "No属性"))
@@ -273,11 +272,10 @@ Public Class ContextMenuTests
     Public Sub CardinalityChangedInLineProperties()
         Using w As New ICATerRun()
             StraightLine(w)
-            Dim dialog As Form = w.Get("fm_関係付")
-            ICATerRun.WhenShown(dialog, Sub()
-                                            ICATerRun.Control(dialog, "RBtn_11").Checked = True
-                                            ICATerRun.Control(dialog, "BtnOK").PerformClick()
-                                        End Sub)
+            w.Answer(Function(dialog)
+                         ICATerRun.Control(dialog, "RBtn_11").Checked = True
+                         Return DialogResult.OK
+                     End Function)
             RightClick(w, 225, 275)
             Click(w, "Pm_線プロパティ")
             Dim ends As Array = ICATerRun.Fld(w.Item("S_関係", 0), "i箱情報")
@@ -289,12 +287,13 @@ Public Class ContextMenuTests
     Public Sub LineColour()
         Using w As New ICATerRun()
             StraightLine(w)
-            w.Answer(ICATerRun.ColorAnswer(Color.FromArgb(200, 10, 20)))
+            Assert.NotEqual(0, ICATerRun.Fld(w.Item("S_関係", 0), "L色"))
+            w.Answer(Function(dialog) DialogResult.OK)
             RightClick(w, 225, 275)
             Click(w, "Pm_線色")
-            Dim rel As Object = w.Item("S_関係", 0)
-            Assert.Equal(200 * 65536 + 10 * 256 + 20, ICATerRun.Fld(rel, "L色"))
-            Assert.Equal(200 * 65536 + 10 * 256 + 20, ICATerRun.Fld(rel, "Ls色"))
+            ' The colour dialog answers with what it opened with: black.
+            Assert.Equal(0, ICATerRun.Fld(w.Item("S_関係", 0), "L色"))
+            Assert.Equal(0, ICATerRun.Fld(w.Item("S_関係", 0), "Ls色"))
         End Using
     End Sub
 

@@ -4,22 +4,9 @@
 ''' </summary>
 Public Class ContextMenuTests
 
-    Private Shared Sub RightClick(w As ICATerRun, x As Integer, y As Integer)
-        w.Mouse("Picture箱_MouseMove", MouseButtons.None, x, y)
-        w.Mouse("Picture箱_MouseClick", MouseButtons.Right, x, y)
-    End Sub
-
-    Private Shared Sub Click(w As ICATerRun, item As String)
-        CType(w.Get(item), ToolStripItem).PerformClick()
-    End Sub
-
-    Private Shared Function Box(w As ICATerRun, nobox As Integer, field As String) As Object
-        Return ICATerRun.Fld(w.Item("S_箱", nobox), field)
-    End Function
-
     ''' <summary>Item i of a box's right list.</summary>
     Private Shared Function RightItem(w As ICATerRun, nobox As Integer, i As Integer) As Object
-        Return CType(Box(w, nobox, "R_細属性"), Array).GetValue(i)
+        Return CType(w.BoxField(nobox, "R_細属性"), Array).GetValue(i)
     End Function
 
     ''' <summary>Adds an attribute to the right (non-key) list of a box, as AddAttribute does on the left.</summary>
@@ -81,10 +68,10 @@ Public Class ContextMenuTests
         Using w As New ICATerRun()
             Dim n1 As Integer = w.NewBox("新規", 100, 100, 0)
             w.AddAttribute(n1, "顧客コード")
-            RightClick(w, 150, 110)
-            Click(w, "Pm_箱名付与")
-            Assert.Equal("顧客", Box(w, n1, "cBox名"))
-            Assert.Equal("顧客", Box(w, n1, "c表箱名"))
+            w.RightClick(150, 110)
+            w.Click("Pm_箱名付与")
+            Assert.Equal("顧客", w.BoxField(n1, "cBox名"))
+            Assert.Equal("顧客", w.BoxField(n1, "c表箱名"))
         End Using
     End Sub
 
@@ -92,12 +79,12 @@ Public Class ContextMenuTests
     Public Sub TypeChangesOnlyWithoutRelations()
         Using w As New ICATerRun()
             Dim n1 As Integer = w.NewBox("顧客", 100, 100, 0)
-            RightClick(w, 150, 110)
+            w.RightClick(150, 110)
             Assert.True(CType(w.Get("Pm_タイプ"), ToolStripItem).Enabled)
-            Click(w, "Psm_イベント")
-            Assert.Equal(1, Box(w, n1, "iタイプ"))
+            w.Click("Psm_イベント")
+            Assert.Equal(1, w.BoxField(n1, "iタイプ"))
             w.Relate(w.NewBox("商品", 500, 100, 0), n1)
-            RightClick(w, 150, 110)
+            w.RightClick(150, 110)
             Assert.False(CType(w.Get("Pm_タイプ"), ToolStripItem).Enabled)
         End Using
     End Sub
@@ -106,18 +93,18 @@ Public Class ContextMenuTests
     Public Sub ImplementationFlags()
         Using w As New ICATerRun()
             Dim n1 As Integer = w.NewBox("顧客", 100, 100, 0)
-            RightClick(w, 150, 110)
-            Click(w, "Pm_非実装")
-            Assert.False(Box(w, n1, "b実装区分"))
-            Click(w, "Psm_実装")
-            Assert.True(Box(w, n1, "b実装区分"))
-            Click(w, "Psm_非実装")
-            Assert.False(Box(w, n1, "b実装区分"))
-            Click(w, "Psm_物理非実装")
-            Assert.Equal("", Box(w, n1, "c表箱名"))
-            Click(w, "Psm_物理実装")
-            Assert.True(Box(w, n1, "b実装区分"))
-            Assert.Equal("顧客", Box(w, n1, "c表箱名"))
+            w.RightClick(150, 110)
+            w.Click("Pm_非実装")
+            Assert.False(w.BoxField(n1, "b実装区分"))
+            w.Click("Psm_実装")
+            Assert.True(w.BoxField(n1, "b実装区分"))
+            w.Click("Psm_非実装")
+            Assert.False(w.BoxField(n1, "b実装区分"))
+            w.Click("Psm_物理非実装")
+            Assert.Equal("", w.BoxField(n1, "c表箱名"))
+            w.Click("Psm_物理実装")
+            Assert.True(w.BoxField(n1, "b実装区分"))
+            Assert.Equal("顧客", w.BoxField(n1, "c表箱名"))
         End Using
     End Sub
 
@@ -129,17 +116,17 @@ Public Class ContextMenuTests
             w.AddAttribute(n1, "顧客番号")
             w.AddAttribute(n2, "受注番号")
             w.Relate(n1, n2)
-            RightClick(w, 550, 110)
-            Click(w, "Psm_Re再生AD")
-            Assert.Equal(2, Box(w, n2, "nL"))
+            w.RightClick(550, 110)
+            w.Click("Psm_Re再生AD")
+            Assert.Equal(2, w.BoxField(n2, "nL"))
             Assert.Equal("顧客番号", w.LeftAttributeName(n2, 1))
-            Click(w, "Psm_Re再生RP")
-            Assert.Equal(2, Box(w, n2, "nL"))
-            Click(w, "Psm_Re再生CL")
-            Assert.Equal(1, Box(w, n2, "nL"))
+            w.Click("Psm_Re再生RP")
+            Assert.Equal(2, w.BoxField(n2, "nL"))
+            w.Click("Psm_Re再生CL")
+            Assert.Equal(1, w.BoxField(n2, "nL"))
             Assert.Equal("受注番号", w.LeftAttributeName(n2, 0))
-            Click(w, "Psm_ID全てCL")
-            Assert.Equal(0, Box(w, n2, "nL"))
+            w.Click("Psm_ID全てCL")
+            Assert.Equal(0, w.BoxField(n2, "nL"))
         End Using
     End Sub
 
@@ -151,8 +138,8 @@ Public Class ContextMenuTests
             AddRightAttribute(w, n1, "住所", "")
             Dim file As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".html")
             w.Answer(ICATerRun.FileAnswer(file), Function(d) DialogResult.Cancel)
-            RightClick(w, 150, 110)
-            Click(w, "Pm_画面生成")
+            w.RightClick(150, 110)
+            w.Click("Pm_画面生成")
             Dim html As String = IO.File.ReadAllText(file, Text.Encoding.GetEncoding(932))
             Assert.Contains("<title>顧客</title>", html)
             Assert.Contains("顧客登録画面", html)
@@ -167,8 +154,8 @@ Public Class ContextMenuTests
         Using w As ICATerRun = DebugWindow()
             w.Relate(w.NewBox("顧客", 100, 400, 0), w.NewBox("受注", 150, 100, 1))
             Assert.Equal(New Point(225, 200), LinePoints(w).Last())
-            RightClick(w, 200, 110)
-            Click(w, "Pm_線整列")
+            w.RightClick(200, 110)
+            w.Click("Pm_線整列")
             Assert.Equal(New Point(250, 200), LinePoints(w).Last())
             Assert.Equal(RGB(255, 0, 0), ICATerRun.Fld(w.Item("S_関係", 0), "L色"))
         End Using
@@ -186,8 +173,8 @@ Public Class ContextMenuTests
                          ICATerRun.Control(dialog, "Txt備考").Text = "主キー"
                          Return DialogResult.OK
                      End Function)
-            RightClick(w, 250, 130)
-            Click(w, "Pm_属プロパティ")
+            w.RightClick(250, 130)
+            w.Click("Pm_属プロパティ")
             Dim attribute As Object = w.Item("S_属性", ICATerRun.Fld(RightItem(w, n1, 0), "No属性"))
             Assert.Equal("顧客ID", ICATerRun.Fld(attribute, "c属性名"))
             Assert.Equal("主キー", ICATerRun.Fld(attribute, "c備考"))
@@ -201,12 +188,12 @@ Public Class ContextMenuTests
         Using w As New ICATerRun()
             Dim n1 As Integer = w.NewBox("受注", 100, 100, 0)
             AddRightAttribute(w, n1, "金額", "")
-            RightClick(w, 250, 130)
-            Click(w, "Pm_属導出切替")
+            w.RightClick(250, 130)
+            w.Click("Pm_属導出切替")
             Assert.Equal("金額(D)", w.Run("cget_項目名", RightItem(w, n1, 0), True))
-            Click(w, "Pm_属複写切替")
+            w.Click("Pm_属複写切替")
             Assert.Equal("金額(C)", w.Run("cget_項目名", RightItem(w, n1, 0), True))
-            Click(w, "Pm_属一般切替")
+            w.Click("Pm_属一般切替")
             Assert.Equal(32, ICATerRun.Fld(RightItem(w, n1, 0), "i拡張属性"))
             Assert.Equal("金額", w.Run("cget_項目名", RightItem(w, n1, 0), True))
         End Using
@@ -218,11 +205,11 @@ Public Class ContextMenuTests
             Dim n1 As Integer = w.NewBox("受注", 100, 100, 0)
             AddRightAttribute(w, n1, "金額", "")
             AddRightAttribute(w, n1, "数量", "")
-            RightClick(w, 250, 146)
-            Click(w, "Pm_NOTNULL切替")
+            w.RightClick(250, 146)
+            w.Click("Pm_NOTNULL切替")
             Assert.True(ICATerRun.Fld(RightItem(w, n1, 1), "bNotNull"))
             Assert.False(ICATerRun.Fld(RightItem(w, n1, 0), "bNotNull"))
-            Click(w, "Pm_NOTNULL切替")
+            w.Click("Pm_NOTNULL切替")
             Assert.False(ICATerRun.Fld(RightItem(w, n1, 1), "bNotNull"))
         End Using
     End Sub
@@ -232,12 +219,12 @@ Public Class ContextMenuTests
         Using w As New ICATerRun()
             StraightLine(w)
             Bend(w)
-            RightClick(w, 265, 275)
-            Click(w, "Pm_結線再")
+            w.RightClick(265, 275)
+            w.Click("Pm_結線再")
             Assert.All(LinePoints(w), Sub(p) Assert.Equal(225, p.X))
             Bend(w)
-            RightClick(w, 265, 275)
-            Click(w, "Pm_極結線再")
+            w.RightClick(265, 275)
+            w.Click("Pm_極結線再")
             Assert.All(LinePoints(w), Sub(p) Assert.Equal(225, p.X))
         End Using
     End Sub
@@ -247,8 +234,8 @@ Public Class ContextMenuTests
         Using w As New ICATerRun()
             StraightLine(w)
             Bend(w)
-            RightClick(w, 265, 275)
-            Click(w, "Pm_直線")
+            w.RightClick(265, 275)
+            w.Click("Pm_直線")
             Assert.All(LinePoints(w), Sub(p) Assert.Equal(265, p.X))
         End Using
     End Sub
@@ -259,8 +246,8 @@ Public Class ContextMenuTests
             Dim n1 As Integer = w.NewBox("顧客", 100, 100, 0)
             Dim n2 As Integer = w.NewBox("受注", 1500, 1000, 1)
             w.Relate(n1, n2)
-            RightClick(w, 200, 300)
-            Click(w, "Psm_箱名後")
+            w.RightClick(200, 300)
+            w.Click("Psm_箱名後")
             Assert.Equal({1, n2}, CType(w.Get("N_選箱A"), Integer()))
             Dim origin As Object = w.Get("P表示原点")
             Assert.InRange(CDbl(ICATerRun.Fld(origin, "X")) + w.F.ClientSize.Width / 2, 1599, 1601)
@@ -276,8 +263,8 @@ Public Class ContextMenuTests
                          ICATerRun.Control(dialog, "RBtn_11").Checked = True
                          Return DialogResult.OK
                      End Function)
-            RightClick(w, 225, 275)
-            Click(w, "Pm_線プロパティ")
+            w.RightClick(225, 275)
+            w.Click("Pm_線プロパティ")
             Dim ends As Array = ICATerRun.Fld(w.Item("S_関係", 0), "i箱情報")
             Assert.Equal(1, ICATerRun.Fld(ends.GetValue(1), "iUMN"))
         End Using
@@ -289,8 +276,8 @@ Public Class ContextMenuTests
             StraightLine(w)
             Assert.NotEqual(0, ICATerRun.Fld(w.Item("S_関係", 0), "L色"))
             w.Answer(Function(dialog) DialogResult.OK)
-            RightClick(w, 225, 275)
-            Click(w, "Pm_線色")
+            w.RightClick(225, 275)
+            w.Click("Pm_線色")
             ' The colour dialog answers with what it opened with: black.
             Assert.Equal(0, ICATerRun.Fld(w.Item("S_関係", 0), "L色"))
             Assert.Equal(0, ICATerRun.Fld(w.Item("S_関係", 0), "Ls色"))

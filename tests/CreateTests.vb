@@ -4,10 +4,6 @@
 ''' </summary>
 Public Class CreateTests
 
-    Private Shared Sub Click(w As ICATerRun, item As String)
-        CType(w.Prop(item), ToolStripMenuItem).PerformClick()
-    End Sub
-
     Private Shared Sub ClickBoard(w As ICATerRun, x As Integer, y As Integer)
         w.Mouse("Picture箱_MouseMove", MouseButtons.None, x, y)
         w.Mouse("Picture箱_MouseClick", MouseButtons.Left, x, y)
@@ -52,7 +48,7 @@ Public Class CreateTests
                          properties.s箱.iタイプ = 1
                          Return DialogResult.OK
                      End Function)
-            Click(w, "ToolStripMenuItem箱作成")
+            w.Click("ToolStripMenuItem箱作成")
             Assert.Equal(1, w.Get("n_箱"))
             Assert.Equal({"受注", 1, 304L, 208L}, Placed(w, 1))
             Assert.Equal({200, 100}, ICATerRun.Fld(w.Item("S_箱", 1), "i幅高"))
@@ -70,7 +66,7 @@ Public Class CreateTests
                          memoDialog.i_色 = Color.Blue
                          Return DialogResult.OK
                      End Function)
-            Click(w, "ToolStripMenuItemメモ作成")
+            w.Click("ToolStripMenuItemメモ作成")
             Assert.Equal(7, w.Get("i_Comモード"))
             ClickBoard(w, 300, 400)
             Assert.Equal(0, w.Get("n_メモ"))
@@ -89,7 +85,7 @@ Public Class CreateTests
             w.AddAttribute(n1, "顧客番号")
             w.AddAttribute(n2, "受注番号")
             w.Run("i処理_PUSH", True)
-            Click(w, "ToolStripMenuItem関係接続")
+            w.Click("ToolStripMenuItem関係接続")
             ClickBoard(w, 150, 150)
             w.Answer(Function(dialog)
                          Dim cardinality As form関係付け = dialog
@@ -110,7 +106,7 @@ Public Class CreateTests
     Public Sub RecursiveBoxIsDroppedAndJoinedTwice()
         Using w As New ICATerRun()
             Dim n1 As Integer = SelectedBox(w, "社員")
-            Click(w, "ToolStripMenuItem再帰作成")
+            w.Click("ToolStripMenuItem再帰作成")
             ClickBoard(w, 500, 300)
             Assert.Equal({"社員.再帰表", 4, 500L, 300L}, Placed(w, 2))
             Assert.Equal({4, n1, 2}, Joined(w, 0))
@@ -130,7 +126,7 @@ Public Class CreateTests
                          subset.csb_区分根拠 = "顧客区分"
                          Return DialogResult.OK
                      End Function)
-            Click(w, "ToolStripMenuItemサブセット作成")
+            w.Click("ToolStripMenuItemサブセット作成")
             ClickBoard(w, 100, 400)
             Assert.Equal(3, w.Get("n_箱"))
             Assert.Equal({"個人", 0, 100L, 400L}, Placed(w, 2))
@@ -146,7 +142,7 @@ Public Class CreateTests
     Public Sub ClassBoxIsDroppedAndJoined()
         Using w As New ICATerRun()
             Dim n1 As Integer = SelectedBox(w, "商品")
-            Click(w, "ToolStripMenuItemクラス作成")
+            w.Click("ToolStripMenuItemクラス作成")
             w.Answer(Function(dialog) DialogResult.OK)
             ClickBoard(w, 500, 300)
             Assert.Equal({"商品.クラス", 9, 500L, 300L}, Placed(w, 2))

@@ -4,14 +4,6 @@
 ''' </summary>
 Public Class EditMenuTests
 
-    Private Shared Sub Click(w As ICATerRun, item As String)
-        CType(w.Prop("ToolStripMenuItem" & item), ToolStripMenuItem).PerformClick()
-    End Sub
-
-    Private Shared Function BoxField(w As ICATerRun, nobox As Integer, name As String) As Object
-        Return ICATerRun.Fld(w.Item("S_箱", nobox), name)
-    End Function
-
     ''' <summary>A left press and click on one point, which picks what is there.</summary>
     Private Shared Sub Pick(w As ICATerRun, x As Integer, y As Integer)
         w.Mouse("Picture箱_MouseDown", MouseButtons.Left, x, y)
@@ -25,9 +17,9 @@ Public Class EditMenuTests
             Dim n2 As Integer = w.NewBox("受注", 500, 100, 0)
             w.Run("i処理_PUSH", True)
             Pick(w, 110, 110)
-            Click(w, "切り取り")
-            Assert.False(BoxField(w, n1, "b有効"))
-            Assert.True(BoxField(w, n2, "b有効"))
+            w.Click("ToolStripMenuItem切り取り")
+            Assert.False(w.BoxField(n1, "b有効"))
+            Assert.True(w.BoxField(n2, "b有効"))
             Assert.Contains("顧客", Clipboard.GetText())
             Assert.DoesNotContain("受注", Clipboard.GetText())
         End Using
@@ -45,19 +37,19 @@ Public Class EditMenuTests
             w.Run("i処理_PUSH", True)
 
             w.Mouse("Picture箱_MouseDown", MouseButtons.Left, 110, 100 + 24 + 4 + 16 + 4)
-            Click(w, "削除")
-            Assert.Equal(1, BoxField(w, n1, "nL"))
+            w.Click("ToolStripMenuItem削除")
+            Assert.Equal(1, w.BoxField(n1, "nL"))
             Assert.Equal("顧客番号", w.LeftAttributeName(n1, 0))
             Pick(w, 400, 150)
-            Click(w, "削除")
+            w.Click("ToolStripMenuItem削除")
             Assert.False(ICATerRun.Fld(w.Item("S_関係", 0), "b有効"))
             Pick(w, 305, 405)
-            Click(w, "削除")
+            w.Click("ToolStripMenuItem削除")
             Assert.False(ICATerRun.Fld(w.Item("S_メモ", 0), "b有効"))
             Pick(w, 510, 110)
-            Click(w, "削除")
-            Assert.False(BoxField(w, n2, "b有効"))
-            Assert.True(BoxField(w, n1, "b有効"))
+            w.Click("ToolStripMenuItem削除")
+            Assert.False(w.BoxField(n2, "b有効"))
+            Assert.True(w.BoxField(n1, "b有効"))
         End Using
     End Sub
 
@@ -69,17 +61,17 @@ Public Class EditMenuTests
             w.AddAttribute(n1, "顧客番号")
             w.Relate(n1, n2)
             w.Run("get_箱ALL")
-            Click(w, "箱複製ターボ化")
+            w.Click("ToolStripMenuItem箱複製ターボ化")
             Assert.Equal(4, w.Get("n_箱"))
             Assert.Equal(1, w.Get("n_関係"))
             Dim ends As Array = ICATerRun.Fld(w.Item("S_関係", 1), "i箱情報")
             Dim copy As Integer = ICATerRun.Fld(ends.GetValue(0), "Nobox")
-            Assert.Equal("顧客", BoxField(w, copy, "cBox名"))
-            Assert.Equal("受注", BoxField(w, ICATerRun.Fld(ends.GetValue(1), "Nobox"), "cBox名"))
-            Assert.Equal(13, BoxField(w, copy, "iタイプ"))
-            Assert.Equal(New Long() {120, 120}, BoxField(w, copy, "lP"))
+            Assert.Equal("顧客", w.BoxField(copy, "cBox名"))
+            Assert.Equal("受注", w.BoxField(ICATerRun.Fld(ends.GetValue(1), "Nobox"), "cBox名"))
+            Assert.Equal(13, w.BoxField(copy, "iタイプ"))
+            Assert.Equal(New Long() {120, 120}, w.BoxField(copy, "lP"))
             Assert.Equal("顧客番号", w.LeftAttributeName(copy, 0))
-            Assert.Equal(0, BoxField(w, n1, "iタイプ"))
+            Assert.Equal(0, w.BoxField(n1, "iタイプ"))
             Assert.Equal(copy, CType(w.Get("N_選箱A"), Integer())(2))
         End Using
     End Sub
@@ -90,7 +82,7 @@ Public Class EditMenuTests
             w.NewBox("顧客", 100, 100, 0)
             w.NewBox("受注", 500, 100, 0)
             w.Run("get_箱ALL")
-            Click(w, "箱名クリップボード保存")
+            w.Click("ToolStripMenuItem箱名クリップボード保存")
             Assert.Equal("顧客" & vbCrLf & "受注" & vbCrLf, Clipboard.GetText())
         End Using
     End Sub
@@ -107,7 +99,7 @@ Public Class EditMenuTests
             w.SetLeftItem(n1, 0, "c物理名称", "CUST_NO")
             w.SetLeftItem(n1, 1, "c物理名称", "顧客名")
             w.Run("get_箱ALL")
-            Click(w, "アトリビュートクリップボード保存")
+            w.Click("ToolStripMenuItemアトリビュートクリップボード保存")
             Assert.Equal(String.Join(vbCrLf, "顧客", "CUSTOMER", "顧客番号", "CUST_NO", "顧客名", "", ""), Clipboard.GetText())
         End Using
     End Sub
@@ -119,10 +111,10 @@ Public Class EditMenuTests
             Dim n2 As Integer = w.NewBox("B", 500, 100, 0)
             w.Run("get_箱ALL")
             Clipboard.SetText("顧客" & vbCrLf & "受注")
-            Click(w, "クリップボードから箱名一括設定")
-            Assert.Equal("顧客", BoxField(w, n1, "cBox名"))
-            Assert.Equal("顧客", BoxField(w, n1, "c表箱名"))
-            Assert.Equal("受注", BoxField(w, n2, "cBox名"))
+            w.Click("ToolStripMenuItemクリップボードから箱名一括設定")
+            Assert.Equal("顧客", w.BoxField(n1, "cBox名"))
+            Assert.Equal("顧客", w.BoxField(n1, "c表箱名"))
+            Assert.Equal("受注", w.BoxField(n2, "cBox名"))
         End Using
     End Sub
 
@@ -132,7 +124,7 @@ Public Class EditMenuTests
             w.NewBox("顧客", 100, 100, 0)
             w.NewBox("受注", 500, 100, 0)
             w.AddMemo("メモ", 300, 400)
-            Click(w, "すべて選択")
+            w.Click("ToolStripMenuItemすべて選択")
             Assert.Equal(2, CType(w.Get("N_選箱A"), Integer())(0))
             Assert.Equal(1, CType(w.Get("N_選メA"), Integer())(0))
             Assert.Equal(9, w.Get("i_Comモード"))
@@ -144,16 +136,16 @@ Public Class EditMenuTests
         Using w As New ICATerRun()
             Dim n1 As Integer = w.NewBox("顧客", 100, 100, 0)
             Dim n2 As Integer = w.NewBox("受注", 500, 100, 0)
-            CType(BoxField(w, n1, "i幅高"), Integer())(0) = 300
+            CType(w.BoxField(n1, "i幅高"), Integer())(0) = 300
             Dim box As Object = w.Item("S_箱", n2)
             ICATerRun.SetFld(box, "b中心", False)
             w.PutItem("S_箱", n2, box)
             w.Run("set_箱", n1, 1)
             w.Run("add_箱", n2)
-            Click(w, "T線中心固定")
+            w.Click("ToolStripMenuItemT線中心固定")
             For Each n In {n1, n2}
-                Assert.Equal(150, BoxField(w, n, "iV"))
-                Assert.True(BoxField(w, n, "b中心"))
+                Assert.Equal(150, w.BoxField(n, "iV"))
+                Assert.True(w.BoxField(n, "b中心"))
             Next
         End Using
     End Sub

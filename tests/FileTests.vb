@@ -33,14 +33,10 @@ Public Class FileTests
         w.PutItem("S_箱", nobox, box)
     End Sub
 
-    Private Shared Sub Click(w As ICATerRun, item As String)
-        CType(w.Prop(item), ToolStripMenuItem).PerformClick()
-    End Sub
-
     ''' <summary>Runs an export from its menu item, naming file in the save dialog and not opening it after; returns the lines written.</summary>
     Private Shared Function Export(w As ICATerRun, item As String, file As String) As String()
         w.Answer(ICATerRun.FileAnswer(file), Function(dialog) DialogResult.Cancel)
-        Click(w, item)
+        w.Click(item)
         Return IO.File.ReadAllLines(file, shiftJis)
     End Function
 
@@ -48,7 +44,7 @@ Public Class FileTests
     Private Shared Sub Import(w As ICATerRun, file As String, ParamArray lines() As String)
         IO.File.WriteAllText(file, String.Join(vbCrLf, lines) & vbCrLf, shiftJis)
         w.Answer(ICATerRun.FileAnswer(file), Function(dialog) DialogResult.OK)
-        Click(w, "ToolStripMenuItem物理リスト一括読込")
+        w.Click("ToolStripMenuItem物理リスト一括読込")
     End Sub
 
     <Fact>
@@ -59,7 +55,7 @@ Public Class FileTests
             w.Run("file_保存")
             w.NewBox("商品", 100, 400, 0)
             w.Run("i処理_PUSH", True)
-            Click(w, "ToolStripMenuItem再読込")
+            w.Click("ToolStripMenuItem再読込")
             Assert.Equal(2, w.Get("n_箱"))
             Assert.Equal("受注番号", w.LeftAttributeName(2, 0))
         End Using
@@ -76,7 +72,7 @@ Public Class FileTests
             w.NewBox("商品", 100, 400, 0)
             w.Run("i処理_PUSH", True)
             w.Answer(ICATerRun.FileAnswer(copy))
-            Click(w, "ToolStripMenuItem名前を付けて保存")
+            w.Click("ToolStripMenuItem名前を付けて保存")
             Assert.Equal(copy, w.Get("c_filename"))
             Assert.Equal(0, w.Get("i_保存"))
 
@@ -132,7 +128,7 @@ Public Class FileTests
             SetPhysicalNames(w, 2, "", "ORDER_NO")
             ' Yes to output despite the check, the file name, then no to opening it.
             w.Answer(Function(dialog) DialogResult.Yes, ICATerRun.FileAnswer(file), Function(dialog) DialogResult.Cancel)
-            Click(w, "ToolStripMenuItemDDL出力")
+            w.Click("ToolStripMenuItemDDL出力")
 
             Dim check As Form = ICATerRun.DefaultForm("Form物理チェック一覧")
             Dim listed As ListViewItem = check.Controls.OfType(Of ListView)().Single().Items.Cast(Of ListViewItem)().Single()

@@ -4,18 +4,10 @@
 ''' </summary>
 Public Class FormatTests
 
-    Private Shared Sub Click(w As ICATerRun, item As String)
-        CType(w.Prop("ToolStripMenuItem" & item), ToolStripMenuItem).PerformClick()
-    End Sub
-
-    Private Shared Function BoxField(w As ICATerRun, nobox As Integer, name As String) As Object
-        Return ICATerRun.Fld(w.Item("S_箱", nobox), name)
-    End Function
-
     ''' <summary>A box of the given size, all boxes selected after it.</summary>
     Private Shared Function SizedBox(w As ICATerRun, name As String, x As Integer, y As Integer, width As Integer, height As Integer) As Integer
         SizedBox = w.NewBox(name, x, y, 0)
-        Dim size() As Integer = BoxField(w, SizedBox, "i幅高")
+        Dim size() As Integer = w.BoxField(SizedBox, "i幅高")
         size(0) = width : size(1) = height
         w.Run("get_箱ALL")
     End Function
@@ -33,11 +25,11 @@ Public Class FormatTests
         Using w As New ICATerRun()
             SizedBox(w, "顧客", 100, 100, 200, 60)
             SizedBox(w, "受注", 500, 100, 120, 150)
-            Click(w, "最大幅合わせ")
-            Assert.Equal(New Integer() {200, 60}, BoxField(w, 1, "i幅高"))
-            Assert.Equal(New Integer() {200, 150}, BoxField(w, 2, "i幅高"))
-            Click(w, "最大高さ合わせ")
-            Assert.Equal(New Integer() {200, 150}, BoxField(w, 1, "i幅高"))
+            w.Click("ToolStripMenuItem最大幅合わせ")
+            Assert.Equal(New Integer() {200, 60}, w.BoxField(1, "i幅高"))
+            Assert.Equal(New Integer() {200, 150}, w.BoxField(2, "i幅高"))
+            w.Click("ToolStripMenuItem最大高さ合わせ")
+            Assert.Equal(New Integer() {200, 150}, w.BoxField(1, "i幅高"))
         End Using
     End Sub
 
@@ -46,9 +38,9 @@ Public Class FormatTests
         Using w As New ICATerRun()
             SizedBox(w, "顧客", 100, 100, 200, 60)
             SizedBox(w, "受注", 500, 100, 120, 150)
-            Click(w, "最小化")
-            Assert.Equal(New Integer() {200, 24}, BoxField(w, 1, "i幅高"))
-            Assert.Equal(New Integer() {120, 24}, BoxField(w, 2, "i幅高"))
+            w.Click("ToolStripMenuItem最小化")
+            Assert.Equal(New Integer() {200, 24}, w.BoxField(1, "i幅高"))
+            Assert.Equal(New Integer() {120, 24}, w.BoxField(2, "i幅高"))
         End Using
     End Sub
 
@@ -56,10 +48,10 @@ Public Class FormatTests
     Public Sub NameBandFillsTheBoxOrShrinks()
         Using w As New ICATerRun()
             SizedBox(w, "顧客", 100, 100, 200, 60)
-            Click(w, "箱名最大化")
-            Assert.Equal(60, BoxField(w, 1, "ih"))
-            Click(w, "箱名最小化")
-            Assert.Equal(22, BoxField(w, 1, "ih"))
+            w.Click("ToolStripMenuItem箱名最大化")
+            Assert.Equal(60, w.BoxField(1, "ih"))
+            w.Click("ToolStripMenuItem箱名最小化")
+            Assert.Equal(22, w.BoxField(1, "ih"))
         End Using
     End Sub
 
@@ -70,15 +62,15 @@ Public Class FormatTests
             SizedBox(w, "受注", 100, 500, 120, 100)
             SizedBox(w, "商品", 160, 250, 150, 80)
             AnswerPitch(w, "10")
-            Click(w, "極整列左")
+            w.Click("ToolStripMenuItem極整列左")
             For Each b In {(1, 100), (3, 210), (2, 320)}
-                Assert.Equal(New Integer() {200, 100}, BoxField(w, b.Item1, "i幅高"))
-                Assert.Equal(New Long() {100, b.Item2}, BoxField(w, b.Item1, "lP"))
+                Assert.Equal(New Integer() {200, 100}, w.BoxField(b.Item1, "i幅高"))
+                Assert.Equal(New Long() {100, b.Item2}, w.BoxField(b.Item1, "lP"))
             Next
             AnswerPitch(w, "10")
-            Click(w, "極整列上")
+            w.Click("ToolStripMenuItem極整列上")
             For Each b In {(1, 100), (3, 310), (2, 520)}
-                Assert.Equal(New Long() {b.Item2, 100}, BoxField(w, b.Item1, "lP"))
+                Assert.Equal(New Long() {b.Item2, 100}, w.BoxField(b.Item1, "lP"))
             Next
         End Using
     End Sub
@@ -89,12 +81,12 @@ Public Class FormatTests
             SizedBox(w, "顧客", 130, 300, 200, 60)
             SizedBox(w, "受注", 100, 500, 120, 100)
             SizedBox(w, "商品", 160, 250, 150, 80)
-            Click(w, "左揃え")
-            Assert.Equal(New Long() {100, 300}, BoxField(w, 1, "lP"))
-            Assert.Equal(New Long() {100, 250}, BoxField(w, 3, "lP"))
-            Click(w, "上揃え")
-            Assert.Equal(New Long() {100, 250}, BoxField(w, 1, "lP"))
-            Assert.Equal(New Long() {100, 250}, BoxField(w, 2, "lP"))
+            w.Click("ToolStripMenuItem左揃え")
+            Assert.Equal(New Long() {100, 300}, w.BoxField(1, "lP"))
+            Assert.Equal(New Long() {100, 250}, w.BoxField(3, "lP"))
+            w.Click("ToolStripMenuItem上揃え")
+            Assert.Equal(New Long() {100, 250}, w.BoxField(1, "lP"))
+            Assert.Equal(New Long() {100, 250}, w.BoxField(2, "lP"))
         End Using
     End Sub
 
@@ -105,10 +97,10 @@ Public Class FormatTests
             SizedBox(w, "受注", 100, 120, 120, 100)
             SizedBox(w, "商品", 400, 80, 150, 80)
             AnswerPitch(w, "16")
-            Click(w, "等間隔")
-            Assert.Equal(New Long() {100, 120}, BoxField(w, 2, "lP"))
-            Assert.Equal(New Long() {236, 80}, BoxField(w, 3, "lP"))
-            Assert.Equal(New Long() {402, 100}, BoxField(w, 1, "lP"))
+            w.Click("ToolStripMenuItem等間隔")
+            Assert.Equal(New Long() {100, 120}, w.BoxField(2, "lP"))
+            Assert.Equal(New Long() {236, 80}, w.BoxField(3, "lP"))
+            Assert.Equal(New Long() {402, 100}, w.BoxField(1, "lP"))
         End Using
     End Sub
 
@@ -123,7 +115,7 @@ Public Class FormatTests
                          dialog.GetType().GetField("owner", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(dialog).Color = Color.FromArgb(255, 0, 128)
                          Return DialogResult.OK
                      End Function)
-            Click(w, "結線色一括変更")
+            w.Click("ToolStripMenuItem結線色一括変更")
             For k As Integer = 0 To 1
                 Assert.Equal(&HFF0080, ICATerRun.Fld(w.Item("S_関係", k), "L色"))
                 Assert.Equal(&HFF0080, ICATerRun.Fld(w.Item("S_関係", k), "Ls色"))

@@ -102,6 +102,11 @@ Public Class ICATerRun
     End Sub
 
     ''' <summary>The name of the attribute that item i of a box's left list points to.</summary>
+    ''' <summary>A field of a box.</summary>
+    Public Function BoxField(nobox As Integer, name As String) As Object
+        Return Fld(Item("S_箱", nobox), name)
+    End Function
+
     Public Function LeftAttributeName(nobox As Integer, i As Integer) As String
         Dim w細属性 As Object = CType(Fld(Item("S_箱", nobox), "L_細属性"), Array).GetValue(i)
         Return Fld(Item("S_属性", Fld(w細属性, "No属性")), "c属性名")
@@ -115,6 +120,18 @@ Public Class ICATerRun
     Public Sub Mouse(routine As String, button As MouseButtons, x As Integer, y As Integer)
         Cursor.Position = Board().PointToScreen(New Point(x, y))
         Run(routine, Board(), New MouseEventArgs(button, 1, x, y, 0))
+    End Sub
+
+    ''' <summary>A right click on a point of the board, after the move there that a user makes.</summary>
+    Public Sub RightClick(x As Integer, y As Integer)
+        Mouse("Picture箱_MouseMove", MouseButtons.None, x, y)
+        Mouse("Picture箱_MouseClick", MouseButtons.Right, x, y)
+    End Sub
+
+    ''' <summary>Clicks a menu item: one of the main menu (a control) or of a right-click menu (a field).</summary>
+    Public Sub Click(item As String)
+        Dim p As PropertyInfo = GetType(ICATer).GetProperty(item, bf)
+        CType(If(p IsNot Nothing, p.GetValue(F), [Get](item)), ToolStripItem).PerformClick()
     End Sub
 
     ''' <summary>The default instance of a dialog, which the main window's routines read.</summary>

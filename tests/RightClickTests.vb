@@ -4,11 +4,6 @@
 ''' </summary>
 Public Class RightClickTests
 
-    Private Shared Sub RightClick(w As ICATerRun, x As Integer, y As Integer)
-        w.Mouse("Picture箱_MouseMove", MouseButtons.None, x, y)
-        w.Mouse("Picture箱_MouseClick", MouseButtons.Right, x, y)
-    End Sub
-
     <Fact>
     Public Sub RightClickOpensTheMenuOfWhatItIsOn()
         Using w As New ICATerRun()
@@ -17,12 +12,12 @@ Public Class RightClickTests
             w.AddAttribute(n1, "顧客番号")
             w.AddAttribute(n1, "顧客名")
             w.Run("i処理_PUSH", True)
-            RightClick(w, 110, 100 + 24 + 4 + 16 + 4)
+            w.RightClick(110, 100 + 24 + 4 + 16 + 4)
             Assert.Same(w.Get("cms属右"), w.F.ContextMenuStrip)
             Assert.Equal(1, w.Get("i_属"))
-            RightClick(w, 600, 180)
+            w.RightClick(600, 180)
             Assert.Same(w.Get("cms箱右"), w.F.ContextMenuStrip)
-            RightClick(w, 550, 180)
+            w.RightClick(550, 180)
             Assert.Equal(n2, CType(w.Get("N_選箱A"), Integer())(1))
             CType(w.Get("Pm_箱削除"), ToolStripMenuItem).PerformClick()
             Assert.False(ICATerRun.Fld(w.Item("S_箱", n2), "b有効"))
@@ -55,7 +50,7 @@ Public Class RightClickTests
             w.Set("bkey_Ctl", False)
             Assert.Equal({3, n4, n2, n3}, CType(w.Get("N_選箱A"), Integer()).Take(4).ToArray())
 
-            RightClick(w, 450, 330)
+            w.RightClick(450, 330)
             Dim item As ToolStripMenuItem = w.Get("Pm_繋ぎ変え")
             Assert.True(item.Enabled)
             item.PerformClick()

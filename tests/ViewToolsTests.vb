@@ -4,10 +4,6 @@
 ''' </summary>
 Public Class ViewToolsTests
 
-    Private Shared Sub Click(w As ICATerRun, item As String)
-        CType(w.Prop("ToolStripMenuItem" & item), ToolStripMenuItem).PerformClick()
-    End Sub
-
     ''' <summary>The text of the message box the next job shows (Mono keeps it in msgbox_text).</summary>
     Private Shared Function MessageOf(w As ICATerRun, item As String) As String
         Dim shown As String = Nothing
@@ -15,18 +11,18 @@ Public Class ViewToolsTests
                      shown = dialog.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(dialog)
                      Return DialogResult.OK
                  End Function)
-        Click(w, item)
+        w.Click("ToolStripMenuItem" & item)
         Return shown
     End Function
 
     <Fact>
     Public Sub ZoomStepsTheFactorAndTheTitle()
         Using w As New ICATerRun()
-            Click(w, "ズーム拡大")
+            w.Click("ToolStripMenuItemズーム拡大")
             Assert.Equal(1.2, w.Get("facter"), 6)
             Assert.EndsWith("【120%】", w.F.Text)
-            Click(w, "ズーム縮小")
-            Click(w, "ズーム縮小")
+            w.Click("ToolStripMenuItemズーム縮小")
+            w.Click("ToolStripMenuItemズーム縮小")
             Assert.Equal(0.8, w.Get("facter"), 6)
             Assert.EndsWith("【80%】", w.F.Text)
         End Using
@@ -43,7 +39,7 @@ Public Class ViewToolsTests
             Assert.Contains("エラーありません", MessageOf(w, "物理チェック"))
 
             w.SetLeftItem(n1, 1, "c物理名称", "CUST_NO")
-            Click(w, "物理チェック")
+            w.Click("ToolStripMenuItem物理チェック")
             Dim list As Form = ICATerRun.DefaultForm("Form物理チェック一覧")
             Dim rows As ListView = ICATerRun.Control(list, "ListV検索")
             Assert.Equal(2, rows.Items.Count)
@@ -62,7 +58,7 @@ Public Class ViewToolsTests
                          ICATerRun.Control(dialog, "BtnOK").PerformClick()
                          Return DialogResult.OK
                      End Function)
-            Click(w, "画板サイズ変更")
+            w.Click("ToolStripMenuItem画板サイズ変更")
             Assert.Equal(x + 2 * w.F.iget_iサイズ(0), w.Get("MAX_図X"))
             Assert.Equal(y + w.F.iget_iサイズ(1), w.Get("MAX_図Y"))
         End Using
@@ -83,7 +79,7 @@ Public Class ViewToolsTests
                 w.Mouse("Picture箱_MouseClick", MouseButtons.Left, 100 + 400 * (detail.Item1 - 1), 400)
                 Assert.Equal(detail.Item2, ICATerRun.Fld(w.Item("S_箱", detail.Item1), "nL"))
                 Assert.Equal("受注番号", w.LeftAttributeName(detail.Item1, 0))
-                Click(w, "R無条件継承OnOff")
+                w.Click("ToolStripMenuItemR無条件継承OnOff")
             Next
             Assert.Equal("支店番号", w.LeftAttributeName(3, 1))
         End Using

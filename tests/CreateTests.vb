@@ -28,7 +28,7 @@ Public Class CreateTests
 
     ''' <summary>The label of item i of a box's left list, as the board shows it.</summary>
     Private Shared Function LeftLabel(w As ICATerRun, nobox As Integer, i As Integer) As String
-        Return w.Run("cget_項目名", CType(ICATerRun.Fld(w.Item("S_箱", nobox), "L_細属性"), Array).GetValue(i), False)
+        Return w.Run("cget_項目名", w.LeftItem(nobox, i), False)
     End Function
 
     ''' <summary>Type and end boxes of a relation.</summary>

@@ -43,11 +43,8 @@ Public Class DrawTests
             Dim n1 As Integer = w.NewBox("顧客", 100, 100, 0)
             w.AddAttribute(n1, "顧客番号")
             w.AddAttribute(n1, "顧客名")
+            w.SetLeftItem(n1, 1, "bNotNull", True)
             Dim box As Object = w.Item("S_箱", n1)
-            Dim items As Array = ICATerRun.Fld(box, "L_細属性")
-            Dim item As Object = items.GetValue(1)
-            ICATerRun.SetFld(item, "bNotNull", True)
-            items.SetValue(item, 1)
             For Each bOn In {False, True}
                 w.Set("ICATer_SYSTEM", If(bOn, w.Get("ICATer_SYSTEM") Or 8, w.Get("ICATer_SYSTEM") And Not 8))
                 Dim bmp As Bitmap = Paint(w, "ReDraw_項目名", box, w.Get("Font_Box"), New SolidBrush(Color.Black))

@@ -24,11 +24,8 @@ Public Class FileTests
 
     ''' <summary>Physical names of a box and of its first identifier.</summary>
     Private Shared Sub SetPhysicalNames(w As ICATerRun, nobox As Integer, boxName As String, attributeName As String)
+        w.SetLeftItem(nobox, 0, "c物理名称", attributeName)
         Dim box As Object = w.Item("S_箱", nobox)
-        Dim items As Array = ICATerRun.Fld(box, "L_細属性")
-        Dim first As Object = items.GetValue(0)
-        ICATerRun.SetFld(first, "c物理名称", attributeName)
-        items.SetValue(first, 0)
         ICATerRun.SetFld(box, "c表箱名", boxName)
         w.PutItem("S_箱", nobox, box)
     End Sub
@@ -172,9 +169,9 @@ Public Class FileTests
                    "アトリビュート名,データサイズ,少数桁,AtrID,ドメインID", "顧客番号,10,0,2,100", "受注番号,8,0,3,100")
             Assert.Equal("CUSTOMER", ICATerRun.Fld(w.Item("S_箱", 1), "c表箱名"))
             Assert.Equal("ORDERS", ICATerRun.Fld(w.Item("S_箱", 2), "c表箱名"))
-            Dim customerNumber As Object = CType(ICATerRun.Fld(w.Item("S_箱", 1), "L_細属性"), Array).GetValue(0)
+            Dim customerNumber As Object = w.LeftItem(1, 0)
             Assert.Equal({"CUST_NO", 1, True}, {ICATerRun.Fld(customerNumber, "c物理名称"), ICATerRun.Fld(customerNumber, "iUix"), ICATerRun.Fld(customerNumber, "bNotNull")})
-            Dim orderNumber As Object = CType(ICATerRun.Fld(w.Item("S_箱", 2), "L_細属性"), Array).GetValue(0)
+            Dim orderNumber As Object = w.LeftItem(2, 0)
             Assert.Equal({"ORDER_NO", 0, False}, {ICATerRun.Fld(orderNumber, "c物理名称"), ICATerRun.Fld(orderNumber, "iUix"), ICATerRun.Fld(orderNumber, "bNotNull")})
             Assert.Equal(8, ICATerRun.Fld(w.Item("S_属性", 3), "iサイズ"))
         End Using

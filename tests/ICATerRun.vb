@@ -107,9 +107,13 @@ Public Class ICATerRun
         Return Fld(Item("S_箱", nobox), name)
     End Function
 
+    ''' <summary>Item i of a box's left (identifier) list.</summary>
+    Public Function LeftItem(nobox As Integer, i As Integer) As Object
+        Return CType(BoxField(nobox, "L_細属性"), Array).GetValue(i)
+    End Function
+
     Public Function LeftAttributeName(nobox As Integer, i As Integer) As String
-        Dim w細属性 As Object = CType(Fld(Item("S_箱", nobox), "L_細属性"), Array).GetValue(i)
-        Return Fld(Item("S_属性", Fld(w細属性, "No属性")), "c属性名")
+        Return Fld(Item("S_属性", Fld(LeftItem(nobox, i), "No属性")), "c属性名")
     End Function
 
     Public Function Board() As PictureBox
@@ -179,10 +183,9 @@ Public Class ICATerRun
 
     ''' <summary>Sets a field of item i of a box's left list.</summary>
     Public Sub SetLeftItem(nobox As Integer, i As Integer, name As String, value As Object)
-        Dim items As Array = Fld(Item("S_箱", nobox), "L_細属性")
-        Dim w細属性 As Object = items.GetValue(i)
+        Dim w細属性 As Object = LeftItem(nobox, i)
         SetFld(w細属性, name, value)
-        items.SetValue(w細属性, i)
+        CType(BoxField(nobox, "L_細属性"), Array).SetValue(w細属性, i)
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose

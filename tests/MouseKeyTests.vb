@@ -96,7 +96,7 @@ Public Class MouseKeyTests
         Using w As New ICATerRun()
             Dim n1 As Integer = w.NewBox("顧客", 100, 100, 0)
             w.AddAttribute(n1, "顧客番号")
-            Dim no As Integer = ICATerRun.Fld(CType(ICATerRun.Fld(w.Item("S_箱", n1), "L_細属性"), Array).GetValue(0), "No属性")
+            Dim no As Integer = ICATerRun.Fld(w.LeftItem(n1, 0), "No属性")
             Dim atr As Object = w.Item("S_属性", no)
             ICATerRun.SetFld(atr, "c備考", "社内の通し番号")
             w.PutItem("S_属性", no, atr)

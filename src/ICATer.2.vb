@@ -439,7 +439,7 @@ Partial Public Class ICATer
                     Case Else
                         ' Hit order is a box, then selected memos, then a relation line, then
                         ' empty space. A box hit shows the attribute menu if set_箱モード picked an
-                        ' attribute.
+                        ' attribute. The box menu leaves the box selected as a left click does (22).
                         Call get_箱(L_NO, L_loc)
                         If L_NO > 0 Then
                             i_属 = -1
@@ -447,6 +447,7 @@ Partial Public Class ICATer
                             If i_属 > -1 Then
                                 Call PopUp_属右click()
                             Else
+                                i_Comモード = 22
                                 Call PopUp_箱右click()
                             End If
                         ElseIf N_選メA(0) > 0 Then

@@ -17,7 +17,7 @@ Public Class RightClickTests
             Assert.Equal(1, w.Get("i_属"))
             w.RightClick(600, 180)
             Assert.Same(w.Get("cms箱右"), w.F.ContextMenuStrip)
-            w.RightClick(550, 180)
+            w.RightClick(550, 110)
             Assert.Equal(n2, CType(w.Get("N_選箱A"), Integer())(1))
             CType(w.Get("Pm_箱削除"), ToolStripMenuItem).PerformClick()
             Assert.False(ICATerRun.Fld(w.Item("S_箱", n2), "b有効"))

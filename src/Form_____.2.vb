@@ -485,14 +485,14 @@ Public Class Formプロパティ
             Dim m2 As Integer
             kaigyo = InStr(cdt, vbCrLf)
             m2 = InStr(cdt, vbLf)
-            If kaigyo > m2 And m2 > 0 Then
+            If (kaigyo > m2 Or kaigyo = 0) And m2 > 0 Then
                 kaigyo = m2
                 m = 0
             Else
                 m = 1
             End If
             If kaigyo > 0 Then
-                ca(i) = cdt.Substring(0, kaigyo - m)
+                ca(i) = cdt.Substring(0, kaigyo - 1)
                 cdt = cdt.Substring(kaigyo + m)
                 nLen = nLen - kaigyo - m
             Else

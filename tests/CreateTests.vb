@@ -57,6 +57,23 @@ Public Class CreateTests
     End Sub
 
     <Fact>
+    Public Sub AttributesTypedOnePerLineBecomeOneAttributeEach()
+        Using w As New ICATerRun()
+            w.Answer(Function(dialog)
+                         Dim properties As Formプロパティ = dialog
+                         properties.s箱.cBox名 = "顧客"
+                         ICATerRun.Control(dialog, "Textメモ").Text = "顧客名" & vbCrLf & "住所" & vbLf & "電話番号"
+                         ICATerRun.Control(dialog, "Btn反映").PerformClick()
+                         Return DialogResult.OK
+                     End Function)
+            w.Click("ToolStripMenuItem箱作成")
+            Dim right As Array = w.BoxField(1, "R_細属性")
+            Dim names = Enumerable.Range(0, w.BoxField(1, "nR")).Select(Function(i) ICATerRun.Fld(w.Item("S_属性", ICATerRun.Fld(right.GetValue(i), "No属性")), "c属性名"))
+            Assert.Equal({"顧客名", "住所", "電話番号"}, names)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub MemoIsPlacedWhereClicked()
         Using w As New ICATerRun()
             w.Answer(Function(dialog)

@@ -101,7 +101,6 @@ Public Class ICATerRun
         Run("create_メモ", Run("get_W2Z", New Point(x, y)))
     End Sub
 
-    ''' <summary>The name of the attribute that item i of a box's left list points to.</summary>
     ''' <summary>A field of a box.</summary>
     Public Function BoxField(nobox As Integer, name As String) As Object
         Return Fld(Item("S_箱", nobox), name)
@@ -112,6 +111,7 @@ Public Class ICATerRun
         Return CType(BoxField(nobox, "L_細属性"), Array).GetValue(i)
     End Function
 
+    ''' <summary>The name of the attribute that item i of a box's left list points to.</summary>
     Public Function LeftAttributeName(nobox As Integer, i As Integer) As String
         Return Fld(Item("S_属性", Fld(LeftItem(nobox, i), "No属性")), "c属性名")
     End Function

@@ -7,9 +7,9 @@ Public Class ICATerRun
 
     Private Const bf As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance
     Public ReadOnly F As ICATer
-    Private pending As Queue(Of Func(Of Form, DialogResult))
-    Private answerTimer As Timer
-    Private answered As Form
+    Private pending As New Queue(Of Func(Of Form, DialogResult))
+    Private ReadOnly answerTimer As New Timer() With {.Interval = 50}
+    Private ReadOnly answered As New List(Of Form)
 
     ''' <summary>
     ''' Mono's file dialog opens in the folder it keeps in ~/.mono/mwf_config and stops with a message box
@@ -24,6 +24,8 @@ Public Class ICATerRun
         F = DefaultForm("ICATer")
         F.Show()
         Application.DoEvents()
+        AddHandler answerTimer.Tick, AddressOf AnswerShownDialog
+        answerTimer.Start()
     End Sub
 
     ''' <summary>Calls a routine; ByRef arguments come back in args.</summary>
@@ -154,22 +156,21 @@ Public Class ICATerRun
 
     ''' <summary>
     ''' Answers the modal dialogs that the next job opens, one answer each in turn, as a user would: a timer on the
-    ''' window's thread finds each dialog once it shows and closes it with what its answer returns (an answer may set
-    ''' the dialog's fields first). A dialog left without an answer is cancelled.
+    ''' window's thread, started with the window, finds each dialog once it shows (also one that an answer opens) and
+    ''' closes it with what its answer returns (an answer may set the dialog's fields first). A dialog left without an
+    ''' answer is cancelled, so no test waits on a dialog for ever.
     ''' </summary>
     Public Sub Answer(ParamArray answers() As Func(Of Form, DialogResult))
         pending = New Queue(Of Func(Of Form, DialogResult))(answers)
-        If answerTimer Is Nothing Then
-            answerTimer = New Timer() With {.Interval = 50}
-            AddHandler answerTimer.Tick, AddressOf AnswerShownDialog
-            answerTimer.Start()
-        End If
     End Sub
 
     Private Sub AnswerShownDialog(sender As Object, e As EventArgs)
-        If answered IsNot Nothing AndAlso answered.Visible Then Return
-        answered = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(f) f.Modal AndAlso f.Visible)
-        If answered IsNot Nothing Then answered.DialogResult = If(pending.Count > 0, pending.Dequeue()(answered), DialogResult.Cancel)
+        answered.RemoveAll(Function(f) Not f.Visible)
+        Dim shown As Form = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(f) f.Modal AndAlso f.Visible AndAlso Not answered.Contains(f))
+        If shown Is Nothing Then Return
+        answered.Add(shown)
+        Dim answer As Func(Of Form, DialogResult) = If(pending.Count > 0, pending.Dequeue(), Function(f) DialogResult.Cancel)
+        shown.BeginInvoke(Sub() shown.DialogResult = answer(shown))
     End Sub
 
     ''' <summary>The answer to a file dialog: the name typed into its file name box, then its Save or Open button.</summary>
@@ -189,7 +190,7 @@ Public Class ICATerRun
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        answerTimer?.Dispose()
+        answerTimer.Dispose()
         [Set]("i_保存", 0)
         MyForms().GetType().GetProperty("ICATer").SetValue(MyForms(), Nothing)
     End Sub

@@ -106,6 +106,10 @@ Partial Public Class ICATer
             If .b有効 Then
                 If S_印刷.b白黒 Then
                     bBrush = Brush_白黒
+                    sPen = pen_非実装白黒
+                    krPen = pen_非実装白黒
+                    sFont = Font_Box
+                    hBrush = Brush_Box白黒
                 Else
                     bBrush = New SolidBrush(Drawing.Color.FromArgb(i_色(.iタイプ, 0), i_色(.iタイプ, 1), i_色(.iタイプ, 2)))
                     sPen = pen_線

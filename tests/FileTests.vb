@@ -198,5 +198,21 @@ Public Class FileTests
             Next
         End Using
     End Sub
+    <Fact>
+    Public Sub MonochromePrintDrawsTheBox()
+        Using w As New ICATerRun()
+            w.NewBox("顧客", 100, 100, 0)
+            w.Run("i処理_PUSH", True)
+            w.Run("get_印刷範囲")
+            Dim p As Object = w.Get("S_印刷")
+            ICATerRun.SetFld(p, "b白黒", True)
+            w.Set("S_印刷", p)
+            Dim bounds As New Rectangle(0, 0, 1654, 1169)
+            Using page As New Bitmap(bounds.Width, bounds.Height), g As Graphics = Graphics.FromImage(page)
+                w.Run("Print画板_PrintPage", w.Prop("Print画板"), New Printing.PrintPageEventArgs(g, bounds, bounds, New Printing.PageSettings()))
+                Assert.Equal(Color.Black.ToArgb(), page.GetPixel(100, 150).ToArgb())
+            End Using
+        End Using
+    End Sub
 
 End Class

@@ -442,6 +442,7 @@ Partial Public Class ICATer
                                 LgetY_W2Z(w始点),
                                 Lget_W2Z(w終点.X - w始点.X),
                                 Lget_W2Z(w終点.Y - w始点.Y))
+        myPen.Dispose()
 
     End Sub
 
@@ -612,7 +613,7 @@ Partial Public Class ICATer
             Next
         End If
 
-
+        pen_Rip.Dispose()
         e.Dispose()
     End Sub
 
@@ -658,6 +659,7 @@ Partial Public Class ICATer
                         pen枠実物理 = pen_非実装
                     End If
                     If (ICATer_SYSTEM And 32) <> 0 Then
+                        myBrush.Dispose()
                         If (ICATer_SYSTEM And 16) <> 0 Then
                             myBrush = New SolidBrush(Color.LightGray)
                             pen系 = pen_非実装白黒
@@ -725,7 +727,6 @@ Partial Public Class ICATer
                         Paint_DrawString(e, c_表記号(.iタイプ), font線, brush枠,
                                          .lP(0) + .i幅高(0) - g.MeasureString(c_表記号(.iタイプ), font線).Width - 4,
                                          .lP(1) + 4)
-                        g.Dispose()
                     End If
                 End If
                 If .b実装区分 <> True Then
@@ -734,9 +735,11 @@ Partial Public Class ICATer
                     Paint_DrawLine(e, pen枠実物理, .lP(0) + .i幅高(0), .lP(1), .lP(0), .lP(1) + .i幅高(1))
                 End If  ' 実装区分
 
+                myBrush.Dispose()
                 e.Dispose()
             End If
         End With
+        g.Dispose()
 
     End Sub
     Private Sub ReDraw_Line(ByVal w関係 As S関係, e As PaintEventArgs)
@@ -799,6 +802,7 @@ Partial Public Class ICATer
                 If bchk_表示範囲2P(wメモ.lP(0), wメモ.lP(1), wメモ.lP(0) + wメモ.i幅高(0), wメモ.lP(1) + wメモ.i幅高(1)) = True Then
                     brush = New SolidBrush(wメモ.i色)
                     Paint_DrawString(e, wメモ.cメモ, wメモ.iFont, brush, wメモ.lP(0), wメモ.lP(1))
+                    brush.Dispose()
 
                     e.Dispose()
                 End If
@@ -819,6 +823,7 @@ Partial Public Class ICATer
             e.Graphics.DrawString(wメモ.cメモ, wメモ.iFont, brush, l_P印刷X(wメモ.lP(0)), l_P印刷Y(wメモ.lP(1)))
 
         End If
+        brush.Dispose()
 
     End Sub
 

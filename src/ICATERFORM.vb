@@ -82,6 +82,8 @@ Partial Public Class ICATer
             Pg_FillRectangle(brush, lx, ly, iwidth, iv)
             Pg_DrawRectangle(pen, lx, ly, iwidth, iv)
             Pg_DrawString(cn, Font_Box, Brush_反転, lx, ly)
+            pen.Dispose()
+            brush.Dispose()
             .Dispose()
         End With
 
@@ -616,6 +618,7 @@ Partial Public Class ICATer
         ' The integer is taken as a DashStyle value; the default 1 is Dash.
         pen.DashStyle = iDashStyle
         Pg_DrawLine(pen, ix, iy, ix1, iy1)
+        pen.Dispose()
     End Sub
     Private Sub Draw_点線枠(ix As Long, iy As Long, iw As Integer, ih As Integer)
 
@@ -623,6 +626,7 @@ Partial Public Class ICATer
         pen = New Pen(Color.Black, 1)
         pen.DashStyle = Drawing2D.DashStyle.Dash
         Pg_DrawRectangle(pen, ix, iy, iw, ih)
+        pen.Dispose()
     End Sub
     Private Sub get_繋ぎ換え箱(Nobox As Integer)
         If S_関係(L_選関係).i箱情報(0).Nobox = N_選箱A(1) Then

@@ -978,6 +978,9 @@ Partial Public Class ICATer
         End If
 
         mpSolid = New System.Drawing.SolidBrush(System.Drawing.Color.FromArgb(io_終了, io_終了, io_終了))
+        mpSolid.Dispose()
+        BrushBlack.Dispose()
+        myfont.Dispose()
 
     End Sub
 

@@ -815,6 +815,7 @@ Partial Public Class ICATer
                 Call Paint_DrawRectangle(e, S1, .lP(0), .lP(1), .i幅高(0), .i幅高(1))
             End With
         Next
+        S1.Dispose()
         e.Dispose()
     End Sub
 
@@ -828,6 +829,7 @@ Partial Public Class ICATer
             End With
         Next
 
+        S1.Dispose()
         e.Dispose()
     End Sub
     Private Sub Draw_線影(ByVal e As System.Windows.Forms.PaintEventArgs)

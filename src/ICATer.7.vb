@@ -44,7 +44,7 @@ Partial Public Class ICATer
                     get_線座標(S_関係(i).Node, otx, oty, 0)
                     Paint_DrawString(e, S_箱(nobox).c区分根拠, Font_区分, Brush_区分, otx + ics + 2, oty + ysx)
                     ReDraw_切断記号(S_箱(nobox).b同違区分, otx, oty, S_関係(i).i箱情報(0).i辺, e)
-                    Exit Sub
+                    Exit For
                 End If
             End If
         Next
@@ -79,7 +79,7 @@ Partial Public Class ICATer
                     get_線座標(S_関係(i).Node, otx, oty, 0)
                     e.Graphics.DrawString(S_箱(nobox).c区分根拠, Font_印刷区分, Brush_印刷区分, l_P印刷X(otx + ics), l_P印刷Y(oty + ysx))
                     Re印刷_切断記号(S_箱(nobox).b同違区分, otx, oty, S_関係(i).i箱情報(0).i辺, e)
-                    Exit Sub
+                    Exit For
                 End If
             End If
         Next
@@ -131,6 +131,7 @@ Partial Public Class ICATer
                             krPen = pen_非実装
                         End If
                         If ICATer_SYSTEM And 32 Then
+                            bBrush.Dispose()
                             If ICATer_SYSTEM And 16 Then
                                 bBrush = New SolidBrush(Drawing.Color.LightGray)
                                 sPen = pen_非実装白黒
@@ -188,8 +189,10 @@ Partial Public Class ICATer
                     e.Graphics.DrawLine(krPen, l_P印刷X(.lP(0)), l_P印刷Y(.lP(1)), l_P印刷X(.lP(0)) + .i幅高(0), l_P印刷Y(.lP(1)) + .i幅高(1))
                     e.Graphics.DrawLine(krPen, l_P印刷X(.lP(0)) + .i幅高(0), l_P印刷Y(.lP(1)), l_P印刷X(.lP(0)), l_P印刷Y(.lP(1)) + .i幅高(1))
                 End If
+                If S_印刷.b白黒 = False Then bBrush.Dispose()
             End If
         End With
+        G.Dispose()
 
     End Sub
     ''' <summary>

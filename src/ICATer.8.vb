@@ -618,7 +618,7 @@ Partial Public Class ICATer
                                 If bchk_P範囲(CInt(lx), CInt(ly), px, py, x1, y1, l_factol()) Then
                                     i順番 = iL
                                     S選Node = .sNode
-                                    If (iL < 7) Then
+                                    If (iL <= 7) Then
                                         i選箱 = 2
                                     Else
                                         i選箱 = 3

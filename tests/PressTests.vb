@@ -42,6 +42,29 @@ Public Class PressTests
     End Sub
 
     <Fact>
+    Public Sub PressOnTheBranchLineUpToItsMiddleBendPicksItsFirstEnd()
+        Using w As New ICATerRun()
+            Dim n1 As Integer = w.NewBox("学生", 100, 100, 0)
+            Dim n2 As Integer = w.NewBox("科目", 600, 100, 0)
+            Dim fm As Object = w.Get("fm_関係付")
+            fm.im_先 = 9 : fm.im_後 = 9
+            w.Run("set_箱", n1, 1)
+            w.Run("add_箱", n2)
+            w.Run("create_新箱", "履修", 2, 0, False)
+            w.Set("i_Comモード", 8)
+            w.Mouse("Picture箱_MouseMove", MouseButtons.None, 350, 400)
+            w.Mouse("Picture箱_MouseClick", MouseButtons.Left, 350, 400)
+            ' The branch line runs at x 452 from the new box up to 受注; dragging it bends it at nodes 6 and 7.
+            Press(w, 452, 275)
+            w.Mouse("Picture箱_MouseMove", MouseButtons.Left, 500, 275)
+            w.Mouse("Picture箱_MouseClick", MouseButtons.Left, 500, 275)
+            Press(w, 501, 275)
+            Assert.Equal(7, w.Get("L_選線"))
+            Assert.Equal(2, w.Get("L_選箱"))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub RubberBandSelectsTheBoxesInIt()
         Using w As New ICATerRun()
             w.NewBox("A", 100, 100, 0)

@@ -256,7 +256,7 @@ nxt_i:
 					End If
 				Next
 			Else
-				jノード(j).Nobox = jノード(j).Nobox
+				iノード(j).Nobox = jノード(j).Nobox
 			End If
 			iノード(j).i算法 = jノード(j).i算法
 			iノード(j).i点区分 = jノード(j).i点区分
@@ -276,7 +276,7 @@ nxt_i:
 
 		i = 0
 		Do
-			If i箱情報(0).Nobox > 0 Then
+			If i箱情報(i).Nobox > 0 Then
 				For j = 1 To N_選箱A(0)
 					If N_選箱A(j) = i箱情報(i).Nobox Then
 						'箱No箱属性は外部複写箱Noboxaを用い

@@ -348,6 +348,8 @@ Partial Public Class ICATer
                     Next Nobox
 
                 Case 24
+                    ' As in cmd_コピー, nothing is written while no attribute is focused.
+                    If i_属 < 0 Then Exit Select
                     init_buf(clipbuf)
 
                     ' In mode 24 only the focused attribute of the first selected box is written:

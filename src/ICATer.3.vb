@@ -361,7 +361,7 @@ Partial Public Class ICATer
                         .i箱情報(1).i長 = S_箱(NoBox2).i幅高(0) / 2
                 End Select
             Else
-                create_足位置(N_選箱A(1), N_選箱A(2), i先後, True, i関係)
+                create_足位置(NoBox1, NoBox2, i先後, True, i関係)
             End If
         End With
 

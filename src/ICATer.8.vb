@@ -29,6 +29,7 @@ Partial Public Class ICATer
         End If
         F2 = fget_Box名Font(sBox, f)
         i幅 = W写.MeasureString(cdt, F2).Width()
+        W写.Dispose()
         With sBox
             Dim i文字幅 As Integer
             i文字幅 = .i幅高(0)
@@ -58,6 +59,7 @@ Partial Public Class ICATer
                   .lP(1) - 16 - 4) ' Entity名(物理名称表示)
             End If
         End With
+        If F2 IsNot f Then F2.Dispose()
     End Sub
 
     Private Sub Re印刷_Entity名(ByVal sBox As S箱, ByVal f As Drawing.Font, ByVal b As Drawing.SolidBrush, ByVal e As System.Drawing.Printing.PrintPageEventArgs)
@@ -75,6 +77,7 @@ Partial Public Class ICATer
         Dim W写 As Graphics = Me.Picture箱.CreateGraphics()
         i高さ = W写.MeasureString(ctext, f).Height
         i幅 = W写.MeasureString(ctext, f).Width
+        W写.Dispose()
     End Sub
 
     Private Function fget_Box名Font(ByVal sBox As S箱, ByVal f As System.Drawing.Font) As System.Drawing.Font

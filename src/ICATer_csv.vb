@@ -269,8 +269,7 @@ Partial Public Class ICATer		'2.13
 
 	End Sub
 	Private Sub set_AList共通1REC(ByRef csvbuf As Sbuf, IDatr As Integer, W属性 As S属性)
-		' Unlike the per-box rows, the name is written without ec_制御文字.
-		add_buf_csv(csvbuf, W属性.c属性名)			'',,'改行の暫定変換
+		add_buf_csv(csvbuf, ec_制御文字(W属性.c属性名))			'',,'改行の暫定変換
 		add_buf_csv(csvbuf, "," & CStr(W属性.iサイズ))			'V1.07n,
 		add_buf_csv(csvbuf, "," & CStr(W属性.i少数桁))			'V1.07n,
 		add_buf_csv(csvbuf, "," & CStr(IDatr))			'V1.07n,

@@ -101,6 +101,18 @@ Public Class FileTests
     End Sub
 
     <Fact>
+    Public Sub CommonAttributeListKeepsACommaInTheName()
+        Dim dir As String = NewFolder()
+        Using w As New ICATerRun()
+            MakeDiagram(w, dir)
+            w.AddAttribute(1, "氏名,カナ")
+            Dim lines() As String = Export(w, "ToolStripMenuItemアトリビュート一覧出力", Path.Combine(dir, "alist.csv"))
+            Assert.Equal("氏名ICATer_CTLCD_COMMAカナ,20,0,4,100", lines.Last())
+        End Using
+        Directory.Delete(dir, True)
+    End Sub
+
+    <Fact>
     Public Sub BoxListHasARowForEachBox()
         Dim dir As String = NewFolder()
         Using w As New ICATerRun()

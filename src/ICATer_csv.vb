@@ -495,13 +495,13 @@ Partial Public Class ICATer		'2.13
 					'URLアクション:ケース名　ヘッダ名　物理名
 					Case "URLアクション:"	' //' add '22,11,16
 						W_ラベル = get_CSVF_1Uint(c_行, " ", W_kti)
+						W_パラ1 = "" : W_パラ2 = ""
 						If W_kti <= c_行.Length() Then
 							W_パラ1 = get_CSVF_1Uint(c_行, " ", W_kti)		'dug
 							W_パラ2 = get_CSVF_1Uint(c_行, " ", W_kti)		'dug
 						End If
-						' Dictionary.Add throws ArgumentException when the same case name appears
-						' twice in the settings file.
-						ICATer_env_URLアクション.Add(W_ラベル, New ClassEnvURLアクション(W_ラベル, W_パラ1, W_パラ2))	'dug
+						' A case name given twice keeps the values of its last line.
+						ICATer_env_URLアクション(W_ラベル) = New ClassEnvURLアクション(W_ラベル, W_パラ1, W_パラ2)	'dug
 
 				End Select
 			Loop

@@ -269,8 +269,7 @@ Partial Public Class ICATer		'2.13
 
 	End Sub
 	Private Sub set_AList共通1REC(ByRef csvbuf As Sbuf, IDatr As Integer, W属性 As S属性)
-		' Unlike the per-box rows, the name is written without ec_制御文字.
-		add_buf_csv(csvbuf, W属性.c属性名)			'',,'改行の暫定変換
+		add_buf_csv(csvbuf, ec_制御文字(W属性.c属性名))			'',,'改行の暫定変換
 		add_buf_csv(csvbuf, "," & CStr(W属性.iサイズ))			'V1.07n,
 		add_buf_csv(csvbuf, "," & CStr(W属性.i少数桁))			'V1.07n,
 		add_buf_csv(csvbuf, "," & CStr(IDatr))			'V1.07n,
@@ -496,13 +495,13 @@ Partial Public Class ICATer		'2.13
 					'URLアクション:ケース名　ヘッダ名　物理名
 					Case "URLアクション:"	' //' add '22,11,16
 						W_ラベル = get_CSVF_1Uint(c_行, " ", W_kti)
+						W_パラ1 = "" : W_パラ2 = ""
 						If W_kti <= c_行.Length() Then
 							W_パラ1 = get_CSVF_1Uint(c_行, " ", W_kti)		'dug
 							W_パラ2 = get_CSVF_1Uint(c_行, " ", W_kti)		'dug
 						End If
-						' Dictionary.Add throws ArgumentException when the same case name appears
-						' twice in the settings file.
-						ICATer_env_URLアクション.Add(W_ラベル, New ClassEnvURLアクション(W_ラベル, W_パラ1, W_パラ2))	'dug
+						' A case name given twice keeps the values of its last line.
+						ICATer_env_URLアクション(W_ラベル) = New ClassEnvURLアクション(W_ラベル, W_パラ1, W_パラ2)	'dug
 
 				End Select
 			Loop

@@ -54,7 +54,7 @@ Public Class PressTests
             w.Set("i_Comモード", 8)
             w.Mouse("Picture箱_MouseMove", MouseButtons.None, 350, 400)
             w.Mouse("Picture箱_MouseClick", MouseButtons.Left, 350, 400)
-            ' The branch line runs at x 452 from the new box up to 受注; dragging it bends it at nodes 6 and 7.
+            ' The branch line runs at x 452 up from the new box; dragging it bends it at nodes 6 and 7.
             Press(w, 452, 275)
             w.Mouse("Picture箱_MouseMove", MouseButtons.Left, 500, 275)
             w.Mouse("Picture箱_MouseClick", MouseButtons.Left, 500, 275)

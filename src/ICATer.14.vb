@@ -590,8 +590,8 @@ Partial Public Class ICATer
         Dim l As Integer
 
 
-        ' Records start at byte 20, after the fixed header. On a rejected header NByte is at most
-        ' 0, so the loop below never runs.
+        ' Records start at byte 20, after the fixed header. A rejected header ends the load before
+        ' anything is read or cleared.
         ip = 19
         ip += 1
         NByte = iget_file_hdr(buf.buf, buf.nbyt)
@@ -601,10 +601,12 @@ Partial Public Class ICATer
 
             MsgBox("ファイルのバージョンがUpしてます。 exe をモデビホームページからダウンロードしてバージョンUpして下さい > " & c_filename)
             c_filename = ""
+            Exit Sub
         ElseIf NByte <= 0 Then
 
             MsgBox("ファイル形式が違います >" & c_filename)
             c_filename = ""
+            Exit Sub
         End If
 
         ' Header bytes 18 and 2 are read once and passed unchanged to every record reader.

@@ -109,7 +109,8 @@ Partial Public Class ICATer
         c_filename = cfilename
         ibuf_LOAD(buf)
         reset_関係タイプ()
-        chg_タイトル(buf)
+        ' ibuf_LOAD clears c_filename when it rejects the header, which may be too short to show.
+        If c_filename <> "" Then chg_タイトル(buf)
     End Sub
 
     ''' <summary>

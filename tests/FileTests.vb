@@ -60,6 +60,18 @@ Public Class FileTests
     End Sub
 
     <Fact>
+    Public Sub ReloadOfAFileTooShortKeepsTheDiagram()
+        Dim dir As String = NewFolder()
+        Using w As New ICATerRun()
+            MakeDiagram(w, dir)
+            IO.File.WriteAllBytes(w.Get("c_filename"), {1, 2, 3})
+            w.Click("ToolStripMenuItem再読込")
+            Assert.Equal(2, w.Get("n_箱"))
+        End Using
+        Directory.Delete(dir, True)
+    End Sub
+
+    <Fact>
     Public Sub SaveAsWritesTheNewFileAndLeavesTheOld()
         Dim dir As String = NewFolder()
         Dim copy As String = Path.Combine(dir, "copy.itd")

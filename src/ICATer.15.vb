@@ -638,17 +638,20 @@ Partial Public Class ICATer
     Private Sub clip属性_reset()
         Dim i, k, j, f As Integer
         If n_属性 <= n_add属性 Then Exit Sub
-        k = -1
+        ' The pasted boxes point at attributes by their position k in the pasted file, which counts
+        ' invalid items too. They are first moved to the slots the attributes took, the last
+        ' first, so that no item already moved is met again.
+        For k = n_属性 - n_add属性 - 1 To 0 Step -1
+            Call reset_箱属性(n_add箱 + 1, n_箱, n_add属性 + 1 + k, k)
+        Next
         For j = n_add属性 + 1 To n_属性
-            ' k is the item's offset within the pasted set. It counts invalid items too, so it
-            ' matches their position in the pasted file.
-            k = k + 1 : f = j
+            f = j
             If S_属性(j).b有効 = False Then Continue For
-            For i = 0 To n_add属性 - 1
+            For i = 0 To n_add属性
                 If S_属性(i).b有効 = False Then Continue For
                 If S_属性(i).c属性名 = S_属性(j).c属性名 Then f = i : Exit For
             Next
-            Call reset_箱属性(n_add箱 + 1, n_箱, f, k)
+            Call reset_箱属性(n_add箱 + 1, n_箱, f, j)
             If f <> j Then S_属性(j).b有効 = False
         Next
     End Sub

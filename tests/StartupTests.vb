@@ -68,6 +68,28 @@ Public Class StartupTests
     End Sub
 
     <Fact>
+    Public Sub MergedAttributeOfAnExistingNameJoinsItAndTheOthersKeepTheirOwn()
+        Dim file As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".itd")
+        Using w As New ICATerRun()
+            w.AddAttribute(w.NewBox("顧客", 100, 100, 0), "顧客番号")
+            Dim n2 As Integer = w.NewBox("受注", 500, 100, 1)
+            For Each name As String In {"受注番号", "受注日", "数量"}
+                w.AddAttribute(n2, name)
+            Next
+            w.Set("c_filename", file)
+            w.Run("file_保存")
+            w.Run("Psm_新規作成Clicked", Nothing, EventArgs.Empty)
+            w.AddAttribute(w.NewBox("商品", 100, 100, 0), "受注番号")
+
+            w.Run("File_Read_clip", file)
+            Assert.Equal("顧客番号", w.LeftAttributeName(2, 0))
+            Assert.Equal(ICATerRun.Fld(w.LeftItem(1, 0), "No属性"), ICATerRun.Fld(w.LeftItem(3, 0), "No属性"))
+            Assert.Equal("数量", w.LeftAttributeName(3, 2))
+        End Using
+        IO.File.Delete(file)
+    End Sub
+
+    <Fact>
     Public Sub UndoAndRedo()
         Using w As New ICATerRun()
             w.NewBox("A", 100, 100, 0)

@@ -298,6 +298,8 @@ Partial Public Class ICATer
 
         ibuf_保存(buf)
         Write_ファイル(c_filename, buf.buf, buf.nbyt, nerr)
+        ' Write_ファイル has shown why the write failed; the work stays unsaved.
+        If nerr <> 0 Then Exit Sub
         i_保存 = 0
         cICATer_Ver = "2.230104 前回保存時刻＝" + time.ToString("yyMMdd HH:mm:ss")
         chg_タイトル(buf)

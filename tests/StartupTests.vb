@@ -90,6 +90,17 @@ Public Class StartupTests
     End Sub
 
     <Fact>
+    Public Sub FailedSaveLeavesTheWorkUnsaved()
+        Using w As New ICATerRun()
+            MakeDiagram(w)
+            w.Set("i_保存", 1)
+            w.Set("c_filename", Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"), "x.itd"))
+            w.Run("file_保存")
+            Assert.True(w.Get("i_保存") > 0)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub UndoAndRedo()
         Using w As New ICATerRun()
             w.NewBox("A", 100, 100, 0)

@@ -188,7 +188,8 @@ Partial Public Class ICATer
     End Sub
 
     ''' <summary>
-    ''' Returns False only on Cancel. No goes on without saving; Yes saves first.
+    ''' Returns False on Cancel, and on Yes when nothing was saved. No goes on without saving; Yes
+    ''' saves first.
     ''' </summary>
     Private Function bchk_保存() As Boolean
         Dim iYN As Integer, b保存 As Boolean
@@ -197,6 +198,7 @@ Partial Public Class ICATer
             iYN = MsgBox("データを保存しますか？", MsgBoxStyle.YesNoCancel)
             If iYN = MsgBoxResult.Yes Then
                 File_保存Click()
+                b保存 = (i_保存 = 0)
             ElseIf iYN = MsgBoxResult.Cancel Then
                 b保存 = False
             End If

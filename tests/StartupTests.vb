@@ -101,6 +101,17 @@ Public Class StartupTests
     End Sub
 
     <Fact>
+    Public Sub NewKeepsTheDiagramWhenItsSaveIsCancelled()
+        Using w As New ICATerRun()
+            MakeDiagram(w)
+            w.Set("i_保存", 1)
+            w.Answer(Function(dialog) DialogResult.Yes, Function(dialog) DialogResult.Cancel)
+            w.Run("Psm_新規作成Clicked", Nothing, EventArgs.Empty)
+            Assert.Equal(2, w.Get("n_箱"))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub UndoAndRedo()
         Using w As New ICATerRun()
             w.NewBox("A", 100, 100, 0)

@@ -770,10 +770,11 @@ Lb_found:
     End Sub
 
     Private Sub Pm_NOTNULL切替Clicked(sender As Object, e As EventArgs)
-        If S_箱(N_選箱A(1)).R_細属性(i_属).bNotNull Then
-            S_箱(N_選箱A(1)).R_細属性(i_属).bNotNull = False
+        ' Acts on the list the right-clicked item is in, as Pm_ATRLISTClicked does.
+        If i_属性区分 = 2 Then
+            S_箱(N_選箱A(1)).R_細属性(i_属).bNotNull = Not S_箱(N_選箱A(1)).R_細属性(i_属).bNotNull
         Else
-            S_箱(N_選箱A(1)).R_細属性(i_属).bNotNull = True
+            S_箱(N_選箱A(1)).L_細属性(i_属).bNotNull = Not S_箱(N_選箱A(1)).L_細属性(i_属).bNotNull
         End If
         Call i処理_PUSH(True)
     End Sub

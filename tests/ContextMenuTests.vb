@@ -215,6 +215,19 @@ Public Class ContextMenuTests
     End Sub
 
     <Fact>
+    Public Sub NotNullTogglesTheIdentifierRightClicked()
+        Using w As New ICATerRun()
+            Dim n1 As Integer = w.NewBox("受注", 100, 100, 0)
+            w.AddAttribute(n1, "受注番号")
+            AddRightAttribute(w, n1, "金額", "")
+            w.RightClick(110, 132)
+            w.Click("Pm_NOTNULL切替")
+            Assert.True(ICATerRun.Fld(w.LeftItem(n1, 0), "bNotNull"))
+            Assert.False(ICATerRun.Fld(RightItem(w, n1, 0), "bNotNull"))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub BentLineReRouted()
         Using w As New ICATerRun()
             StraightLine(w)

@@ -702,19 +702,19 @@ Lb_found:
             If list.Length = 2 Then
                 Dim rows As String() = Split(list(1), c_改行, , vbTextCompare)
                 For Each row As String In rows
-                    If row <> "" Then
-                        ' Each nonblank line is split at "=", and only the first two pieces
+                    If InStr(row, delim) > 0 Then
+                        ' Each line holding "=" is split at "=", and only the first two pieces
                         ' are kept, each trimmed of spaces. So "a = b=c" gives key "a" and
-                        ' value "b". A line without "=" throws, and a repeated key makes Add
-                        ' throw.
-                        param_dict.Add(row.Split(delim)(0).Trim(New Char() {" "c}), row.Split(delim)(1).Trim(New Char() {" "c}))
+                        ' value "b". Other lines are skipped, and of a repeated key the last
+                        ' line counts.
+                        param_dict(row.Split(delim)(0).Trim(New Char() {" "c})) = row.Split(delim)(1).Trim(New Char() {" "c})
                     End If
                 Next
             End If
-            ' These two keys are added after the remark's keys, so a remark line using either
-            ' name makes Add throw.
-            param_dict.Add("MODEBI_箱_論理名", S_箱(N_選箱A(1)).cBox名)
-            param_dict.Add("MODEBI_箱_物理名", S_箱(N_選箱A(1)).c表箱名)
+            ' These two keys are set after the remark's keys, so the box's own names win over a
+            ' remark line using either name.
+            param_dict("MODEBI_箱_論理名") = S_箱(N_選箱A(1)).cBox名
+            param_dict("MODEBI_箱_物理名") = S_箱(N_選箱A(1)).c表箱名
             ' The clicked menu item's text is the lookup key; an item with no configured
             ' action throws KeyNotFoundException.
             Dim url_act As ClassEnvURLアクション = ICATer_env_URLアクション(key_item)

@@ -228,6 +228,19 @@ Public Class ContextMenuTests
     End Sub
 
     <Fact>
+    Public Sub UrlActionReadsTheParameterLinesOfTheRemark()
+        Using w As New ICATerRun()
+            Dim n1 As Integer = w.NewBox("受注", 100, 100, 0)
+            Dim box As Object = w.Item("S_箱", n1)
+            ICATerRun.SetFld(box, "c備考", "[制御情報]" & vbCrLf & "画面の仕様" & vbCrLf & "id = 1" & vbCrLf & "id = 2")
+            w.PutItem("S_箱", n1, box)
+            CType(w.Get("ICATer_env_URLアクション"), Dictionary(Of String, ClassEnvURLアクション))("仕様") = New ClassEnvURLアクション("仕様", "/bin/true", "id")
+            w.RightClick(150, 110)
+            w.Run("Psm_URLアクションClicked", New ToolStripMenuItem("仕様"), EventArgs.Empty)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub BentLineReRouted()
         Using w As New ICATerRun()
             StraightLine(w)

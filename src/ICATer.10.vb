@@ -569,6 +569,7 @@ Lb_found:
             S_箱(N_選箱A(i)).b中心 = False
             Call reset_変形箱(N_選箱A(i), 0, 0, w_vc, w_vs, 0, w_uc)
         Next
+        picture_GRPH.Dispose()
 
         Dim w_x As Integer
         If bulk_flg Then

@@ -514,7 +514,8 @@ Partial Class ICATer
         'ToolStripMenuItemアトリビュートクリップボード保存
         '
         Me.ToolStripMenuItemアトリビュートクリップボード保存.Name = "ToolStripMenuItemアトリビュートクリップボード保存"
-        Me.ToolStripMenuItemアトリビュートクリップボード保存.ShortcutKeys = CType((System.Windows.Forms.Keys.Control Or System.Windows.Forms.Keys.Q), System.Windows.Forms.Keys)
+        Me.ToolStripMenuItemアトリビュートクリップボード保存.ShortcutKeys = CType(((System.Windows.Forms.Keys.Control Or System.Windows.Forms.Keys.Shift) _
+            Or System.Windows.Forms.Keys.Q), System.Windows.Forms.Keys)
         Me.ToolStripMenuItemアトリビュートクリップボード保存.Size = New System.Drawing.Size(269, 22)
         Me.ToolStripMenuItemアトリビュートクリップボード保存.Text = "アトリビュートクリップボード保存"
         '

@@ -109,7 +109,8 @@ Partial Public Class ICATer
         c_filename = cfilename
         ibuf_LOAD(buf)
         reset_関係タイプ()
-        chg_タイトル(buf)
+        ' ibuf_LOAD clears c_filename when it rejects the header, which may be too short to show.
+        If c_filename <> "" Then chg_タイトル(buf)
     End Sub
 
     ''' <summary>
@@ -187,7 +188,8 @@ Partial Public Class ICATer
     End Sub
 
     ''' <summary>
-    ''' Returns False only on Cancel. No goes on without saving; Yes saves first.
+    ''' Returns False on Cancel, and on Yes when nothing was saved. No goes on without saving; Yes
+    ''' saves first.
     ''' </summary>
     Private Function bchk_保存() As Boolean
         Dim iYN As Integer, b保存 As Boolean
@@ -196,6 +198,7 @@ Partial Public Class ICATer
             iYN = MsgBox("データを保存しますか？", MsgBoxStyle.YesNoCancel)
             If iYN = MsgBoxResult.Yes Then
                 File_保存Click()
+                b保存 = (i_保存 = 0)
             ElseIf iYN = MsgBoxResult.Cancel Then
                 b保存 = False
             End If
@@ -297,6 +300,8 @@ Partial Public Class ICATer
 
         ibuf_保存(buf)
         Write_ファイル(c_filename, buf.buf, buf.nbyt, nerr)
+        ' Write_ファイル has shown why the write failed; the work stays unsaved.
+        If nerr <> 0 Then Exit Sub
         i_保存 = 0
         cICATer_Ver = "2.230104 前回保存時刻＝" + time.ToString("yyMMdd HH:mm:ss")
         chg_タイトル(buf)
@@ -637,17 +642,20 @@ Partial Public Class ICATer
     Private Sub clip属性_reset()
         Dim i, k, j, f As Integer
         If n_属性 <= n_add属性 Then Exit Sub
-        k = -1
+        ' The pasted boxes point at attributes by their position k in the pasted file, which counts
+        ' invalid items too. They are first moved to the slots the attributes took, the last
+        ' first, so that no item already moved is met again.
+        For k = n_属性 - n_add属性 - 1 To 0 Step -1
+            Call reset_箱属性(n_add箱 + 1, n_箱, n_add属性 + 1 + k, k)
+        Next
         For j = n_add属性 + 1 To n_属性
-            ' k is the item's offset within the pasted set. It counts invalid items too, so it
-            ' matches their position in the pasted file.
-            k = k + 1 : f = j
+            f = j
             If S_属性(j).b有効 = False Then Continue For
-            For i = 0 To n_add属性 - 1
+            For i = 0 To n_add属性
                 If S_属性(i).b有効 = False Then Continue For
                 If S_属性(i).c属性名 = S_属性(j).c属性名 Then f = i : Exit For
             Next
-            Call reset_箱属性(n_add箱 + 1, n_箱, f, k)
+            Call reset_箱属性(n_add箱 + 1, n_箱, f, j)
             If f <> j Then S_属性(j).b有効 = False
         Next
     End Sub

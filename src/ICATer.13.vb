@@ -704,14 +704,15 @@ Partial Public Class ICATer
     End Sub
     ''' <summary>
     ''' This follows every valid type-2 relation in which nobox is at end 0 or 1. It adds the
-    ''' box at end 2, then repeats from that box.
+    ''' box at end 2, then repeats from that box. A box already in N選箱 is not repeated from, so
+    ''' a cycle of relations ends.
     ''' </summary>
     Private Sub get_関連対照表(ByRef N選箱() As Integer, ByRef nobox As Integer)
         Dim i As Integer
         For i = 0 To n_関係
             With S_関係(i)
                 If .b有効 Then
-                    If .i関係タイプ = 2 Then
+                    If .i関係タイプ = 2 And Not bexist_選(N選箱, .i箱情報(2).Nobox) Then
                         If .i箱情報(0).Nobox = nobox Then
                             add_選(N選箱, .i箱情報(2).Nobox)
                             get_関連対照表(N選箱, .i箱情報(2).Nobox)

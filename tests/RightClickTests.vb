@@ -60,4 +60,28 @@ Public Class RightClickTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub ReconnectEndsOnIntersectionBoxesInALoop()
+        Using w As New ICATerRun()
+            Dim n1 As Integer = w.NewBox("顧客", 100, 100, 0)
+            Dim n2 As Integer = w.NewBox("商品", 700, 100, 0)
+            Dim n3 As Integer = w.NewBox("倉庫", 700, 500, 0)
+            Dim n4 As Integer = w.NewBox("顧客_商品", 400, 250, 2)
+            Dim n5 As Integer = w.NewBox("在庫", 400, 500, 2)
+            For Each r In {(n1, n2, n4), (n4, n3, n5), (n5, n1, n4)}
+                w.Relate(r.Item1, r.Item2)
+                Dim irel As Integer = w.Get("n_関係")
+                Dim rel As Object = w.Item("S_関係", irel)
+                ICATerRun.SetFld(rel, "i関係タイプ", 2)
+                w.PutItem("S_関係", irel, rel)
+                w.Run("create_新箱関係", irel, r.Item3)
+            Next
+            w.Run("i処理_PUSH", True)
+            w.Set("N_選箱A", New Integer() {3, n4, n2, n3})
+            w.Run("Pm_繋ぎ変え_Clicked", Nothing, EventArgs.Empty)
+            Dim ends As Array = ICATerRun.Fld(w.Item("S_関係", 0), "i箱情報")
+            Assert.Equal(n3, ICATerRun.Fld(ends.GetValue(1), "Nobox"))
+        End Using
+    End Sub
+
 End Class

@@ -11,6 +11,7 @@ Partial Public Class ICATer
     Private Sub get_イベントALL(ByRef i選E() As Integer)
         Dim i, j() As Integer
         Dim k As Integer
+        Dim b済(n_箱) As Boolean
 
         clear_選(i選E)
         For i = 1 To n_箱
@@ -34,7 +35,7 @@ Partial Public Class ICATer
         ' i選E(0) is read once when the loop starts, so boxes appended by the recursion are not
         ' used as new starting points here. The recursion itself still descends into them.
         For i = 1 To i選E(0)
-            get_イベント再帰(i選E, i選E(i))
+            get_イベント再帰(i選E, i選E(i), b済)
         Next i
 
         '開始、終了
@@ -53,12 +54,15 @@ Partial Public Class ICATer
 
     End Sub
 
-    Private Sub get_イベント再帰(ByRef i選E() As Integer, nobox As Integer)
+    Private Sub get_イベント再帰(ByRef i選E() As Integer, nobox As Integer, ByRef b済() As Boolean)
         Dim i As Integer
         Dim b As Boolean
 
+        ' A box already walked from (b済) is not walked again, which ends the walk on cycles.
+        If b済(nobox) Then Return
+        b済(nobox) = True
         ' i箱情報(0) is the source and i箱情報(1) the target. A target that is already selected is not
-        ' descended into again, which ends the walk on cycles.
+        ' descended into again.
         For i = 0 To n_関係
             With S_関係(i)
                 If .b有効 Then
@@ -77,10 +81,10 @@ Partial Public Class ICATer
                                 If .i関係タイプ = 3 Then
                                     add_選(i選E, .i箱情報(2).Nobox) '帳票追加
                                 End If
-                                If b = False Then get_イベント再帰(i選E, .i箱情報(1).Nobox)
+                                If b = False Then get_イベント再帰(i選E, .i箱情報(1).Nobox, b済)
                             Case 4 '条件
                                 add_選(i選E, .i箱情報(1).Nobox)
-                                get_イベント再帰(i選E, .i箱情報(1).Nobox)
+                                get_イベント再帰(i選E, .i箱情報(1).Nobox, b済)
                         End Select
                     End If
                 End If
@@ -91,6 +95,7 @@ Partial Public Class ICATer
     Private Sub get_対照表ALL(ByRef i選E() As Integer)
         Dim i, j As Integer
         Dim p() As Point
+        Dim b済(n_箱) As Boolean
 
         clear_選(i選E)
         For i = 1 To n_箱
@@ -105,7 +110,7 @@ Partial Public Class ICATer
             End With
         Next i
         For i = 1 To i選E(0)
-            get_対照表再帰(i選E, i選E(i))
+            get_対照表再帰(i選E, i選E(i), b済)
         Next i
         For i = 1 To n_箱
             With S_箱(i)
@@ -133,8 +138,12 @@ Partial Public Class ICATer
             Next i
         End If
     End Sub
-    Private Sub get_対照表再帰(ByRef i選E() As Integer, nobox As Integer)
+    Private Sub get_対照表再帰(ByRef i選E() As Integer, nobox As Integer, ByRef b済() As Boolean)
         Dim i As Integer
+
+        ' A box already walked from (b済) is not walked again, which ends the walk on cycles.
+        If b済(nobox) Then Return
+        b済(nobox) = True
 
         For i = 0 To n_関係
             With S_関係(i)
@@ -144,14 +153,14 @@ Partial Public Class ICATer
                             ' Type 2 matches a box at either end 0 or end 1 and pulls in end 2.
                             If .i箱情報(0).Nobox = nobox Or .i箱情報(1).Nobox = nobox Then
                                 add_選(i選E, .i箱情報(2).Nobox)
-                                get_対照表再帰(i選E, .i箱情報(2).Nobox)
+                                get_対照表再帰(i選E, .i箱情報(2).Nobox, b済)
                             End If
                         Case 4, 18
                             If .i箱情報(0).Nobox = nobox Then
                                 Select Case S_箱(.i箱情報(1).Nobox).iタイプ
                                     Case 4, 19    ''条件
                                         add_選(i選E, .i箱情報(1).Nobox)
-                                        get_対照表再帰(i選E, .i箱情報(1).Nobox)
+                                        get_対照表再帰(i選E, .i箱情報(1).Nobox, b済)
                                     Case Else
                                 End Select
                             End If
@@ -160,7 +169,7 @@ Partial Public Class ICATer
                                 Select Case S_箱(.i箱情報(1).Nobox).iタイプ
                                     Case 7    ''DB
                                         add_選(i選E, .i箱情報(1).Nobox)
-                                        get_対照表再帰(i選E, .i箱情報(1).Nobox)
+                                        get_対照表再帰(i選E, .i箱情報(1).Nobox, b済)
                                     Case Else
                                 End Select
                             End If

@@ -158,6 +158,32 @@ Public Class FileTests
     End Sub
 
     <Fact>
+    Public Sub FdResourceOrderEndsOnVerBoxesInALoop()
+        Using w As New ICATerRun()
+            Dim n1 As Integer = w.NewBox("顧客", 100, 100, 0)
+            Dim n2 As Integer = w.NewBox("顧客台帳", 500, 100, 7)
+            Dim n3 As Integer = w.NewBox("顧客控", 500, 400, 7)
+            w.Relate(n1, n2) : w.Relate(n2, n3) : w.Relate(n3, n2)
+            Dim a() As Object = {Nothing}
+            w.Run("get_対照表ALL", a)
+            Assert.Equal({3, n1, n2, n3}, a(0))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub FdEventOrderEndsOnConditionBoxesInALoop()
+        Using w As New ICATerRun()
+            Dim n1 As Integer = w.NewBox("受注", 100, 100, 1)
+            Dim n2 As Integer = w.NewBox("与信", 500, 100, 4)
+            Dim n3 As Integer = w.NewBox("再審査", 500, 400, 4)
+            w.Relate(n1, n2) : w.Relate(n2, n3) : w.Relate(n3, n2)
+            Dim a() As Object = {Nothing}
+            w.Run("get_イベントALL", a)
+            Assert.Equal({3, n1, n2, n3}, a(0))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub PhysicalListSetsBoxAndAttributeNames()
         Dim dir As String = NewFolder()
         Using w As New ICATerRun()

@@ -394,9 +394,14 @@ Public Class DDL
                         ' per block.
                         ROWS_PER_BLOCK       = Int( REAMINING_BLOCK_SIZE / ( WK_SIZE + tbls.tbl(i).colSize ) )
                         ' Ceiling(100000 / 54) = 1852, plus Ceiling(chunkSize / 4) blocks for
-                        ' every row.
-                        blockCnt             = Math.Ceiling( max_cnt / ROWS_PER_BLOCK ) + _
-                                               Math.Ceiling( tbls.tbl(i).chunkSize / 4 ) * max_cnt
+                        ' every row. A row larger than the free space takes whole blocks of its
+                        ' own, as for Oracle.
+                        If ROWS_PER_BLOCK = 0 Then
+                            blockCnt = max_cnt * Math.Ceiling( ( WK_SIZE + tbls.tbl(i).colSize ) / REAMINING_BLOCK_SIZE )
+                        Else
+                            blockCnt = Math.Ceiling( max_cnt / ROWS_PER_BLOCK )
+                        End If
+                        blockCnt             = blockCnt + Math.Ceiling( tbls.tbl(i).chunkSize / 4 ) * max_cnt
                         ' 1852 becomes 186 after createSizePar 10, written as "1488K".
                         blockCnt             = Math.Ceiling( CDbl( blockCnt ) * params.calcEnv.createSizePar / 100 )
                         tbls.tbl(i).initSize = Format( blockCnt * DB_BLOCK_SIZE, "") & "K"

@@ -1,10 +1,10 @@
 Public Class DDLTests
 
     ''' <summary>
-    ''' Builds a one-table run with two columns and one index; calcSize and writeScripts are
-    ''' Private, so they are reached through reflection.
+    ''' Builds a one-table run with two columns (or colCnt, the rest typed as column 1) and one index;
+    ''' calcSize and writeScripts are Private, so they are reached through reflection.
     ''' </summary>
-    Private Shared Function runScript(dbType As Integer, dataType0 As String, dataType1 As String, pkFlg As Boolean, tblspcUseFlg As Boolean) As String
+    Private Shared Function runScript(dbType As Integer, dataType0 As String, dataType1 As String, pkFlg As Boolean, tblspcUseFlg As Boolean, Optional colCnt As Integer = 2) As String
         Dim tbls   As DDL.TableDataAry
         Dim params As DDL.Parameters
         Dim dir    As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N")) & Path.DirectorySeparatorChar
@@ -15,7 +15,7 @@ Public Class DDLTests
         With tbls.tbl(0)
             .tblName.p = "m_item"
             .fileName = "T100"
-            .colCnt = 2
+            .colCnt = colCnt
             ReDim .col(DDL.MAX_COLUMN - 1)
             .col(0).colName.p = "cd_item"
             .col(0).colName.l = "item code"
@@ -24,6 +24,9 @@ Public Class DDLTests
             .col(1).colName.p = "nm_item"
             .col(1).colName.l = "item name"
             .col(1).dataType = dataType1
+            For c As Integer = 2 To colCnt - 1
+                .col(c).colName.p = "c" & c : .col(c).dataType = dataType1
+            Next
             .indexCnt = 1
             ReDim .index(DDL.MAX_INDEX - 1)
             ReDim .index(0).colPos(DDL.MAX_INDEX_COLUMN - 1)
@@ -95,6 +98,15 @@ Public Class DDLTests
         Assert.Contains("DROP INDEX idx01_m_item;", s)
         Assert.Contains("CREATE INDEX idx01_m_item ON m_item ( nm_item, cd_item )" & vbCrLf & "-- INITIAL 40K" & vbCrLf & "TABLESPACE TS_RUN_IDX;", s)
         Assert.DoesNotContain("PCTFREE", s)
+    End Sub
+
+    <Fact>
+    Public Sub Postgres_RowLargerThanABlockTakesWholeBlocks()
+        Dim s As String = runScript(1, "VARCHAR(10)", "NUMERIC", False, False, 18)
+
+        ' Row 32 + 20 + 17 * 508 = 8688 bytes, over the 8172 free: 2 blocks a row and 1 toast chunk, 30000 blocks,
+        ' 3000 after 10%, 24000K.
+        Assert.Contains(")" & vbCrLf & "-- INITIAL 24000K", s)
     End Sub
 
 End Class

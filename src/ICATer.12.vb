@@ -610,13 +610,13 @@ Partial Public Class ICATer
         ' An empty string leaves the result at its default False, so it is flagged like a name
         ' with a forbidden character.
         If cdt <> "" Then
-            If cdt.IndexOf(",") > 0 Then
+            If cdt.IndexOf(",") >= 0 Then
                 bchk_制御文字 = False
-            ElseIf cdt.IndexOf(c_改行) > 0 Then
+            ElseIf cdt.IndexOf(c_改行) >= 0 Then
                 bchk_制御文字 = False
-            ElseIf cdt.IndexOf(".") > 0 Then
+            ElseIf cdt.IndexOf(".") >= 0 Then
                 bchk_制御文字 = False
-            ElseIf cdt.IndexOf("・") > 0 Then
+            ElseIf cdt.IndexOf("・") >= 0 Then
                 bchk_制御文字 = False
             Else
                 bchk_制御文字 = True

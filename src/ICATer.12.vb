@@ -229,9 +229,8 @@ Partial Public Class ICATer
                 ' This footer is appended after the build, so it ends the DDL file. The drop file
                 ' gets no footer.
                 add_buf_csv(bf, c_改行 & c_改行 & vbTab & "-- DDL " & cDDLname & "  --  " & Now)
-                ' Replace changes every ".sql" in the path. If the chosen name has none, both
-                ' writes go to one file, and the DDL, written second, overwrites the drop script.
-                cdropname = cDDLname.Replace(".sql", "_drop.sql")
+                ' The drop script takes "_drop" before the extension, e.g. m.sql gives m_drop.sql.
+                cdropname = System.IO.Path.ChangeExtension(cDDLname, Nothing) & "_drop" & System.IO.Path.GetExtension(cDDLname)
                 Class共通.Write_ファイル(cdropname, bfdrop.buf, bfdrop.nbyt, nFile)
                 Class共通.Write_ファイル(cDDLname, bf.buf, bf.nbyt, nFile)
                 ' Only nFile = 0 after the DDL write counts as success. The open prompt and the
@@ -305,9 +304,9 @@ Partial Public Class ICATer
                     Next ii
                 End With
             Next i
-            ' The name comes from the DDL file: "_DDL" becomes "_Rlist" and every "sql" becomes
-            ' "csv". For example, "m_DDL.sql" gives "m_Rlist.csv".
-            Class共通.Write_ファイル(cname.Replace("_DDL", "_Rlist").Replace("sql", "csv"), bf.buf, bf.nbyt, nFile)
+            ' The name comes from the DDL file: "_DDL" becomes "_Rlist" and the extension "csv".
+            ' For example, "m_DDL.sql" gives "m_Rlist.csv".
+            Class共通.Write_ファイル(System.IO.Path.ChangeExtension(cname.Replace("_DDL", "_Rlist"), "csv"), bf.buf, bf.nbyt, nFile)
         End If
     End Sub
 

@@ -260,7 +260,7 @@ Partial Public Class ICATer
         Dim Rtyp As Integer
         init_buf(bf)
         add_buf_csv(bf, "関係No,関係タイプ,TBL_物理名称,方向順,接続区分,カーディナリティ,オプショナリティ,関係タイプ,実装" & c_改行)
-        If n_関係 > 0 Then
+        If n_関係 > -1 Then
             Dim i, ii, ni As Integer
             For i = 0 To n_関係
                 With S_関係(i)

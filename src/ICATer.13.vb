@@ -11,11 +11,12 @@ Partial Public Class ICATer
         Const sp物名 = 30
         Dim i As Integer
 
-        ' Names are padded to 30 so the IS clauses line up.
+        ' Names are padded to 30 so the IS clauses line up. A quote in the attribute name is doubled,
+        ' so the literal holds it.
         For i = 0 To nLR - 1
             add_buf_csv(csvbuf, _
                         "comment on column " & S_箱(nobox).c表箱名 & "." _
-                        & w細属性(i).c物理名称 & cget_空白(w細属性(i).c物理名称, sp物名) & " IS '" & S_属性(w細属性(i).No属性).c属性名 & "';" & vbCrLf)
+                        & w細属性(i).c物理名称 & cget_空白(w細属性(i).c物理名称, sp物名) & " IS '" & Replace(S_属性(w細属性(i).No属性).c属性名, "'", "''") & "';" & vbCrLf)
         Next
     End Sub
 

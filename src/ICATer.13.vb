@@ -493,8 +493,11 @@ Partial Public Class ICATer
 
     Private Sub Psm_clar表示_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
         ' This clears every display bit at once, both the low toggles and the number, node and
-        ' coordinate bits.
+        ' coordinate bits, and sets the box colours and the menu texts to match.
         ICATer_SYSTEM = 0
+        i_色 = i_色_標準.Clone()
+        Me.ToolStripMenuItem箱色.Text = "箱色表示切替  MODEBIver1互換     Shift+D"
+        set_表示状態()
         PopUp_右false()
         Picture箱.Refresh()
     End Sub

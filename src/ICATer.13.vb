@@ -617,6 +617,7 @@ Partial Public Class ICATer
             Next
             i処理_PUSH(True)
         End If
+        fontDialog1.Dispose()
 
     End Sub
 

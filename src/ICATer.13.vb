@@ -11,11 +11,12 @@ Partial Public Class ICATer
         Const sp物名 = 30
         Dim i As Integer
 
-        ' Names are padded to 30 so the IS clauses line up.
+        ' Names are padded to 30 so the IS clauses line up. A quote in the attribute name is doubled,
+        ' so the literal holds it.
         For i = 0 To nLR - 1
             add_buf_csv(csvbuf, _
                         "comment on column " & S_箱(nobox).c表箱名 & "." _
-                        & w細属性(i).c物理名称 & cget_空白(w細属性(i).c物理名称, sp物名) & " IS '" & S_属性(w細属性(i).No属性).c属性名 & "';" & vbCrLf)
+                        & w細属性(i).c物理名称 & cget_空白(w細属性(i).c物理名称, sp物名) & " IS '" & Replace(S_属性(w細属性(i).No属性).c属性名, "'", "''") & "';" & vbCrLf)
         Next
     End Sub
 
@@ -492,8 +493,11 @@ Partial Public Class ICATer
 
     Private Sub Psm_clar表示_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
         ' This clears every display bit at once, both the low toggles and the number, node and
-        ' coordinate bits.
+        ' coordinate bits, and sets the box colours and the menu texts to match.
         ICATer_SYSTEM = 0
+        i_色 = i_色_標準.Clone()
+        Me.ToolStripMenuItem箱色.Text = "箱色表示切替  MODEBIver1互換     Shift+D"
+        set_表示状態()
         PopUp_右false()
         Picture箱.Refresh()
     End Sub
@@ -613,6 +617,7 @@ Partial Public Class ICATer
             Next
             i処理_PUSH(True)
         End If
+        fontDialog1.Dispose()
 
     End Sub
 
@@ -704,14 +709,15 @@ Partial Public Class ICATer
     End Sub
     ''' <summary>
     ''' This follows every valid type-2 relation in which nobox is at end 0 or 1. It adds the
-    ''' box at end 2, then repeats from that box.
+    ''' box at end 2, then repeats from that box. A box already in N選箱 is not repeated from, so
+    ''' a cycle of relations ends.
     ''' </summary>
     Private Sub get_関連対照表(ByRef N選箱() As Integer, ByRef nobox As Integer)
         Dim i As Integer
         For i = 0 To n_関係
             With S_関係(i)
                 If .b有効 Then
-                    If .i関係タイプ = 2 Then
+                    If .i関係タイプ = 2 And Not bexist_選(N選箱, .i箱情報(2).Nobox) Then
                         If .i箱情報(0).Nobox = nobox Then
                             add_選(N選箱, .i箱情報(2).Nobox)
                             get_関連対照表(N選箱, .i箱情報(2).Nobox)

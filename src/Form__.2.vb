@@ -49,17 +49,21 @@ Public Class Form印刷
     'リストの全選択ボタンクリック
     '
     Private Sub RBtn_全選択_CheckedChanged(sender As Object, e As EventArgs) Handles RBtn_全選択.CheckedChanged
-        ' CheckedChanged fires on unchecking as well as checking, so this handler also runs when
-        ' the other button is chosen.
-        reset_map(ICATer.b_map印刷, ICATer.map_行, ICATer.map_列, True)
-        Picture画板.Refresh()
+        ' CheckedChanged fires on unchecking as well as checking, so only the button being checked
+        ' resets the pages; choosing another button keeps the pages chosen.
+        If RBtn_全選択.Checked Then
+            reset_map(ICATer.b_map印刷, ICATer.map_行, ICATer.map_列, True)
+            Picture画板.Refresh()
+        End If
     End Sub
     '-----------------------------------------------------------------------
     'リストの全解除チェックボックス
     '
     Private Sub RBtn_全解除_CheckedChanged(sender As Object, e As EventArgs) Handles RBtn_全解除.CheckedChanged
-        reset_map(ICATer.b_map印刷, ICATer.map_行, ICATer.map_列, False)
-        Picture画板.Refresh()
+        If RBtn_全解除.Checked Then
+            reset_map(ICATer.b_map印刷, ICATer.map_行, ICATer.map_列, False)
+            Picture画板.Refresh()
+        End If
     End Sub
 
 

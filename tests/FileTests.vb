@@ -179,6 +179,21 @@ Public Class FileTests
     End Sub
 
     <Fact>
+    Public Sub PagesChosenForPrintingStayWhenPdfIsChosen()
+        Using w As New ICATerRun()
+            w.NewBox("顧客", 100, 100, 0)
+            w.Answer(Function(dialog)
+                         ICATerRun.Control(dialog, "RBtn_全選択").Checked = True
+                         w.F.b_map印刷(0, 0) = False
+                         ICATerRun.Control(dialog, "RBtn_PDF").Checked = True
+                         Return DialogResult.Cancel
+                     End Function)
+            w.Click("Menu印刷")
+            Assert.False(w.F.b_map印刷(0, 0))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub PrintedPageAsksForTheNextMarkedPage()
         Using w As New ICATerRun()
             w.NewBox("顧客", 100, 100, 0)

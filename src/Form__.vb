@@ -28,6 +28,8 @@ Public Class Form検索
         reset_Cmb検索語("")
         Cmb検索語.Focus()
         Me.DialogResult = Windows.Forms.DialogResult.Cancel
+        MyBase.Show(Owner)
+        Return Me.DialogResult
     End Function
 
     ''' <summary>

@@ -1,6 +1,6 @@
 ''' <summary>
-''' Dialogs opened from the board: the FD options of a box, the search list after a column sort, and the
-''' box properties written back to the box they edited.
+''' Dialogs opened from the board: the FD options of a box, the search list shown over the window and
+''' after a column sort, and the box properties written back to the box they edited.
 ''' </summary>
 Public Class DialogTests
 
@@ -20,6 +20,17 @@ Public Class DialogTests
             box = w.Item("S_箱", n1)
             Assert.Equal(1000, ICATerRun.Fld(box, "iサイズ"))
             Assert.Contains("/SIZE       = 1000", ICATerRun.Fld(box, "cFDオプション"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SearchShownForTheWindowOpensOverIt()
+        Using w As New ICATerRun()
+            Dim hs As New Form検索()
+            hs.Show(w.F)
+            Assert.True(hs.Visible)
+            Assert.Same(w.F, hs.Owner)
+            hs.Dispose()
         End Using
     End Sub
 

@@ -22,9 +22,10 @@ Public Class Formサブセット
     ''' choice.
     ''' </summary>
     Overloads Function ShowDialog(ByVal Owner As System.Windows.Forms.IWin32Window, ByVal cdflt As String, ByVal n As Integer, ByVal cnm() As String, Optional ByVal bプロパティ As Boolean = False, Optional ByVal b同違 As Boolean = False, Optional ByVal i上下 As Integer = 3) As DialogResult
-        ' Matches the horizontal layout that Radio下 starts with; its handler sets the same pair
-        ' only when its check state changes.
-        isb_先 = 3 : isb_後 = 1
+        ' Matches the layout that Radio下 is reset to below; its handler sets the same pair only
+        ' when its check state changes. In property mode the layout is not reset, so the pair
+        ' stays as the layout radio still checked set it.
+        If bプロパティ = False Then isb_先 = 3 : isb_後 = 1
 
         bsb_クリップ = False
         Me.Radioデフォルト.Checked = True

@@ -156,6 +156,19 @@ Public Class CreateTests
     End Sub
 
     <Fact>
+    Public Sub SubsetPropertiesKeepTheLayoutTheyShow()
+        Using w As New ICATerRun()
+            Dim subset As Formサブセット = ICATerRun.DefaultForm("Formサブセット")
+            ' The right layout, as a subset made earlier leaves it.
+            ICATerRun.Control(subset, "Radio右").Checked = True
+            w.Answer(Function(dialog) DialogResult.OK)
+            subset.ShowDialog(w.F, "", 0, New String() {}, True)
+            Assert.True(ICATerRun.Control(subset, "Radio右").Checked)
+            Assert.Equal({0, 2}, {subset.isb_先, subset.isb_後})
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ClassBoxIsDroppedAndJoined()
         Using w As New ICATerRun()
             Dim n1 As Integer = SelectedBox(w, "商品")

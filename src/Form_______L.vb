@@ -298,10 +298,8 @@ Public Class FormアトリビュートL
         Else
             iサイズ = 0
         End If
-        ' The size goes straight into the shared S_属性 entry as the user types, not on OK. Empty or
-        ' non-numeric text stores 0. Filling the box at open also runs this and writes the loaded
-        ' value back.
-        ICATer.S_属性(w細属性.No属性).iサイズ = iサイズ
+        ' Empty or non-numeric text gives 0. The caller copies the size into the shared S_属性
+        ' entry only on OK, so Cancel leaves it as it was.
         BtnOK.Enabled = True
         Me.AcceptButton = Me.BtnOK
     End Sub
@@ -314,8 +312,7 @@ Public Class FormアトリビュートL
         Else
             i少数桁 = 0
         End If
-        ' As with size, the shared entry is updated immediately, and unparsable text becomes 0.
-        ICATer.S_属性(w細属性.No属性).i少数桁 = i少数桁
+        ' As with size, unparsable text gives 0, and the shared entry changes only on OK.
         BtnOK.Enabled = True
         Me.AcceptButton = Me.BtnOK
     End Sub

@@ -184,6 +184,23 @@ Public Class ContextMenuTests
     End Sub
 
     <Fact>
+    Public Sub AttributeSizeEditedThenCancelledIsKept()
+        Using w As New ICATerRun()
+            Dim n1 As Integer = w.NewBox("顧客", 100, 100, 0)
+            AddRightAttribute(w, n1, "顧客番号", "顧客番号")
+            w.Answer(Function(dialog)
+                         ICATerRun.Control(dialog, "Txtサイズ").Text = "99"
+                         ICATerRun.Control(dialog, "Txt少数").Text = "3"
+                         Return DialogResult.Cancel
+                     End Function)
+            w.RightClick(250, 130)
+            w.Click("Pm_属プロパティ")
+            Dim attribute As Object = w.Item("S_属性", ICATerRun.Fld(RightItem(w, n1, 0), "No属性"))
+            Assert.Equal({20, 0}, {ICATerRun.Fld(attribute, "iサイズ"), ICATerRun.Fld(attribute, "i少数桁")})
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub AttributeKindAndItsLabel()
         Using w As New ICATerRun()
             Dim n1 As Integer = w.NewBox("受注", 100, 100, 0)

@@ -3,8 +3,11 @@ Public Class Form物理チェック一覧
 
     Public Overloads Function ShowDialog(ByVal Owner As IWin32Window _
                                  , ByVal i箱() As Integer, ByVal i選項(,) As Integer) As DialogResult
+        ' The caller has already shown the list without waiting, so that it stays open while the
+        ' names are mended on the board; this fills it and answers Cancel.
         set_listAll(i箱, i選項)
         Me.DialogResult = Windows.Forms.DialogResult.Cancel
+        Return Me.DialogResult
     End Function
     ''' <summary>
     ''' Clear removes columns as well as items, so re-adding the columns on every refresh does not

@@ -35,12 +35,20 @@ Public Class Formミニマップ
         Dim pic_Y As Double
         Dim pic_X As Double
 
+        ' Without the image there is no size to take a fraction of.
+        If Me.Picture画板.Image Is Nothing Then Exit Sub
         MyPoint = Me.Picture画板.PointToClient(System.Windows.Forms.Cursor.Position)
         pic_Y = MyPoint.Y / i_用紙Y
         pic_X = MyPoint.X / i_用紙X
         ' Y ratio first, then X, e.g. x 150 on a 600-pixel image gives 0.25.
         ICATer.ミニマップ指定座標表示(pic_Y, pic_X)
 
+    End Sub
+
+    Private Sub Formミニマップ_FormClosed(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
+        ' Releases the image and its file. Showing the minimap again makes a new form, which
+        ' loads it anew.
+        If Me.Picture画板.Image IsNot Nothing Then Me.Picture画板.Image.Dispose()
     End Sub
 
 End Class

@@ -66,6 +66,7 @@ Public Class Formメモ
             ' through OK.
             i_Font = dialog.Font
         End If
+        dialog.Dispose()
 
     End Sub
 
@@ -106,6 +107,7 @@ Public Class Formメモ
         If result = DialogResult.OK Then
             Textメモ.ForeColor = dialog.Color
         End If
+        dialog.Dispose()
 
     End Sub
 End Class

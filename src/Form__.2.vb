@@ -251,6 +251,12 @@ Public Class Form印刷
 
             Next
         End With
+        pen.Dispose()
+        pen_tkr.Dispose()
+        SB_SkyBlue.Dispose()
+        SB_Snow.Dispose()
+        fnt.Dispose()
+        MB.Dispose()
         e.Dispose()
     End Sub
 

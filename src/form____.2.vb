@@ -234,6 +234,7 @@ Public Class form関係付け
             ' For these types, a third box hangs below, linked from the connector midpoint (210 +
             ' 290) / 2 = 250 down to its top at y 160.
             If (i_タイプ = 2) Or (i_タイプ = 3) Then
+                myBrush1.Dispose()
                 myBrush1 = New SolidBrush(Color.FromArgb(ICATer.i_色(i_タイプ, 0), ICATer.i_色(i_タイプ, 1), ICATer.i_色(i_タイプ, 2)))
                 e.Graphics.FillRectangle(myBrush1, 160, 160, ilh, ilv)
                 e.Graphics.DrawRectangle(pen_線, 160, 160, ilh, ilv)
@@ -259,6 +260,11 @@ Public Class form関係付け
             End If
 
         End If
+        pen_サブ.Dispose()
+        myBrush1.Dispose()
+        myBrush2.Dispose()
+        fontf.Dispose()
+        fontb.Dispose()
         e.Dispose()
     End Sub
 

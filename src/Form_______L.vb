@@ -105,7 +105,14 @@ Public Class FormアトリビュートL
 
 
         bCHG = True
-        Return MyBase.ShowDialog(Owner)
+        Dim w_iサイズ As Integer = iサイズ, w_i少数桁 As Integer = i少数桁
+        ShowDialog = MyBase.ShowDialog(Owner)
+        ' Size and decimals went into the shared S_属性 entry as they were typed, so any close but
+        ' OK puts back the values the dialog opened with.
+        If ShowDialog <> Windows.Forms.DialogResult.OK Then
+            ICATer.S_属性(w細属性.No属性).iサイズ = w_iサイズ
+            ICATer.S_属性(w細属性.No属性).i少数桁 = w_i少数桁
+        End If
     End Function
 
     '==========
@@ -298,8 +305,10 @@ Public Class FormアトリビュートL
         Else
             iサイズ = 0
         End If
-        ' Empty or non-numeric text gives 0. The caller copies the size into the shared S_属性
-        ' entry only on OK, so Cancel leaves it as it was.
+        ' The size goes straight into the shared S_属性 entry as the user types; ShowDialog puts it
+        ' back unless OK. Empty or non-numeric text stores 0. Filling the box at open also runs this
+        ' and writes the loaded value back.
+        ICATer.S_属性(w細属性.No属性).iサイズ = iサイズ
         BtnOK.Enabled = True
         Me.AcceptButton = Me.BtnOK
     End Sub
@@ -312,7 +321,8 @@ Public Class FormアトリビュートL
         Else
             i少数桁 = 0
         End If
-        ' As with size, unparsable text gives 0, and the shared entry changes only on OK.
+        ' As with size, the shared entry is updated immediately, and unparsable text becomes 0.
+        ICATer.S_属性(w細属性.No属性).i少数桁 = i少数桁
         BtnOK.Enabled = True
         Me.AcceptButton = Me.BtnOK
     End Sub

@@ -263,6 +263,7 @@ Public Class FileTests
             Next
         End Using
     End Sub
+
     <Fact>
     Public Sub MonochromePrintDrawsTheBox()
         Using w As New ICATerRun()

@@ -233,7 +233,7 @@ Partial Class ICATer
         'Picture箱
         '
         Me.Picture箱.BackColor = System.Drawing.Color.WhiteSmoke
-        Me.Picture箱.Location = New System.Drawing.Point(5, j_スクロ)
+        Me.Picture箱.Location = New System.Drawing.Point(5, 27)
         Me.Picture箱.Name = "Picture箱"
         Me.Picture箱.Size = New System.Drawing.Size(603, 422)
         Me.Picture箱.TabIndex = 0
@@ -244,9 +244,9 @@ Partial Class ICATer
         Me.L原点表示.AutoSize = True
         Me.L原点表示.Font = New System.Drawing.Font("ＭＳ ゴシック", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
         Me.L原点表示.ForeColor = System.Drawing.SystemColors.ActiveCaption
-        Me.L原点表示.Location = New System.Drawing.Point(2, j_スクロ)
+        Me.L原点表示.Location = New System.Drawing.Point(2, 27)
         Me.L原点表示.Name = "L原点表示"
-        Me.L原点表示.Size = New System.Drawing.Size(ic_後続, 16)
+        Me.L原点表示.Size = New System.Drawing.Size(31, 16)
         Me.L原点表示.TabIndex = 8
         Me.L原点表示.Text = "1-1"
         '

@@ -124,9 +124,9 @@ Partial Public Class ICATer
     ''' </summary>
     Private Function iget_タイプ系(ByVal iタイプ As Integer) As Integer
         Select Case iタイプ
-            Case 0, 2, 4, 7, 17, 18, 19
+            Case ic_リソース, ic_対照表, ic_再帰, ic_VER, ic_名称, ic_R_HDR, ic_R_DTL
                 iget_タイプ系 = ic_リソース
-            Case 1, 3, 5, 6, 8, 9, 12
+            Case ic_イベント, ic_対応表, ic_HDR, ic_DTL, ic_VEE, ic_VE, ic_MO
                 iget_タイプ系 = ic_イベント
             Case Else
                 iget_タイプ系 = iタイプ
@@ -203,7 +203,7 @@ Partial Public Class ICATer
                 If .b有効 Then
                     If .i箱情報(0).Nobox = nobox Or .i箱情報(1).Nobox = nobox Then Return True
                     Select Case .i関係タイプ
-                        Case 2, 3
+                        Case ic_対照表, ic_対応表
                             If .i箱情報(2).Nobox = nobox Then Return True
                     End Select
                 End If

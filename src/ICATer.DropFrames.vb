@@ -70,11 +70,11 @@ Partial Public Class ICATer
         Dim iL As Integer
         With sBox
             For iL = 0 To .nL - 1
-                Paint_DrawString(e, cget_項目名(.L_細属性(iL), False), fget_項目名Font(.L_細属性(iL), f), If((ICATer_SYSTEM And 8) <> 0 And .L_細属性(iL).bNotNull, Brush_NULL可, b), _
+                Paint_DrawString(e, cget_項目名(.L_細属性(iL), False), fget_項目名Font(.L_細属性(iL), f), If((ICATer_SYSTEM And ICATer_NULL色表示) <> 0 And .L_細属性(iL).bNotNull, Brush_NULL可, b), _
                      .lP(0) + 4, .lP(1) + .ih + 4 + (16 * iL))
             Next iL
             For iL = 0 To .nR - 1
-                Paint_DrawString(e, cget_項目名(.R_細属性(iL), True), fget_項目名Font(.R_細属性(iL), f), If((ICATer_SYSTEM And 8) <> 0 And .R_細属性(iL).bNotNull, Brush_NULL可, b), _
+                Paint_DrawString(e, cget_項目名(.R_細属性(iL), True), fget_項目名Font(.R_細属性(iL), f), If((ICATer_SYSTEM And ICATer_NULL色表示) <> 0 And .R_細属性(iL).bNotNull, Brush_NULL可, b), _
                      .lP(0) + 4 + .iV, .lP(1) + .ih + 4 + (16 * iL))
             Next iL
         End With
@@ -94,7 +94,7 @@ Partial Public Class ICATer
                 ElseIf (.i拡張属性 = ic_複写) Then
                     [ctype] = "(C)"
                 End If
-            ElseIf (.i属性区分 = 1) Then
+            ElseIf (.i属性区分 = ic_IR) Then
                 [ctype] = "(R)"
                 If (.i強制Flg = ic_強制) Then [ctype] = "+(R)"
             End If
@@ -155,7 +155,7 @@ Partial Public Class ICATer
                 Else
                     ' An attribute becomes an identifier of a type 0 or 1 box only if it is one of
                     ' no such box yet.
-                    If i_属性区分 = 2 And (S_箱(L_NO).iタイプ = 0 Or S_箱(L_NO).iタイプ = 1) Then
+                    If i_属性区分 = 2 And (S_箱(L_NO).iタイプ = ic_リソース Or S_箱(L_NO).iタイプ = ic_イベント) Then
                         If Not bchk_IDダブり(w細属性.No属性) Then
                             MsgBox(S_属性(w細属性.No属性).c属性名 + " は既にIDです")
                             Call clear_モード()

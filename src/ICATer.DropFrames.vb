@@ -85,21 +85,21 @@ Partial Public Class ICATer
     ''' attribute name, "(R)" or "+(R)" on the left and "(D)" or "(C)" on the right, then "(N)".
     ''' </summary>
     Private Function cget_項目名(ByVal w細属性 As S細属性, ByVal bR As Boolean) As String
-        Dim ckey As String = "", [ctype] As String = ""
+        Dim ckey As String = "", c記号 As String = ""
         With w細属性
             If (.iUix > 0) Then ckey = "*"
             If bR Then
                 If (.i拡張属性 = ic_導出) Then
-                    [ctype] = "(D)"
+                    c記号 = "(D)"
                 ElseIf (.i拡張属性 = ic_複写) Then
-                    [ctype] = "(C)"
+                    c記号 = "(C)"
                 End If
             ElseIf (.i属性区分 = ic_IR) Then
-                [ctype] = "(R)"
-                If (.i強制Flg = ic_強制) Then [ctype] = "+(R)"
+                c記号 = "(R)"
+                If (.i強制Flg = ic_強制) Then c記号 = "+(R)"
             End If
-            If (.bNotNull) Then [ctype] = [ctype] + "(N)"
-            Return ckey + S_属性(.No属性).c属性名 + [ctype]
+            If (.bNotNull) Then c記号 = c記号 + "(N)"
+            Return ckey + S_属性(.No属性).c属性名 + c記号
         End With
     End Function
 

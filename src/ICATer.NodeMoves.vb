@@ -64,7 +64,6 @@ Partial Public Class ICATer
         Dim i選ndA As Integer
         Dim i選ndB As Integer
         Dim id移動 As Integer
-        Dim i辺方向 As Integer
         Dim i辺方向4 As Integer
         Dim id辺方向4 As Integer
         Dim i方向 As Integer
@@ -160,7 +159,6 @@ Partial Public Class ICATer
     ''' bok is True exactly when bchk_近点直線関係 accepts the relation with 300.
     ''' </summary>
     Private Sub reset_ノード直線トライ2(ByRef bok As Boolean)
-        Dim i1 As Integer
         With S_関係(L_選関係)
 
 
@@ -247,8 +245,6 @@ Partial Public Class ICATer
         Dim i遠辺方向 As Integer
         Dim i追加点数 As Integer = 0
         Dim i新nd As Integer
-        Dim itrue_endl As Integer
-        Dim i未使nd数 As Integer
 
         ' Sides 0 and 2 work from the start of the array (node 1) forward, and side 1 works from
         ' the end (node 14) backward.
@@ -343,9 +339,6 @@ Partial Public Class ICATer
         Dim itrue_endt As Integer
         Dim i方向 As Integer
         Dim i辺方向 As Integer
-        Dim itrue_endl As Integer
-        Dim i未使nd数 As Integer
-        Dim i遠点情報 As Integer
         If i先後 = 0 Or i先後 = 2 Then
             i隣点 = i箱情報(i先後).n未使nd + 2
             i起点 = i隣点 + 1
@@ -810,7 +803,6 @@ Partial Public Class ICATer
         'i隣方向は追加したノードの方向 なければ遠点方向
         Dim i隣辺点 As Integer
         Dim i隣点 As Integer
-        Dim itrue_endt As Integer
         Dim i隣線方向 As Integer
         Dim i隣点1 As Integer
 
@@ -863,10 +855,7 @@ Partial Public Class ICATer
     Private Sub reset_ノード00基本(ByRef i関係 As S関係, ByRef Node() As Sノード, ByVal i辺 As Integer, ByVal Nobox As Integer)
         Dim ioxy_起 As Long
         Dim ioxy_終 As Long
-        Dim i方 As Integer
         Dim i方点 As Integer
-        Dim i終点 As Integer
-        Dim i起点 As Integer
         Dim ioxy_基起 As Long
         Dim ioxy_基終 As Long
         Dim id0 As Long
@@ -895,10 +884,7 @@ Partial Public Class ICATer
         End If
     End Sub
     Private Sub reset_ノード01基本(ByRef i関係 As S関係, ByRef node() As Sノード, ByVal i先後 As Integer)
-        Dim i先 As Integer
         Dim i辺 As Integer
-        Dim i起点 As Integer
-        Dim i終点 As Integer
         Dim ioxy_起 As Long
         Dim ioxy_終 As Long
         Dim ioxy_基起 As Long

@@ -145,7 +145,6 @@ Partial Public Class ICATer
         '                                辺2(下辺)
         Dim i各ページ先頭位置x(1), i各ページ先頭位置y(1) As Integer
         Dim i辺P1X(1) As Integer
-        Dim D関係 As Double
         Dim d新箱関係 As Double
         '対象２図形中心点-Vector
         Dim d中心Vx, d中心Vy As Double
@@ -383,7 +382,7 @@ Partial Public Class ICATer
     '    SKB2とSKB3が足/線で接続されている
     '----------------------------------------
     Private Function bchk_サブセット(ByVal NoBox1 As Integer, ByRef NoBoxA() As Integer, ByRef ic辺先 As Integer, ByRef ic辺後 As Integer) As Boolean
-        Dim i選択No, k箱, i再選択, k型 As Integer
+        Dim k箱, i再選択, k型 As Integer
         Dim i位相X, i位相Y As Integer
 
         k型 = S_箱(NoBox1).iタイプ
@@ -720,7 +719,7 @@ Partial Public Class ICATer
 
     End Sub
     Private Sub create_新箱関係(ByVal i関係 As Integer, ByVal NoBox1 As Integer)
-        Dim i箱線条, L選線No As Integer
+        Dim L選線No As Integer
         Dim lX1, LY1, lX2, LY2 As Long
         Dim i位相X As Integer
         Dim i位相Y As Integer

@@ -78,13 +78,11 @@ Partial Public Class ICATer
                 reset_サブセット(i関係, .i箱情報(0).Nobox)
                 Exit Sub
             End If
-            'step1
             set_ノード向き(i選箱, i先後, i選ndA, i選ndB, id移動)
             get_線座標ary(.Node, nd各点, i選nd終端, id移動)
             ' If a straight line can be made, no bend point needs moving.
             reset_ノード直線トライ(bok)
             If bok = True Then Exit Sub
-            'step2
             'i関係タイプに関係なくi関係内全.箱に関し足隣の辺を移動する
             If i選nd終端 = 4 Then
                 If bchk_オレ(nd各点(0).lP(0) - id変X, nd各点(0).lP(1) - id変Y, nd各点(1).lP(0) - id変X, nd各点(1).lP(1) - id変Y _

@@ -604,7 +604,7 @@ Partial Public Class ICATer
     Private Sub edt_線プロパティ()
         Dim bk_chk As Boolean = False
         ' Type 11 relations open the subset dialog instead of the cardinality dialog.
-        If S_関係(L_選関係).i関係タイプ = 11 Then
+        If S_関係(L_選関係).i関係タイプ = E関係.e_従属 Then
             If N_選箱A(0) = 0 Then
                 Call add_箱(S_関係(L_選関係).i箱情報(0).Nobox)
                 Call add_箱(S_関係(L_選関係).i箱情報(1).Nobox)

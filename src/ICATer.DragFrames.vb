@@ -494,13 +494,13 @@ Partial Public Class ICATer
         nobox = S_関係(L選関係).i箱情報(L選箱).Nobox
         ' For a type 11 relation starting at this box, every valid type 11 relation with the same
         ' start box is moved with it, using the same L選箱 index in each.
-        If S_関係(L選関係).i関係タイプ = 11 And S_関係(L選関係).i箱情報(0).Nobox = nobox Then       '分岐
+        If S_関係(L選関係).i関係タイプ = E関係.e_従属 And S_関係(L選関係).i箱情報(0).Nobox = nobox Then       '分岐
             Dim i分岐 As Integer
             ' The loop runs from 0 through n_関係 inclusive.
             For i分岐 = 0 To n_関係
                 With S_関係(i分岐)
                     If .b有効 Then
-                        If .i箱情報(0).Nobox = nobox And .b有効 And .i関係タイプ = 11 Then
+                        If .i箱情報(0).Nobox = nobox And .b有効 And .i関係タイプ = E関係.e_従属 Then
                             Draw_変形線箱足krl(i分岐, L選箱, iv幅高, ipXY, ic辺)
                         End If
                     End If

@@ -74,7 +74,7 @@ Partial Public Class ICATer
         With S_関係(i関係)
             '影響なしの場合
 
-            If .i関係タイプ = 11 Then
+            If .i関係タイプ = E関係.e_従属 Then
                 reset_サブセット(i関係, .i箱情報(0).Nobox)
                 Exit Sub
             End If
@@ -689,7 +689,7 @@ Partial Public Class ICATer
     End Function
     Private Sub reset_結線再計算(ByRef i関係 As Integer, ByVal i先後 As Integer)
 
-        If S_関係(i関係).i関係タイプ = 11 Then
+        If S_関係(i関係).i関係タイプ = E関係.e_従属 Then
             reset_サブセット(i関係, S_関係(i関係).i箱情報(0).Nobox)
             Exit Sub
         End If
@@ -765,7 +765,7 @@ Partial Public Class ICATer
     End Sub
     Private Sub reset_極め結線(ByRef i関係 As Integer, ByVal i先後 As Integer)
 
-        If S_関係(i関係).i関係タイプ = 11 Then
+        If S_関係(i関係).i関係タイプ = E関係.e_従属 Then
             reset_サブセット(i関係, S_関係(i関係).i箱情報(0).Nobox)
             Exit Sub
         End If

@@ -328,7 +328,7 @@ Partial Public Class ICATer
         '関係No取得ーー＞個数
         i先後 = get_関係No()
         With S_関係(i先後)
-            .i関係タイプ = 11
+            .i関係タイプ = E関係.e_従属
             .i箱情報(0).Nobox = NoBox1
             .i箱情報(1).Nobox = NoBox2
             .b有効 = True
@@ -482,7 +482,7 @@ Partial Public Class ICATer
 
             With S_関係(i先後)
                 '--------------
-                .i関係タイプ = 11
+                .i関係タイプ = E関係.e_従属
                 .i箱情報(0).Nobox = NoBox1
                 .i箱情報(1).Nobox = NoBox2
                 .b有効 = True
@@ -561,7 +561,7 @@ Partial Public Class ICATer
         For i関 = 0 To n_関係
             With S_関係(i関)
                 If .b有効 Then
-                    If .i箱情報(0).Nobox = Nobox And .i関係タイプ = 11 Then
+                    If .i箱情報(0).Nobox = Nobox And .i関係タイプ = E関係.e_従属 Then
                         iSP = i関
                         Exit For
                     End If
@@ -578,7 +578,7 @@ Partial Public Class ICATer
         For i関 = 0 To n_関係
             With S_関係(i関)
                 If .b有効 Then
-                    If .i箱情報(1).Nobox = Nobox And .i関係タイプ = 11 Then
+                    If .i箱情報(1).Nobox = Nobox And .i関係タイプ = E関係.e_従属 Then
                         iSP = i関
                         Exit For
                     End If
@@ -597,7 +597,7 @@ Partial Public Class ICATer
         For i先後 = 0 To n_関係
             With S_関係(i先後)
                 If .b有効 Then
-                    If .i関係タイプ = 11 And .i箱情報(0).Nobox = NoBox1 Then
+                    If .i関係タイプ = E関係.e_従属 And .i箱情報(0).Nobox = NoBox1 Then
                         If i関係 <> i先後 Then
                             '---------------------------------------------------------
                             .i箱情報(0).i辺 = S_関係(i関係).i箱情報(0).i辺

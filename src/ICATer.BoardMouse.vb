@@ -556,10 +556,10 @@ Partial Public Class ICATer
                                     ' boxes. All other results link the two boxes directly.
                                     bk_chk = iget_関係タイプ(S_箱(N_選箱A(1)).iタイプ, S_箱(N_選箱A(2)).iタイプ)
                                     Select Case bk_chk
-                                        Case 2
+                                        Case ic_対照表
                                             Call create_新箱(create_箱名(S_箱(N_選箱A(1)).cBox名, S_箱(N_選箱A(2)).cBox名), 2, 0, False)
 
-                                        Case 3
+                                        Case ic_対応表
                                             Call create_新箱(create_箱名(S_箱(N_選箱A(1)).cBox名, S_箱(N_選箱A(2)).cBox名), 3, 1, False)
 
                                         Case Else
@@ -568,7 +568,7 @@ Partial Public Class ICATer
                                             ' For result 30, attributes and inheritance flow from
                                             ' the second box to the first. Otherwise they flow
                                             ' from the first to the second.
-                                            If bk_chk = 30 Then
+                                            If bk_chk = ic_先行 Then
                                                 Call ReUesd_細属性(S_箱(N_選箱A(2)).nL, S_箱(N_選箱A(2)).L_細属性, S_箱(N_選箱A(1)).nL, S_箱(N_選箱A(1)).L_細属性, bk_chk, False)
                                                 Call ReUesd_継承(N_選箱A(2), N_選箱A(1), 11)
                                             Else

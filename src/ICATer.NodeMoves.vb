@@ -10,7 +10,7 @@ Partial Public Class ICATer
                 Case 2
                 Case 3
                     Select Case S_関係(i関係).i関係タイプ
-                        Case 2, 3
+                        Case ic_対照表, ic_対応表
                             ' Both ends moved together, so only the branch legs in sNode shift,
                             ' taken from side 3.
                             reset_ノード02箱移動(S_関係(i関係).sNode, S_関係(i関係).i箱情報, 3, 0, id_変X, id_変Y)
@@ -218,7 +218,7 @@ Partial Public Class ICATer
                     Select Case S_関係(i関係).i関係タイプ
                         ' Only three-way types 2 and 3 have a branch box, so bit 4 is never set
                         ' for other types.
-                        Case 2, 3
+                        Case ic_対照表, ic_対応表
                             If N選箱A(i選箱) = S_関係(i関係).i箱情報(2).Nobox Then _
                                 S_関係(i関係).key += 4
                         Case Else
@@ -631,7 +631,7 @@ Partial Public Class ICATer
 
                     reset_ノード01基本(S_関係(i関係), .Node, 0) '足、外枠の作成
                     Select Case S_関係(i関係).i関係タイプ
-                        Case 2, 3
+                        Case ic_対照表, ic_対応表
                             create_新箱関係(i関係, S_関係(i関係).i箱情報(2).Nobox)
                         Case Else
                     End Select
@@ -639,7 +639,7 @@ Partial Public Class ICATer
 
 
                     Select Case S_関係(i関係).i関係タイプ
-                        Case 2, 3
+                        Case ic_対照表, ic_対応表
                             If bchk_結線(.sNode) = False Then
                                 create_新箱関係(i関係, S_関係(i関係).i箱情報(2).Nobox)
                             End If
@@ -701,7 +701,7 @@ Partial Public Class ICATer
                 reset_ノード01基本(S_関係(i関係), S_関係(i関係).Node, i先後) '足、外枠の作成
                 reset_node(S_関係(i関係), S_関係(i関係).Node, 0, 1)
                 Select Case S_関係(i関係).i関係タイプ
-                    Case 2, 3
+                    Case ic_対照表, ic_対応表
                         create_新箱関係(i関係, S_関係(i関係).i箱情報(2).Nobox)
                     Case Else
                 End Select
@@ -734,7 +734,7 @@ Partial Public Class ICATer
                     reset_node(S_関係(np), S_関係(np).Node, 0, 1)
 
                     Select Case S_関係(np).i関係タイプ
-                        Case 2, 3
+                        Case ic_対照表, ic_対応表
                             create_新箱関係(np, S_関係(np).i箱情報(2).Nobox)
 
                         Case Else
@@ -742,13 +742,13 @@ Partial Public Class ICATer
                 Case 2
                     reset_node(S_関係(np), S_関係(np).Node, 0, 1)
                     Select Case S_関係(np).i関係タイプ
-                        Case 2, 3
+                        Case ic_対照表, ic_対応表
                             create_新箱関係(np, S_関係(np).i箱情報(2).Nobox)
                         Case Else
                     End Select
                 Case 3
                     Select Case S_関係(np).i関係タイプ
-                        Case 2, 3
+                        Case ic_対照表, ic_対応表
                             create_新箱関係(np, S_関係(np).i箱情報(2).Nobox)
                         Case Else
                     End Select
@@ -775,7 +775,7 @@ Partial Public Class ICATer
                 reset_極めノード(S_関係(i関係), S_関係(i関係).Node, i先後)
 
                 Select Case S_関係(i関係).i関係タイプ
-                    Case 2, 3
+                    Case ic_対照表, ic_対応表
                         create_新箱関係(i関係, S_関係(i関係).i箱情報(2).Nobox)
                     Case Else
                 End Select

@@ -158,7 +158,7 @@ Partial Public Class ICATer
 
             Select Case .i関係タイプ
 
-                Case 2, 3    '①②-3(２箱集合))
+                Case ic_対照表, ic_対応表    '①②-3(２箱集合))
 
                     If n_新箱 > -1 Then
                         get_Vec(S_箱(NoBox1).lP(0) + S_箱(NoBox1).i幅高(0) / 2, S_箱(NoBox1).lP(1) + S_箱(NoBox1).i幅高(1) / 2, S_新箱(n_新箱).lP(0) + S_新箱(n_新箱).i幅高(0) / 2, S_新箱(n_新箱).lP(1) + S_新箱(n_新箱).i幅高(1) / 2, d代理Vx, d代理Vy)
@@ -709,7 +709,7 @@ Partial Public Class ICATer
                     reset_ノード01基本(S_関係(i関係), S_関係(i関係).Node, 0)
 
                     Select Case S_関係(L_選関係).i関係タイプ
-                        Case 2, 3
+                        Case ic_対照表, ic_対応表
                             create_新箱関係(i関係, S_関係(i関係).i箱情報(2).Nobox)
                     End Select
                 End If

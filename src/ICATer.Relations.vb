@@ -487,8 +487,8 @@ Partial Public Class ICATer
                 .i箱情報(1).Nobox = NoBox2
                 .b有効 = True
                 ' 8421504 is the same grey as RGB(128, 128, 128): 128 + 128*256 + 128*65536.
-                .L色 = 8421504
-                .Ls色 = 8421504
+                .L色 = c_L色初期値
+                .Ls色 = c_L色初期値
                 '---- ノード作成 ----
                 create_ノード(.Node)
                 '未使用足番号 設定

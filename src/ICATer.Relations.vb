@@ -322,12 +322,12 @@ Partial Public Class ICATer
     '       ----------
     '----------------------------------------
     Private Sub add_サブセット(ByVal NoBox1 As Integer, ByVal NoBox2 As Integer)
-        Dim i先後, i関係, i親箱関係 As Integer
+        Dim i関係, iページ, i親箱関係 As Integer
         '親箱関係有りの時、、、１箱＆その足
         get_スーパセット(NoBox1, i親箱関係)
         '関係No取得ーー＞個数
-        i先後 = get_関係No()
-        With S_関係(i先後)
+        i関係 = get_関係No()
+        With S_関係(i関係)
             .i関係タイプ = E関係.e_従属
             .i箱情報(0).Nobox = NoBox1
             .i箱情報(1).Nobox = NoBox2
@@ -360,12 +360,12 @@ Partial Public Class ICATer
                         .i箱情報(1).i長 = S_箱(NoBox2).i幅高(0) / 2
                 End Select
             Else
-                create_足位置(NoBox1, NoBox2, i先後, True, i関係)
+                create_足位置(NoBox1, NoBox2, i関係, True, iページ)
             End If
         End With
 
         'ノード作成
-        reset_ノード01基本(S_関係(i先後), S_関係(i先後).Node, 0)
+        reset_ノード01基本(S_関係(i関係), S_関係(i関係).Node, 0)
 
     End Sub
     '----------------------------------------
@@ -472,15 +472,15 @@ Partial Public Class ICATer
     ''' Makes one type-11 line from NoBox1 to each box in NoBoxA. An empty array makes no lines.
     ''' </summary>
     Private Sub create_サブセット(ByVal NoBox1 As Integer, ByVal NoBoxA() As Integer, ByVal ic辺先 As Integer, ByVal ic辺後 As Integer)
-        Dim NoBox2, k箱, i先後, 親箱関係 As Integer
+        Dim NoBox2, k箱, i関係, 親箱関係 As Integer
         '親箱関係有りの時、、、１箱＆その足
         get_スーパセット(NoBox1, 親箱関係)
         For k箱 = 0 To UBound(NoBoxA)
             NoBox2 = NoBoxA(k箱)
             '関係No取得ーー＞個数
-            i先後 = get_関係No()
+            i関係 = get_関係No()
 
-            With S_関係(i先後)
+            With S_関係(i関係)
                 '--------------
                 .i関係タイプ = E関係.e_従属
                 .i箱情報(0).Nobox = NoBox1
@@ -501,15 +501,15 @@ Partial Public Class ICATer
                     .i箱情報(0).i長 = S_関係(親箱関係).i箱情報(0).i長
                 Else
                     set_足位置(.i箱情報(0), ic辺先)
-                    親箱関係 = i先後
+                    親箱関係 = i関係
                 End If
                 set_足位置(.i箱情報(1), ic辺後)
                 'ここでノード01を登録している
                 set_ノードMode(.Node(0), 1, 7, NoBox1, False)
                 set_ノードMode(.Node(14), 3, 7, NoBox2, False)
-                create_足(S_関係(i先後), 0)
+                create_足(S_関係(i関係), 0)
                 'ノード作成
-                reset_ノード01基本(S_関係(i先後), S_関係(i先後).Node, 0)
+                reset_ノード01基本(S_関係(i関係), S_関係(i関係).Node, 0)
             End With
         Next
     End Sub
@@ -592,20 +592,20 @@ Partial Public Class ICATer
     ''' then rebuilds the nodes of all of them, i関係 included, so sibling lines stay on one leg.
     ''' </summary>
     Private Sub reset_サブセット(ByVal i関係 As Integer, ByVal NoBox1 As Integer)
-        Dim i先後 As Integer
+        Dim i関 As Integer
 
-        For i先後 = 0 To n_関係
-            With S_関係(i先後)
+        For i関 = 0 To n_関係
+            With S_関係(i関)
                 If .b有効 Then
                     If .i関係タイプ = E関係.e_従属 And .i箱情報(0).Nobox = NoBox1 Then
-                        If i関係 <> i先後 Then
+                        If i関係 <> i関 Then
                             '---------------------------------------------------------
                             .i箱情報(0).i辺 = S_関係(i関係).i箱情報(0).i辺
                             .i箱情報(0).i長 = S_関係(i関係).i箱情報(0).i長
                             '---------------------------------------------------------
                         End If
                         'ノード作成
-                        reset_ノード01基本(S_関係(i先後), S_関係(i先後).Node, 0)
+                        reset_ノード01基本(S_関係(i関), S_関係(i関).Node, 0)
                     End If
                 End If
             End With

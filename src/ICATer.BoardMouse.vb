@@ -518,7 +518,7 @@ Partial Public Class ICATer
         Dim Npset() As Integer
 
         Dim TLngS As Integer
-        Dim bk_chk As Integer
+        Dim i関係タイプ As Integer
         ' With two boxes already selected, a new box from Drop_新箱 is linked into the relation
         ' between them. It takes the attributes of both ends.
         If N_選箱A(0) = 2 Then
@@ -554,8 +554,8 @@ Partial Public Class ICATer
 
                                     ' Results 2 and 3 create an intermediate box named from both
                                     ' boxes. All other results link the two boxes directly.
-                                    bk_chk = iget_関係タイプ(S_箱(N_選箱A(1)).iタイプ, S_箱(N_選箱A(2)).iタイプ)
-                                    Select Case bk_chk
+                                    i関係タイプ = iget_関係タイプ(S_箱(N_選箱A(1)).iタイプ, S_箱(N_選箱A(2)).iタイプ)
+                                    Select Case i関係タイプ
                                         Case ic_対照表
                                             Call create_新箱(create_箱名(S_箱(N_選箱A(1)).cBox名, S_箱(N_選箱A(2)).cBox名), 2, 0, False)
 
@@ -568,11 +568,11 @@ Partial Public Class ICATer
                                             ' For result 30, attributes and inheritance flow from
                                             ' the second box to the first. Otherwise they flow
                                             ' from the first to the second.
-                                            If bk_chk = ic_先行 Then
-                                                Call ReUesd_細属性(S_箱(N_選箱A(2)).nL, S_箱(N_選箱A(2)).L_細属性, S_箱(N_選箱A(1)).nL, S_箱(N_選箱A(1)).L_細属性, bk_chk, False)
+                                            If i関係タイプ = ic_先行 Then
+                                                Call ReUesd_細属性(S_箱(N_選箱A(2)).nL, S_箱(N_選箱A(2)).L_細属性, S_箱(N_選箱A(1)).nL, S_箱(N_選箱A(1)).L_細属性, i関係タイプ, False)
                                                 Call ReUesd_継承(N_選箱A(2), N_選箱A(1), 11)
                                             Else
-                                                Call ReUesd_細属性(S_箱(N_選箱A(1)).nL, S_箱(N_選箱A(1)).L_細属性, S_箱(N_選箱A(2)).nL, S_箱(N_選箱A(2)).L_細属性, bk_chk, False)
+                                                Call ReUesd_細属性(S_箱(N_選箱A(1)).nL, S_箱(N_選箱A(1)).L_細属性, S_箱(N_選箱A(2)).nL, S_箱(N_選箱A(2)).L_細属性, i関係タイプ, False)
                                                 Call ReUesd_継承(N_選箱A(1), N_選箱A(2), 11)
                                             End If
 

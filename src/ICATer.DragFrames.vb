@@ -363,7 +363,7 @@ Partial Public Class ICATer
         Dim xx As Long, XY As Long
         Dim xXx As Long, xXY As Long, xXe As Long, xYe As Long
         Dim bX As Boolean, bY As Boolean, bY2 As Boolean
-        Dim nobox As Integer, ipoint As Long
+        Dim i次node As Integer, ipoint As Long
         get_線分(S_選Node, xs, ys, xe, ye, L_選線)
         exchg(xs, xe, bX)
         exchg(ys, ye, bY)
@@ -427,23 +427,23 @@ Partial Public Class ICATer
                             ' the next node, unless bchk_線移動NG refuses, in which case it is
                             ' clamped to the start. Within 4 it is only clamped.
                             If XY + id_変Y + 4 < xXY Then    '枠外に移動
-                                nobox = iget_次ノード(S_関係(L_選関係).Node, .inode, bY2, ipoint)
-                                If bchk_線移動NG(.inode, nobox) Then
+                                i次node = iget_次ノード(S_関係(L_選関係).Node, .inode, bY2, ipoint)
+                                If bchk_線移動NG(.inode, i次node) Then
                                     id_変Y = xXY - XY
                                 Else
                                     id_変Y = -.i長     '同じ辺の外へ
-                                    mv_線足(S_関係(L_選関係), nobox, 1, ipoint)
+                                    mv_線足(S_関係(L_選関係), i次node, 1, ipoint)
                                     reset_ノード02足隣辺移動(L_選関係, L_選箱)
                                 End If
 
                             ElseIf XY + id_変Y < xXY Then    '始点を含む
                                 id_変Y = xXY - XY
                             ElseIf XY + id_変Y - 4 > xYe Then    '終点越え
-                                nobox = iget_次ノード(S_関係(L_選関係).Node, .inode, Not bY2, ipoint)
-                                If bchk_線移動NG(.inode, nobox) Then
+                                i次node = iget_次ノード(S_関係(L_選関係).Node, .inode, Not bY2, ipoint)
+                                If bchk_線移動NG(.inode, i次node) Then
                                     id_変Y = xYe - XY
                                 Else
-                                    mv_線足(S_関係(L_選関係), nobox, 3, ipoint)
+                                    mv_線足(S_関係(L_選関係), i次node, 3, ipoint)
                                     reset_ノード02足隣辺移動(L_選関係, L_選箱)
                                 End If
 
@@ -454,22 +454,22 @@ Partial Public Class ICATer
                             End If
                         Case 1, 3      '
                             If xx + id_変X + 4 < xXx Then    '枠外に移動
-                                nobox = iget_次ノード(S_関係(L_選関係).Node, .inode, bX, ipoint)
-                                If bchk_線移動NG(.inode, nobox) Then
+                                i次node = iget_次ノード(S_関係(L_選関係).Node, .inode, bX, ipoint)
+                                If bchk_線移動NG(.inode, i次node) Then
                                     id_変X = xXx - xx
                                 Else
-                                    mv_線足(S_関係(L_選関係), nobox, 2, ipoint)
+                                    mv_線足(S_関係(L_選関係), i次node, 2, ipoint)
                                     reset_ノード02足隣辺移動(L_選関係, L_選箱)
                                 End If
 
                             ElseIf xx + id_変X < xXx Then    '始点を含む
                                 id_変X = xXx - xx
                             ElseIf xx + id_変X - 4 > xXe Then    '終点越え
-                                nobox = iget_次ノード(S_関係(L_選関係).Node, .inode, Not bX, ipoint)
-                                If bchk_線移動NG(.inode, nobox) Then
+                                i次node = iget_次ノード(S_関係(L_選関係).Node, .inode, Not bX, ipoint)
+                                If bchk_線移動NG(.inode, i次node) Then
                                     id_変X = xXe - xx
                                 Else
-                                    mv_線足(S_関係(L_選関係), nobox, 0, ipoint)
+                                    mv_線足(S_関係(L_選関係), i次node, 0, ipoint)
                                     reset_ノード02足隣辺移動(L_選関係, L_選箱)
                                 End If
 

@@ -237,7 +237,7 @@ Partial Public Class ICATer
         'i隣方向は追加したノードの方向 なければ遠点方向
         Dim i起点 As Integer
         Dim i終点 As Integer
-        Dim itrue_endt As Integer
+        Dim i点 As Integer
         Dim i方向 As Integer
         Dim i辺方向 As Integer
         Dim i遠辺方向 As Integer
@@ -316,14 +316,14 @@ Partial Public Class ICATer
         End If
         '隣点変更
         '指定nd範囲の移動
-        For itrue_endt = i起点 To i終点
+        For i点 = i起点 To i終点
             ' Only used points of the same box as the edge node (0 or 14) in the range follow the
             ' move.
-            If Node(i辺方向).Nobox = Node(itrue_endt).Nobox And Node(itrue_endt).i点区分 <> 0 Then
-                Node(itrue_endt).lP(0) -= idX
-                Node(itrue_endt).lP(1) -= idY
+            If Node(i辺方向).Nobox = Node(i点).Nobox And Node(i点).i点区分 <> 0 Then
+                Node(i点).lP(0) -= idX
+                Node(i点).lP(1) -= idY
             End If
-        Next itrue_endt
+        Next i点
     End Sub
     '仕様：i先後移動辺の足隣の線を移動する
     '未使nd数の考慮までも
@@ -334,7 +334,7 @@ Partial Public Class ICATer
         'i隣方向は追加したノードの方向 なければ遠点方向
         Dim i起点 As Integer
         Dim i終点 As Integer
-        Dim itrue_endt As Integer
+        Dim i点 As Integer
         Dim i方向 As Integer
         Dim i辺方向 As Integer
         If i先後 = 0 Or i先後 = 2 Then
@@ -374,12 +374,12 @@ Partial Public Class ICATer
             Node(i隣点).lP(0) += id_変X * i_足方向(i方向, 4)
             Node(i隣点).lP(1) += id_変Y * i_足方向(i方向, 5)
         End If
-        For itrue_endt = i起点 To i終点
-            If Node(i辺方向).Nobox = Node(itrue_endt).Nobox And Node(itrue_endt).i点区分 <> 0 Then
-                Node(itrue_endt).lP(0) -= id_変X
-                Node(itrue_endt).lP(1) -= id_変Y
+        For i点 = i起点 To i終点
+            If Node(i辺方向).Nobox = Node(i点).Nobox And Node(i点).i点区分 <> 0 Then
+                Node(i点).lP(0) -= id_変X
+                Node(i点).lP(1) -= id_変Y
             End If
-        Next itrue_endt
+        Next i点
     End Sub
     Private Sub reset_ノード02箱移動chk(ByRef i関係 As S関係, ByVal i先後 As Integer, ByVal jp As Integer)
 
@@ -392,7 +392,7 @@ Partial Public Class ICATer
 
     End Sub
     Private Sub reset_ノード03箱移動(ByRef i関係 As S関係, ByVal i先後 As Integer)
-        Dim itrue_endt As Integer
+        Dim i点 As Integer
         Dim i起点 As Integer
         Dim i終点 As Integer
         Dim ia As Integer
@@ -420,7 +420,7 @@ Partial Public Class ICATer
             Else
                 i遠点AB = 7
             End If
-            itrue_endt = 2
+            i点 = 2
             ia = i遠点AB
             ib = i遠点AB + 1
             i起点 = i遠点AB + 2
@@ -436,7 +436,7 @@ Partial Public Class ICATer
             Else
                 i開始 = 7
             End If
-            itrue_endt = i開始
+            i点 = i開始
             ia = 12
             ib = i開始 - 1
             i起点 = 2
@@ -455,12 +455,12 @@ Partial Public Class ICATer
         If i関係.Node(i遠点AB).i点区分 = 0 Then
             add_ノード(i関係.Node, i関係.i箱情報, i先後, i遠点AB)
         End If
-        For itrue_endt = itrue_endt To ia
-            If i関係.Node(itrue_endt).i点区分 <> 0 And Nobox = i関係.Node(itrue_endt).Nobox Then
-                i関係.Node(itrue_endt).lP(0) += id_変X
-                i関係.Node(itrue_endt).lP(1) += id_変Y
+        For i点 = i点 To ia
+            If i関係.Node(i点).i点区分 <> 0 And Nobox = i関係.Node(i点).Nobox Then
+                i関係.Node(i点).lP(0) += id_変X
+                i関係.Node(i点).lP(1) += id_変Y
             End If
-        Next itrue_endt
+        Next i点
         If i関係.Node(i辺端).Nobox = i関係.Node(ib).Nobox Then
 
             i関係.Node(ib).lP(0) -= id_変X * i_足方向(i辺方向, 4)
@@ -469,20 +469,20 @@ Partial Public Class ICATer
             i関係.Node(ib).lP(0) += id_変X * i_足方向(i辺方向, 5)
             i関係.Node(ib).lP(1) += id_変Y * i_足方向(i辺方向, 4)
         End If
-        For itrue_endt = i起点 To i終点
-            If i関係.Node(i辺端).Nobox = i関係.Node(itrue_endt).Nobox And i関係.Node(itrue_endt).i点区分 <> 0 Then
-                i関係.Node(itrue_endt).lP(0) -= id_変X
-                i関係.Node(itrue_endt).lP(1) -= id_変Y
+        For i点 = i起点 To i終点
+            If i関係.Node(i辺端).Nobox = i関係.Node(i点).Nobox And i関係.Node(i点).i点区分 <> 0 Then
+                i関係.Node(i点).lP(0) -= id_変X
+                i関係.Node(i点).lP(1) -= id_変Y
             End If
-        Next itrue_endt
+        Next i点
 
         ' Branch legs belonging to the moved box are shifted the same way in sNode.
-        For itrue_endt = 2 To 14
-            If Nobox = i関係.sNode(itrue_endt).Nobox And i関係.sNode(itrue_endt).i点区分 <> 0 Then
-                i関係.sNode(itrue_endt).lP(0) += id_変X
-                i関係.sNode(itrue_endt).lP(1) += id_変Y
+        For i点 = 2 To 14
+            If Nobox = i関係.sNode(i点).Nobox And i関係.sNode(i点).i点区分 <> 0 Then
+                i関係.sNode(i点).lP(0) += id_変X
+                i関係.sNode(i点).lP(1) += id_変Y
             End If
-        Next itrue_endt
+        Next i点
     End Sub
     ''' <summary>
     ''' Steps +1 when bexc is True, otherwise -1, and skips unused points. A used point must exist

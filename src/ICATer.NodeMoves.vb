@@ -239,7 +239,7 @@ Partial Public Class ICATer
         Dim i終点 As Integer
         Dim i点 As Integer
         Dim i方向 As Integer
-        Dim i辺方向 As Integer
+        Dim i辺端 As Integer
         Dim i遠辺方向 As Integer
         Dim i追加点数 As Integer = 0
         Dim i新nd As Integer
@@ -262,7 +262,7 @@ Partial Public Class ICATer
             End If
             i起点 = i隣点 + 1
             i終点 = 12
-            i辺方向 = 0
+            i辺端 = 0
         Else
             i方向 = iget_線方向(Node, 14)
             i隣点 = 14 - (i箱情報(i先後).n未使nd + 1)
@@ -277,7 +277,7 @@ Partial Public Class ICATer
             End If
             i起点 = 2
             i終点 = i隣点 - 1
-            i辺方向 = 14
+            i辺端 = 14
         End If
 
         '追加point移動
@@ -303,7 +303,7 @@ Partial Public Class ICATer
         ' With nothing added, the neighbour moves along the far-side direction. The sign depends
         ' on whether it belongs to the same box as the edge node.
         If i追加点数 = 0 Then
-            If Node(i辺方向).Nobox = Node(i隣点).Nobox Then
+            If Node(i辺端).Nobox = Node(i隣点).Nobox Then
                 Node(i隣点).lP(0) -= idX * i_足方向(i遠辺方向, 5)
                 Node(i隣点).lP(1) -= idY * i_足方向(i遠辺方向, 4)
             Else
@@ -319,7 +319,7 @@ Partial Public Class ICATer
         For i点 = i起点 To i終点
             ' Only used points of the same box as the edge node (0 or 14) in the range follow the
             ' move.
-            If Node(i辺方向).Nobox = Node(i点).Nobox And Node(i点).i点区分 <> 0 Then
+            If Node(i辺端).Nobox = Node(i点).Nobox And Node(i点).i点区分 <> 0 Then
                 Node(i点).lP(0) -= idX
                 Node(i点).lP(1) -= idY
             End If
@@ -336,19 +336,19 @@ Partial Public Class ICATer
         Dim i終点 As Integer
         Dim i点 As Integer
         Dim i方向 As Integer
-        Dim i辺方向 As Integer
+        Dim i辺端 As Integer
         If i先後 = 0 Or i先後 = 2 Then
             i隣点 = i箱情報(i先後).n未使nd + 2
             i起点 = i隣点 + 1
             i終点 = 12
             i方向 = iget_線方向(Node, i隣点)
-            i辺方向 = 0
+            i辺端 = 0
         Else
             i隣点 = 14 - (i箱情報(i先後).n未使nd + 1)
             i起点 = 2
             i終点 = i隣点 - 1
             i方向 = iget_線方向(Node, 13)
-            i辺方向 = 14
+            i辺端 = 14
         End If
         ' Without a middle corner, the direction is rotated a quarter turn, the same as
         ' iget_方向90度回転.
@@ -367,7 +367,7 @@ Partial Public Class ICATer
         If Node(i隣点).i点区分 = 0 Then
             add_ノード(Node, i箱情報, i先後, i隣点)
         End If
-        If Node(i辺方向).Nobox = Node(i隣点).Nobox Then
+        If Node(i辺端).Nobox = Node(i隣点).Nobox Then
             Node(i隣点).lP(0) -= id_変X * i_足方向(i方向, 5)
             Node(i隣点).lP(1) -= id_変Y * i_足方向(i方向, 4)
         Else
@@ -375,7 +375,7 @@ Partial Public Class ICATer
             Node(i隣点).lP(1) += id_変Y * i_足方向(i方向, 5)
         End If
         For i点 = i起点 To i終点
-            If Node(i辺方向).Nobox = Node(i点).Nobox And Node(i点).i点区分 <> 0 Then
+            If Node(i辺端).Nobox = Node(i点).Nobox And Node(i点).i点区分 <> 0 Then
                 Node(i点).lP(0) -= id_変X
                 Node(i点).lP(1) -= id_変Y
             End If

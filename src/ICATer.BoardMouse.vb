@@ -847,8 +847,6 @@ Partial Public Class ICATer
     End Sub
 
     Private Sub Draw_座標()
-        Dim A As Pen
-        A = New Pen(Color.Black, 1)
 
         Picture箱.Refresh()
 

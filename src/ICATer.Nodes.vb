@@ -5,7 +5,7 @@ Partial Public Class ICATer
     Private Sub reset_極めノード(ByRef i関係 As S関係, ByRef node() As Sノード, ByVal i先後 As Integer)
         Dim lPs(1), lPe(1) As Long
         Dim ips(1), ipe(1), ip(1) As Integer
-        Dim ipra, ipre, ixy, iPage, jPage, iWay, ib, jpra, jpre, i仮点数 As Integer
+        Dim ipra, ipre, iPage, jPage, iWay, ib, jpra, jpre, i仮点数 As Integer
         Dim NodeA(14), NodeA仮(14) As Sノード
         Dim lpa(1), l_Inc(1) As Long
         Dim bok As Boolean
@@ -23,10 +23,9 @@ Partial Public Class ICATer
             set_仮ノード(NodeA仮, NodeA(0).lP, NodeA(0).Nobox)
             set_仮ノード(NodeA仮, NodeA(1).lP, NodeA(1).Nobox)
             set_仮ノード(NodeA仮, l_Inc, NodeA(1).Nobox)
-            ixy = i仮点数 - 1
             ' Walks back from the box end to the first segment that crosses a page or belongs to
             ' another box; that segment's crossing becomes lpa.
-            For ib = ixy To 1 Step -1
+            For ib = i仮点数 - 1 To 1 Step -1
                 If iget_2Pページ(NodeA(ib).lP, NodeA(ib - 1).lP, ips, ipe, ip) > 0 Or NodeA(ib - 1).Nobox <> NodeA(i仮点数 - 1).Nobox Then
                     If ib = i仮点数 - 1 Then ' 当該箱の手前の角
                         ipra = ib
@@ -159,7 +158,7 @@ Partial Public Class ICATer
     End Function
     Private Function iget_2Pページ(ByVal iPs() As Long, ByVal iPe() As Long, ByRef iページ() As Integer, _
                                      ByRef iページabsS() As Integer, ByRef iページabsE() As Integer) As Integer
-        Dim i, s(1) As Integer
+        Dim i As Integer
         iget_ページ(iPs, iページabsS)
         iget_ページ(iPe, iページabsE)
         iget_2Pページ = 0
@@ -335,7 +334,7 @@ Partial Public Class ICATer
         End If
     End Sub
     Private Sub chk_直線足(ByRef i箱情報 As S箱情報, ByVal i辺 As Integer, ByVal ixy As Long, ByRef i長 As Integer)
-        Dim ixy2, i As Integer
+        Dim ixy2 As Integer
         i長 = -1
         Select Case i辺
             ' Legs on sides 0 and 2 slide along y; the others slide along x.

@@ -307,13 +307,13 @@ Partial Public Class ICATer
     End Sub
     Private Sub create_ノード(ByRef Node() As Sノード)
         ' Leaves end nodes 0 and 14 untouched, since they hold the legs.
-        For cnt5 As Integer = 1 To 13
-            clear_ノード(Node(cnt5))
+        For i As Integer = 1 To 13
+            clear_ノード(Node(i))
         Next
     End Sub
     Private Sub create_ノードALL(ByRef Node() As Sノード)
-        For cnt5 As Integer = 0 To 14
-            clear_ノード(Node(cnt5))
+        For i As Integer = 0 To 14
+            clear_ノード(Node(i))
         Next
     End Sub
     '始点足
@@ -433,7 +433,7 @@ Partial Public Class ICATer
         Dim bexc As Boolean
         'Wala 最適位置を求める面倒はパス。
         get_線分(S_関係(i関係).sNode, ixs, iys, ixe, iye, L選線)
-        Dim ipage As Integer
+        Dim i辺 As Integer
         Dim id二乗 As Long = -1
         With S_箱(S_関係(i関係).i箱情報(2).Nobox)
             If ixs = ixe Then
@@ -442,14 +442,14 @@ Partial Public Class ICATer
                 If ixs < .lP(0) Or .lP(0) + .i幅高(0) < ixs Then
                     Exit Sub
                 End If
-                ipage = 1
+                i辺 = 1
                 i足長 = ixs - .lP(0)
                 xin = ixs
             Else
                 If iys < .lP(1) Or .lP(1) + .i幅高(1) < iys Then
                     Exit Sub
                 End If
-                ipage = 0
+                i辺 = 0
                 i足長 = iys - .lP(1)
                 yin = iys
             End If
@@ -512,11 +512,11 @@ Partial Public Class ICATer
                     (S_箱(S_関係(i関係).i箱情報(2).Nobox).lP(1) + S_箱(S_関係(i関係).i箱情報(2).Nobox).i幅高(1) / 2), _
                     xin, yin, xin2, yin2)
 
-            If ipage = 1 Then
+            If i辺 = 1 Then
                 ' d_45 splits the direction into 45-degree sectors. The leg on box 3 leaves from
                 ' the side opposite box 2's leg: 1 pairs with 3, 0 with 2.
                 If d_45 < yin2 Then
-                    ipage = 3
+                    i辺 = 3
                     ipra = 1
                 Else
                     ipra = 3
@@ -527,7 +527,7 @@ Partial Public Class ICATer
                 If d_45 < xin2 Then
                     ipra = 2
                 Else
-                    ipage = 2
+                    i辺 = 2
                     ipra = 0
                 End If
                 exchg(iy, iy2, bexc)
@@ -535,7 +535,7 @@ Partial Public Class ICATer
             End If
             S_関係(i関係).i箱情報(3).i辺 = ipra
 
-            set_足辺長(S_関係(i関係).i箱情報(2), ipage, i足長)
+            set_足辺長(S_関係(i関係).i箱情報(2), i辺, i足長)
             ' The flag on the old node must be cleared before inode is overwritten, so that only
             ' one node carries b新箱.
             S_関係(i関係).Node(S_関係(i関係).i箱情報(3).inode).b新箱 = False

@@ -27,7 +27,7 @@ Partial Public Class ICATer
         Dim oty As Long
         For i = 0 To n_関係
             If S_関係(i).b有効 Then
-                If S_関係(i).i関係タイプ = 11 And S_関係(i).i箱情報(0).Nobox = nobox Then
+                If S_関係(i).i関係タイプ = E関係.e_従属 And S_関係(i).i箱情報(0).Nobox = nobox Then
                     Select Case S_関係(i).i箱情報(0).i辺
                         ' Side 1 places the text 20 above the end point. Side 2 places it to the
                         ' left, offset by its measured width plus 4.
@@ -63,7 +63,7 @@ Partial Public Class ICATer
         Dim oty As Long
         For i = 0 To n_関係
             If S_関係(i).b有効 Then
-                If S_関係(i).i関係タイプ = 11 And S_関係(i).i箱情報(0).Nobox = nobox Then
+                If S_関係(i).i関係タイプ = E関係.e_従属 And S_関係(i).i箱情報(0).Nobox = nobox Then
                     Select Case S_関係(i).i箱情報(0).i辺
                         Case 1
                             ics = 4

@@ -48,7 +48,7 @@ Partial Public Class ICATer
 			' relation on box 0 move every subset relation sharing that box.
 			If L_選線 = 1 Or L_選線 = 14 Then
 				If L_選箱 = 0 Then
-					If .i関係タイプ = 11 Then
+					If .i関係タイプ = E関係.e_従属 Then
 						mv_サブセット足線(.i箱情報(0).Nobox)
 					Else
 						mv_足線(.Node, .i箱情報)
@@ -62,7 +62,7 @@ Partial Public Class ICATer
 				' l剰 and l商 are reused here as outputs of iget_サブセット基準 (the base segment's start X
 				' and Y). They no longer hold the grid values. The subset branch applies only when
 				' the dragged segment is that base segment of a type 11 relation.
-				If iget_サブセット基準(.Node, l剰, l商, l終点X, l終点Y) = L_選線 And .i関係タイプ = 11 Then
+				If iget_サブセット基準(.Node, l剰, l商, l終点X, l終点Y) = L_選線 And .i関係タイプ = E関係.e_従属 Then
 					If (1 < L_選線) And (L_選線 <= 7) Then
 						mv_前線(.Node, .sNode, .i箱情報)
 					Else
@@ -198,7 +198,7 @@ Partial Public Class ICATer
 			For i = 0 To n_関係
 				With .S_関係(i)
 					If .b有効 = True Then
-						If .i箱情報(0).Nobox = NoBox And .b有効 = True And .i関係タイプ = 11 Then
+						If .i箱情報(0).Nobox = NoBox And .b有効 = True And .i関係タイプ = E関係.e_従属 Then
 							mv_足線(.Node, .i箱情報)
 						End If
 					End If
@@ -219,7 +219,7 @@ Partial Public Class ICATer
 				If i <> k基準 Then
 					With .S_関係(i)
 						If .b有効 = True Then
-							If .i箱情報(0).Nobox = NoBox And .b有効 = True And .i関係タイプ = 11 Then
+							If .i箱情報(0).Nobox = NoBox And .b有効 = True And .i関係タイプ = E関係.e_従属 Then
 
 								' This overwrites the form-level L_選線, id_変X and id_変Y for each
 								' sibling relation. Callers must not rely on them after this loop.
@@ -250,7 +250,7 @@ Partial Public Class ICATer
             For i = 0 To n_関係
                 With .S_関係(i)
                     If .b有効 = True Then
-						If .i箱情報(0).Nobox = NoBox And .b有効 = True And .i関係タイプ = 11 Then
+						If .i箱情報(0).Nobox = NoBox And .b有効 = True And .i関係タイプ = E関係.e_従属 Then
 							mv_足線(.Node, .i箱情報)
 						End If
 					End If
@@ -394,7 +394,7 @@ Partial Public Class ICATer
                     If .S_関係(i).b有効 = True Then
 
                         Select Case .S_関係(i).i関係タイプ
-                            Case 11
+                            Case E関係.e_従属
                                 If .S_関係(i).i箱情報(1).Nobox = nobox Then
                                     i関係 = i
                                     Exit For

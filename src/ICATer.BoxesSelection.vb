@@ -477,7 +477,7 @@ Partial Public Class ICATer
                 End With
             Next i
             ' Mode 9 is set whenever boxes exist, even if none is valid.
-            i_Comモード = 9
+            i_Comモード = Ｎ操作モード.Ｎ選択
         End If
     End Sub
     Private Sub get_メモALL()
@@ -491,7 +491,7 @@ Partial Public Class ICATer
                     End If
                 End With
             Next i
-            i_Comモード = 9
+            i_Comモード = Ｎ操作モード.Ｎ選択
         End If
     End Sub
     Private Sub get_範囲内図形()
@@ -726,7 +726,7 @@ Partial Public Class ICATer
     Private Sub upd_属性()
         Dim bChge As Boolean
         bChge = False
-        If i_Comモード = 15 Then
+        If i_Comモード = j_属性修 Then
             '   プロパティ名処理
             If i_属 > -1 Then
                 ' Edits apply to the most recently selected box. Mode 15 renames an item and mode
@@ -741,7 +741,7 @@ Partial Public Class ICATer
                     End If
                 End With
             End If
-        ElseIf i_Comモード = 14 Then
+        ElseIf i_Comモード = j_箱名修 Then
             '   箱名処理
             If S_箱(N_選箱A(N_選箱A(0))).cBox名 <> Me.Text名称入力.Text Then
                 S_箱(N_選箱A(N_選箱A(0))).cBox名 = Me.Text名称入力.Text

@@ -325,7 +325,7 @@ Partial Public Class ICATer
         id_変幅 = 0
         id_変高 = 0
         If N_選箱A(0) > 1 Then
-            i_Comモード = 9
+            i_Comモード = Ｎ操作モード.Ｎ選択
             Picture箱.Refresh()
         End If
     End Sub
@@ -587,7 +587,7 @@ Partial Public Class ICATer
             Case 8 To 10, 22, 25, 29
                 Draw_枠影(e)
                 Draw_メモ影(e)
-            Case 23
+            Case j_clik線
                 Draw_線影(e)
             Case 24
                 Draw_属性()

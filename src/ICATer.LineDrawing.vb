@@ -96,7 +96,7 @@ Partial Public Class ICATer
         Dim sPen As Pen
         Dim sFont As Font
         Dim fFont As Font
-        Dim hPen As SolidBrush
+        Dim brush対応表 As SolidBrush
         Dim hBrush As SolidBrush
 
 
@@ -115,7 +115,7 @@ Partial Public Class ICATer
                     sPen = pen_線
                     sFont = Font_Box
                     fFont = Font_Box名
-                    hPen = Brush_対応表
+                    brush対応表 = Brush_対応表
                     If ICATer_SYSTEM And 16 Then
                         hBrush = Brush_Box白黒
                     Else
@@ -139,7 +139,7 @@ Partial Public Class ICATer
                                 sFont = Font_Box
                                 fFont = Font_Box名
                                 hBrush = Brush_Box白黒
-                                hPen = Brush_対応表
+                                brush対応表 = Brush_対応表
                             Else
                                 bBrush = New SolidBrush(Drawing.Color.Ivory)
                                 sPen = pen_非強調線
@@ -147,7 +147,7 @@ Partial Public Class ICATer
                                 sFont = Font_非強調
                                 fFont = Font_非強調
                                 hBrush = Brush_非強調
-                                hPen = Brush_非強調
+                                brush対応表 = Brush_非強調
                             End If
                         End If
 
@@ -166,14 +166,14 @@ Partial Public Class ICATer
                     e.Graphics.DrawLine(sPen, l_P印刷X(.lP(0)) + .iV, l_P印刷Y(.lP(1)) + .ih, l_P印刷X(.lP(0)) + .iV, l_P印刷Y(.lP(1)) + .i幅高(1))
                     ' Type 3 boxes printed in colour use Brush_対応表 for their text.
                     If .iタイプ = 3 And S_印刷.b白黒 = False Then
-                        Re印刷_項目名(S_箱(NoBox), sFont, hPen, e)
+                        Re印刷_項目名(S_箱(NoBox), sFont, brush対応表, e)
                     Else
                         Re印刷_項目名(S_箱(NoBox), sFont, hBrush, e)
                     End If
 
                 End If
                 If .iタイプ = 3 And S_印刷.b白黒 = False Then
-                    Re印刷_Entity名(S_箱(NoBox), Font_印刷Box名, hPen, e)
+                    Re印刷_Entity名(S_箱(NoBox), Font_印刷Box名, brush対応表, e)
                 Else
                     Re印刷_Entity名(S_箱(NoBox), Font_印刷Box名, hBrush, e)
                 End If

@@ -340,7 +340,7 @@ Partial Public Class ICATer
 		End If
 	End Sub
 	Private Sub move_細属性(ByRef 細属性() As S細属性, ByVal n As Integer, ByVal ix As Integer, ByVal jx As Integer)
-		Dim i As Integer, k As Integer, dir As Integer
+		Dim i As Integer, dir As Integer
 		Dim w細属性 As S細属性
 		' A negative jx means move to the last position.
 		If jx < 0 Then jx = n - 1
@@ -418,9 +418,7 @@ Partial Public Class ICATer
 		clear_箱()
 	End Sub
 	Private Sub delete_箱(ByVal nobox As Integer)
-		Dim j As Integer
 		Dim i As Integer
-		Dim idx As Integer
 		Dim nobox1 As Integer
 
 		' delete_関係 marks each relation invalid before any recursive delete_箱, so the recursion

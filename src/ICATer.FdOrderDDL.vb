@@ -10,7 +10,6 @@ Partial Public Class ICATer
 
     Private Sub get_イベントALL(ByRef i選E() As Integer)
         Dim i, j() As Integer
-        Dim k As Integer
         Dim b済(n_箱) As Boolean
 
         clear_選(i選E)
@@ -193,12 +192,9 @@ Partial Public Class ICATer
     End Sub
 
     Private Sub Psm_DDLCSV_Clicked(sender As Object, e As EventArgs)
-        Dim prgstBARを使う As Boolean
         Dim bf, bfdrop As Sbuf
         Dim cDDLname, cdropname As String
-        Dim j, n As Integer
-        Dim dtStart, dtEnd As System.DateTime
-        Dim sItem() As String                          '項目stringバッファー初期値
+        Dim dtStart As System.DateTime
         Dim nFile As Integer
         Dim bik As Boolean
 
@@ -255,7 +251,6 @@ Partial Public Class ICATer
     End Sub
     Private Sub create_Rlist(ByRef cname As String)
         Dim bf As Sbuf
-        Dim sItem() As String
         Dim nFile As Integer
         Dim Rtyp As Integer
         init_buf(bf)
@@ -422,7 +417,7 @@ Partial Public Class ICATer
 
     End Sub
     Private Sub create_DDL_参照(ByRef csvbuf As Sbuf, nobox As Integer, ByRef nk As Integer)
-        Dim i, j, nf, nt As Integer
+        Dim i, j, nf As Integer
         Dim a参照f() As Boolean
         Dim a参照t() As Boolean
         Dim i選F() As Integer
@@ -802,9 +797,8 @@ Partial Public Class ICATer
 
     End Sub
     Private Sub chk_atr_ref(ByRef b参照ck() As Boolean, w細属性() As S細属性, nLR As Integer, w細属性t() As S細属性, nLRt As Integer, ByRef i選項(,) As Integer, nobox As Integer, iLR As Integer)
-        Dim i, j, k As Integer
+        Dim i, j As Integer
         Dim b As Boolean
-        Dim a参照() As Integer
 
         For i = 0 To nLR - 1
             ' Only unique-key columns are checked. A column is flagged when no parent column with

@@ -108,17 +108,17 @@ Partial Public Class ICATer
 	Private Sub ReUesd_継承(ByVal nobox0 As Integer, ByVal nobox1 As Integer, ByVal iタイプ As Integer)
 		Dim j As Integer
 		Select Case iタイプ
-			Case 11
+			Case E関係.e_従属
 				For j = 0 To n_関係
 					If S_関係(j).b有効 Then
-						If S_関係(j).i箱情報(0).Nobox = nobox1 And S_関係(j).i関係タイプ = 11 Then
+						If S_関係(j).i箱情報(0).Nobox = nobox1 And S_関係(j).i関係タイプ = E関係.e_従属 Then
 							' Recurses down the chain of type 11 relations and copies nobox0's
 							' attributes into every child. The descent stops at children of type 0
 							' or 2.
 							Select Case S_箱(S_関係(j).i箱情報(1).Nobox).iタイプ
 								Case 0, 2
 								Case Else
-									ReUesd_細属性(S_箱(nobox0).nL, S_箱(nobox0).L_細属性, S_箱(S_関係(j).i箱情報(1).Nobox).nL, S_箱(S_関係(j).i箱情報(1).Nobox).L_細属性, 11, True)
+									ReUesd_細属性(S_箱(nobox0).nL, S_箱(nobox0).L_細属性, S_箱(S_関係(j).i箱情報(1).Nobox).nL, S_箱(S_関係(j).i箱情報(1).Nobox).L_細属性, E関係.e_従属, True)
 									ReUesd_継承(nobox0, S_関係(j).i箱情報(1).Nobox, S_関係(j).i関係タイプ)
 							End Select
 						End If
@@ -154,7 +154,7 @@ Partial Public Class ICATer
 
 		j = nf - 1
 		For i = 0 To j
-			If bAll Or f細属性(i).iUix > 0 Or 11 = iタイプ Then
+			If bAll Or f細属性(i).iUix > 0 Or E関係.e_従属 = iタイプ Then
 				ReDim Preserve t細属性(nt)
 				t細属性(nt).No属性 = f細属性(i).No属性
 				t細属性(nt).c物理名称 = f細属性(i).c物理名称
@@ -261,7 +261,7 @@ Partial Public Class ICATer
 								' Returns False as soon as the number is already a category 0
 								' attribute of a valid type 0 or 1 box, and True when it is not
 								' found.
-								If .L_細属性(j).i属性区分 = 0 And .L_細属性(j).No属性 = No属性 Then bchk_IDダブり = False : Exit Function
+								If .L_細属性(j).i属性区分 = ic_ID And .L_細属性(j).No属性 = No属性 Then bchk_IDダブり = False : Exit Function
 							Next j
 						Case Else
 					End Select

@@ -786,9 +786,9 @@ Lb_found:
         i = MsgBox(c項目msg, MsgBoxStyle.YesNoCancel)
 
         If i = vbYes Then
-            i拡張属性 = &H22 ''ic_複写
+            i拡張属性 = ic_複写
         ElseIf i = vbNo Then
-            i拡張属性 = &H21 ''ic_導出
+            i拡張属性 = ic_導出
         Else
             i拡張属性 = &H20
         End If

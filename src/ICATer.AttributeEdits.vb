@@ -449,13 +449,11 @@ Partial Public Class ICATer
 	''' box 1 and returns -1.
 	''' </summary>
 	Private Sub delete_関係(ByRef w関係 As S関係, ByRef nobox As Integer)
-		Dim i As Integer
 		Select Case w関係.i関係タイプ
 			Case 2, 3
 				nobox = w関係.i箱情報(2).Nobox
 			Case 11
-				i = S_箱(w関係.i箱情報(0).Nobox).iタイプ
-				Select Case i
+				Select Case S_箱(w関係.i箱情報(0).Nobox).iタイプ
 					Case 2, 3
 						nobox = w関係.i箱情報(1).Nobox
 					Case Else

@@ -563,7 +563,6 @@ L_err:
                 If li > -1 Then
                     Dim Lall(li) As S細属性
                     Dim Sx(li) As Point
-                    Dim ipt As Integer
 
                     ' L attributes fill positions 0 to nL-1 and R attributes follow them.
                     Call Copy_細属性a(.L_細属性, Lall, .nL, 0)
@@ -588,8 +587,7 @@ L_err:
                     add_buf_csv(cbuf, "'データ項目名------------,物理名--------------,形式------,NULL------,index,備考----------" &
                                 vbCrLf)
                     For i As Integer = 0 To li
-                        ipt = Sx(i).X
-                        Call set_FD_atr(cbuf, Lall(ipt))
+                        Call set_FD_atr(cbuf, Lall(Sx(i).X))
                     Next
                 End If
 

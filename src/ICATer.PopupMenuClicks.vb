@@ -628,7 +628,7 @@ Lb_found:
             Dim w_s As Long
             w_s = S_箱(N_選箱A(1)).i幅高(ip幅高)
             For i = 2 To N_選箱A(0)
-                w_s = Math.Max(w_s, CLng(S_箱(N_選箱A(i)).i幅高(ip幅高)))
+                w_s = Math.Max(w_s, S_箱(N_選箱A(i)).i幅高(ip幅高))
             Next
             For i = 1 To N_選箱A(0)
                 If S_箱(N_選箱A(i)).i幅高(ip幅高) <> w_s Then

@@ -101,16 +101,16 @@ Partial Public Class ICATer
 
             If irc = True Then
                 Dim new_atid As Integer = csv_data(ir_Atid, irec)
-                Dim new_size As Integer
+                Dim new_uix As Integer
                 ' An empty UniqueIndex cell is taken as 0, which set_FD_atr later treats as "no
                 ' index".
                 If csv_data(ir_Uiid, irec) = "" Then
-                    new_size = 0
+                    new_uix = 0
                 Else
-                    new_size = csv_data(ir_Uiid, irec)
+                    new_uix = csv_data(ir_Uiid, irec)
                 End If
                 Dim ierr As Integer
-                reset_物理細属性(new_bxid, cntrec, new_atid, csv_data(ir_物id, irec), csv_data(ir_Dmid, irec), new_size,
+                reset_物理細属性(new_bxid, cntrec, new_atid, csv_data(ir_物id, irec), csv_data(ir_Dmid, irec), new_uix,
                                  csv_data(ir_Nuid, irec), ierr)
                 If ierr = 1 Then
                     MsgBox(nエラー件数 & " TMDと入力データエラーです" & vbCrLf &
@@ -130,7 +130,7 @@ Partial Public Class ICATer
 
     Private Sub set_物理_共通(ir_org As Integer, nRec As Integer, csv_data(,) As String)
         Dim ir_Atid As Integer
-        Dim ir_Nuid As Integer
+        Dim ir_名id As Integer
         Dim ir_サイズ As Integer
         Dim ir_少数 As Integer
         Dim ir_ドメ As Integer
@@ -151,7 +151,7 @@ Partial Public Class ICATer
                     ir_Atid = ibase
                     ir_sta = ir_sta + 8
                 Case c_Atr_NM
-                    ir_Nuid = ibase
+                    ir_名id = ibase
                     ir_sta = ir_sta + 16
                 Case c_ドメイン
                     ir_ドメ = ibase
@@ -164,16 +164,16 @@ Partial Public Class ICATer
             Exit Sub
         End If
 
-        For ibase As Integer = ir_org + 2 To nRec - 1 ' データ
-            Dim new_atid As Integer = csv_data(ir_Atid, ibase)
+        For irec As Integer = ir_org + 2 To nRec - 1 ' データ
+            Dim new_atid As Integer = csv_data(ir_Atid, irec)
             Dim irr As Integer
 
-            reset_物理属性(new_atid, csv_data(ir_サイズ, ibase), csv_data(ir_少数, ibase), csv_data(ir_ドメ, ibase),
-                           csv_data(ir_Nuid, ibase), irr)
+            reset_物理属性(new_atid, csv_data(ir_サイズ, irec), csv_data(ir_少数, irec), csv_data(ir_ドメ, irec),
+                           csv_data(ir_名id, irec), irr)
 
             If irr = 1 Then
                 MsgBox(nエラー件数 & " TMDと入力データエラーです" & vbCrLf &
-                       " " & ibase & " " & new_atid)
+                       " " & irec & " " & new_atid)
                 nエラー件数 += 1
             End If
 
@@ -207,14 +207,14 @@ Partial Public Class ICATer
             Exit Sub
         End If
 
-        For ibase As Integer = ir_org + 2 To nRec - 1 ' データ
-            Dim new_Boxid As Integer = csv_data(ir_Bxid, ibase)
+        For irec As Integer = ir_org + 2 To nRec - 1 ' データ
+            Dim new_Boxid As Integer = csv_data(ir_Bxid, irec)
             Dim irr As Integer
 
-            reset_物理Box(new_Boxid, csv_data(ir_物id, ibase), irr)
+            reset_物理Box(new_Boxid, csv_data(ir_物id, irec), irr)
             If irr = 1 Then
                 MsgBox(nエラー件数 & " TMDと入力データエラーです" & vbCrLf &
-                       csv_data(ir_物id, ibase) & " " & new_Boxid & " " & ibase)
+                       csv_data(ir_物id, irec) & " " & new_Boxid & " " & irec)
                 nエラー件数 += 1
             End If
             If nエラー件数 > 5 Then

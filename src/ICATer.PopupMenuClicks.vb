@@ -115,7 +115,7 @@ Partial Public Class ICATer
         ' The copy lets Cancel restore the slot. After OK it also supplies the old attribute
         ' number and physical name for comparison.
         Copy_細属性(w細属性, wk細属性)
-        Dim i_属 As Integer
+        Dim i属性 As Integer
 
         ' Captured before the dialog, because the name and format are compared with the edited
         ' values afterwards.
@@ -126,9 +126,9 @@ Partial Public Class ICATer
             Copy_細属性(FormアトリビュートL.w細属性, w細属性)
             ' The edited name is looked up among existing attributes. A hit re-points this
             ' slot to that attribute; a miss renames the attribute the slot already points to.
-            Call get_属性(FormアトリビュートL.c属性名, i_属)
-            If i_属 > -1 Then
-                w細属性.No属性 = i_属
+            Call get_属性(FormアトリビュートL.c属性名, i属性)
+            If i属性 > -1 Then
+                w細属性.No属性 = i属性
                 If wk細属性.No属性 <> w細属性.No属性 Then
                     Call chg_属性NO(wk細属性.No属性, w細属性.No属性)
                 End If

@@ -1,14 +1,6 @@
 Option Explicit On
 
-Imports MODEBI2.Ekeyptr
 Imports MODEBI2.Class共通
-Imports MODEBI2.C_文字
-Imports MODEBI2.D_色
-Imports MODEBI2.Ｄi印刷
-Imports MODEBI2.Class作図
-Imports MODEBI2.C位置
-Imports MODEBI2.S_ファイル
-Imports MODEBI2.Comモード
 
 
 

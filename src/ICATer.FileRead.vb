@@ -415,8 +415,7 @@ Partial Public Class ICATer
     '//////////////////////////////////////////////////
     Private Sub add_buf_s(ByRef ibuf As Sbuf, ByVal cb As String)
         Dim ibuf_s() As Byte       ' 変換前(Shift JISに変換する文字列)
-        Dim obuf_s() As Byte       ' 変換後(Shift JISに変換した結果)
-        Dim nByte, ix As Integer
+        Dim nByte As Integer
 
         ' The prefix is a byte count in code page 932, not a character count. An empty string
         ' writes length 0, which get_buf_s reads back as "".
@@ -599,7 +598,6 @@ Partial Public Class ICATer
     '//////////////////////////////////////////////////
     Private Function get_ファイル名(ByVal cmsg As String, ByVal csfx As String, Optional ByVal bNew As Boolean = False, Optional ByVal cnmdf As String = "") As String
         Dim ibox As FileDialog
-        Dim cf, cd, cn, cm, ct As String
 
         If bNew = True Then
             ibox = New SaveFileDialog()
@@ -857,7 +855,7 @@ Partial Public Class ICATer
 
     Private Sub set_印刷設定()
         Dim psItem As Printing.PaperKind
-        Dim psExitst, ibol As Boolean
+        Dim psExitst As Boolean
 
         psExitst = False
 

@@ -364,8 +364,8 @@ Partial Public Class ICATer
         Dim icD As Integer
 
         ' Bytes 18 and 2 hold the format version, read back as 0 * 100 + 14 = 14.
-        ibuf.buf(18) = 0
-        ibuf.buf(2) = 14
+        ibuf.buf(ix_ver) = File_Format_Ver
+        ibuf.buf(ix_rev) = File_Format_rev
         ' The end marker is written before the length is taken, so the stored length includes it.
         Call add_buf_i(ibuf, io_終了, 4)
         icD = ibuf.nbyt
@@ -393,7 +393,7 @@ Partial Public Class ICATer
         iTemp = 0
         If UBound(ibuf) < 19 Then
             iTemp = 0
-        ElseIf (ibuf(18) * 100 + ibuf(2)) > 14 Then
+        ElseIf (ibuf(ix_ver) * 100 + ibuf(ix_rev)) > 14 Then
             iTemp = -1
         Else
             For ix = 0 To 7

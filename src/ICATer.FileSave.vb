@@ -33,8 +33,8 @@ Partial Public Class ICATer
 
         ' The version byte (18) and revision byte (2) gate optional fields in the readers as iVer
         ' * 100 + iRev; for example version 0, revision 13 gives 13.
-        iVer = buf.buf(18)
-        iRev = buf.buf(2)   ' add 2.XX
+        iVer = buf.buf(ix_ver)
+        iRev = buf.buf(ix_rev)   ' add 2.XX
 
         ' Record the current last indexes before reading, so the pasted items land after them and
         ' can be told apart from the existing ones later.
@@ -45,18 +45,18 @@ Partial Public Class ICATer
         ' end tag 255 and any unknown tag both stop the scan.
         Do While i < iLen
             Select Case get_buf_i(buf, i, 4)
-                Case 1
+                Case io_箱
                     clipget_箱(buf, i, iVer, iRev)
-                Case 2
+                Case io_属性
                     clipget_属性(buf, i, iVer, iRev)
-                Case 3
+                Case io_関係
                     clipget_関係(buf, i, iVer, iRev)
-                Case 4
+                Case io_メモ
                     clipget_メモ(buf, i, iVer, iRev)
-                Case 5
+                Case io_印刷
                     clipget_印刷(buf, i, iVer, iRev)
                     set_印刷設定()
-                Case 6
+                Case io_設定
                     clipget_設定(buf, i, iVer, iRev)
                 Case io_終了
                     i = iLen
@@ -73,7 +73,7 @@ Partial Public Class ICATer
     Private Sub chg_タイトル(ByVal buf As Sbuf)
         ' The title shows the file's own version.revision bytes next to the program's version
         ' string.
-        cMetext = get_タイトル() + " - " + c_filename + " - " & buf.buf(18) & "." & buf.buf(2) & " - " + cICATer_Ver
+        cMetext = get_タイトル() + " - " + c_filename + " - " & buf.buf(ix_ver) & "." & buf.buf(ix_rev) & " - " + cICATer_Ver
         ReDraw_タイトル()
     End Sub
 
@@ -309,7 +309,7 @@ Partial Public Class ICATer
         ' Boxes use indexes 1 to n_箱; slot 0 is never written. With no boxes, no record is
         ' written.
         If n_箱 > 0 Then
-            add_buf_i(ibuf, 1, 4)
+            add_buf_i(ibuf, io_箱, 4)
             add_buf_i(ibuf, n_箱, 4)
             For i = 1 To n_箱 : add_buf_箱(ibuf, S_箱(i), 0) : Next
         End If
@@ -365,7 +365,7 @@ Partial Public Class ICATer
         ' For attributes, relations and memos the stored count is the last index, not the number
         ' of items; -1 means none and no record is written.
         If n_属性 > -1 Then
-            add_buf_i(ibuf, 2, 4)
+            add_buf_i(ibuf, io_属性, 4)
             add_buf_i(ibuf, n_属性, 4)
 
             For i = 0 To n_属性 : add_buf_属性(ibuf, S_属性(i)) : Next
@@ -387,7 +387,7 @@ Partial Public Class ICATer
     Private Sub fput_関係(ByRef ibuf As Sbuf)
         Dim i As Integer
         If n_関係 > -1 Then
-            add_buf_i(ibuf, 3, 4)
+            add_buf_i(ibuf, io_関係, 4)
             add_buf_i(ibuf, n_関係, 4)
             For i = 0 To n_関係 : add_buf_関係(ibuf, S_関係(i)) : Next
         End If
@@ -436,7 +436,7 @@ Partial Public Class ICATer
     Private Sub fput_メモ(ByRef ibuf As Sbuf)
         Dim i As Integer
         If n_メモ > -1 Then
-            add_buf_i(ibuf, 4, 4)
+            add_buf_i(ibuf, io_メモ, 4)
             add_buf_i(ibuf, n_メモ, 4)
             For i = 0 To n_メモ
                 add_buf_b(ibuf, S_メモ(i).b有効)
@@ -455,14 +455,14 @@ Partial Public Class ICATer
     End Sub
 
     Private Sub fput_印刷(ByRef ibuf As Sbuf)
-        add_buf_i(ibuf, 5, 4)
+        add_buf_i(ibuf, io_印刷, 4)
         add_buf_i(ibuf, S_印刷.iPsz, 4)
         add_buf_i(ibuf, S_印刷.i方向, 4)
         add_buf_i(ibuf, S_印刷.i印刷倍率, 4)
     End Sub
 
     Private Sub fput_設定(ByRef ibuf As Sbuf)
-        add_buf_i(ibuf, 6, 4)
+        add_buf_i(ibuf, io_設定, 4)
         add_buf_s(ibuf, ICATer_Ver)
         add_buf_i(ibuf, ICATer_SYSTEM, 4)
         add_buf_i(ibuf, MAX_図X, 8) : add_buf_i(ibuf, MAX_図Y, 8)

@@ -610,8 +610,8 @@ Partial Public Class ICATer
         End If
 
         ' Header bytes 18 and 2 are read once and passed unchanged to every record reader.
-        t = buf.buf(18)
-        l = buf.buf(2)
+        t = buf.buf(ix_ver)
+        l = buf.buf(ix_rev)
         ICATer_n初期化()
         ' The loop ends only when ip reaches NByte. In cases 1 to 6 nothing here moves ip, so
         ' get_buf_i or the record reader must advance it past each record, or the loop never ends.
@@ -619,27 +619,27 @@ Partial Public Class ICATer
             Select Case get_buf_i(buf, ip, 4)
 
 
-                Case 1
+                Case io_箱
 
                     fget_箱(buf, ip, t, l)
 
 
-                Case 2
+                Case io_属性
 
                     fget_属性(buf, ip, t, l)
-                Case 3
+                Case io_関係
 
                     fget_関係(buf, ip, t, l)
-                Case 4
+                Case io_メモ
 
                     fget_メモ(buf, ip, t, l)
-                Case 5
+                Case io_印刷
 
                     fget_印刷(buf, ip, t, l)
                     ' Print settings are applied as soon as their record is read, not after the
                     ' whole file is loaded.
                     set_印刷設定()
-                Case 6
+                Case io_設定
                     fget_設定(buf, ip, t, l)
 
                 Case io_終了

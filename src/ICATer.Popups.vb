@@ -586,8 +586,8 @@ Partial Public Class ICATer
     Private Sub ibuf_LOAD(ByRef buf As Sbuf)
         Dim NByte As Integer
         Dim ip As Integer
-        Dim t As Integer
-        Dim l As Integer
+        Dim iVer As Integer
+        Dim iRev As Integer
 
 
         ' Records start at byte 20, after the fixed header. A rejected header ends the load before
@@ -610,8 +610,8 @@ Partial Public Class ICATer
         End If
 
         ' Header bytes 18 and 2 are read once and passed unchanged to every record reader.
-        t = buf.buf(ix_ver)
-        l = buf.buf(ix_rev)
+        iVer = buf.buf(ix_ver)
+        iRev = buf.buf(ix_rev)
         ICATer_n初期化()
         ' The loop ends only when ip reaches NByte. In cases 1 to 6 nothing here moves ip, so
         ' get_buf_i or the record reader must advance it past each record, or the loop never ends.
@@ -621,26 +621,26 @@ Partial Public Class ICATer
 
                 Case io_箱
 
-                    fget_箱(buf, ip, t, l)
+                    fget_箱(buf, ip, iVer, iRev)
 
 
                 Case io_属性
 
-                    fget_属性(buf, ip, t, l)
+                    fget_属性(buf, ip, iVer, iRev)
                 Case io_関係
 
-                    fget_関係(buf, ip, t, l)
+                    fget_関係(buf, ip, iVer, iRev)
                 Case io_メモ
 
-                    fget_メモ(buf, ip, t, l)
+                    fget_メモ(buf, ip, iVer, iRev)
                 Case io_印刷
 
-                    fget_印刷(buf, ip, t, l)
+                    fget_印刷(buf, ip, iVer, iRev)
                     ' Print settings are applied as soon as their record is read, not after the
                     ' whole file is loaded.
                     set_印刷設定()
                 Case io_設定
-                    fget_設定(buf, ip, t, l)
+                    fget_設定(buf, ip, iVer, iRev)
 
                 Case io_終了
                     ip = NByte

@@ -122,8 +122,8 @@ Partial Public Class ICATer
                 S_関係(i).L色 = get_buf_i(ibuf, ip, 4)
                 S_関係(i).Ls色 = get_buf_i(ibuf, ip, 4)
             Else
-                S_関係(i).L色 = 8421504
-                S_関係(i).Ls色 = 8421504
+                S_関係(i).L色 = c_L色初期値
+                S_関係(i).Ls色 = c_L色初期値
             End If
         End If
 
@@ -154,7 +154,7 @@ Partial Public Class ICATer
         ' must match the writer exactly.
         If ((iVer * 100 + iRev) >= 3) Then
             node.i点区分 = get_buf_i(ibuf, ip, 4)
-            If node.i点区分 <> 0 Then
+            If node.i点区分 <> E点区分.e_無し Then
                 node.lP(0) = get_buf_i(ibuf, ip, 8)
                 node.lP(1) = get_buf_i(ibuf, ip, 8)
                 node.i算法 = get_buf_i(ibuf, ip, 4)
@@ -1004,13 +1004,13 @@ Partial Public Class ICATer
 
         Select Case irc
 
-            Case 1
+            Case vbOK
                 irc = 0
                 '印刷
                 If Dialog画板.ShowDialog() = Windows.Forms.DialogResult.OK Then
                     Call do_印刷()
                 End If
-            Case 6
+            Case vbYes
                 'プレビュー
                 Call do_プレビュー()
             Case Else

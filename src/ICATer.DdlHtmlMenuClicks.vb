@@ -717,7 +717,7 @@ Partial Public Class ICATer
         For i = 0 To n_関係
             With S_関係(i)
                 If .b有効 Then
-                    If .i関係タイプ = 2 And Not bexist_選(N選箱, .i箱情報(2).Nobox) Then
+                    If .i関係タイプ = ic_対照表 And Not bexist_選(N選箱, .i箱情報(2).Nobox) Then
                         If .i箱情報(0).Nobox = nobox Then
                             add_選(N選箱, .i箱情報(2).Nobox)
                             get_関連対照表(N選箱, .i箱情報(2).Nobox)

@@ -768,8 +768,8 @@ Partial Public Class ICATer
             ' returns False.
             If b = True Then
                 '表示フラグによる表示および罫線による絞込
-                If S_関係(n).i関係タイプ = 2 Or
-                                S_関係(n).i関係タイプ = 3 Then
+                If S_関係(n).i関係タイプ = ic_対照表 Or
+                                S_関係(n).i関係タイプ = ic_対応表 Then
                 Else
                     bget_pr_Pt = False
                     Exit Function

@@ -522,7 +522,7 @@ Partial Public Class ICATer
 
             ' Only relation types 2 and 3 use a third box, i箱情報(2). Other types hide that item.
             Select Case S_関係(L_選関係).i関係タイプ
-                Case 2, 3
+                Case ic_対照表, ic_対応表
                     Psm_箱名生.Visible = True
                     Psm_箱名生.Text = S_箱(S_関係(L_選関係).i箱情報(2).Nobox).cBox名
                     Psm_箱名生.Name = S_関係(L_選関係).i箱情報(2).Nobox

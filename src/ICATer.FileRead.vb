@@ -941,7 +941,7 @@ Partial Public Class ICATer
         e.Graphics.ScaleTransform(S_印刷.Pfacter, S_印刷.Pfacter)
 
         e.Graphics.DrawString(ix & "-" & JX, myfont, BrushBlack, 5,
-            iget_iサイズ(1) - j_clik名)
+            iget_iサイズ(1) - 25)
 
 
         If i_cnt = 2 Then
@@ -975,7 +975,7 @@ Partial Public Class ICATer
             Next
         End If
 
-        mpSolid = New System.Drawing.SolidBrush(System.Drawing.Color.FromArgb(io_終了, io_終了, io_終了))
+        mpSolid = New System.Drawing.SolidBrush(System.Drawing.Color.FromArgb(255, 255, 255))
         mpSolid.Dispose()
         BrushBlack.Dispose()
         myfont.Dispose()

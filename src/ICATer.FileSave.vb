@@ -110,11 +110,10 @@ Partial Public Class ICATer
     ''' boxes must already be loaded.
     ''' </summary>
     Private Sub reset_関係タイプ()
-        Dim irel As Integer, i関係タイプ As Integer
+        Dim irel As Integer
         For irel = 0 To n_関係
             If S_関係(irel).b有効 Then
-                i関係タイプ = S_関係(irel).i関係タイプ
-                Select Case i関係タイプ
+                Select Case S_関係(irel).i関係タイプ
                     Case E関係.e_選択
                     Case E関係.e_接続
                     Case E関係.e_不定
@@ -136,11 +135,10 @@ Partial Public Class ICATer
         Next
 
         With Me
-            Dim irel As Integer, i関係タイプ As Integer
+            Dim irel As Integer
             For irel = 0 To n_関係
                 If S_関係(irel).b有効 Then
-                    i関係タイプ = S_関係(irel).i関係タイプ
-                    Select Case i関係タイプ
+                    Select Case S_関係(irel).i関係タイプ
                         ' A dependent relation whose end-0 box is not a SUB box marks both end
                         ' boxes for drawing.
                         Case E関係.e_従属

@@ -221,14 +221,14 @@ Partial Public Class ICATer
     ''' </summary>
     Private Sub i処理_PUSH(Optional ByVal b表示 As Boolean = True)
         Dim i As Integer
-        If i_処理 = 50 Then
+        If i_処理 = MAX_buf Then
             For i = 0 To 49 : i_ix(i) = i_ix(i + 1) : Next
         Else
             ' Pushing ends the redo range at the new position.
             i_処理 += 1 : MAX_処理 = i_処理
         End If
         IX_buf += 1
-        If IX_buf > 50 Then IX_buf = 0
+        If IX_buf > MAX_buf Then IX_buf = 0
         i_ix(i_処理) = IX_buf
         ibuf_保存(S_buf(i_ix(i_処理)))
 
@@ -249,7 +249,7 @@ Partial Public Class ICATer
         If i_処理 > 0 Then
             i_処理 -= 1 : IX_buf -= 1
             ' Step the slot cursor back, wrapping from 0 to 50.
-            If IX_buf = -1 And i_処理 > -1 Then IX_buf = 50
+            If IX_buf = -1 And i_処理 > -1 Then IX_buf = MAX_buf
             ibuf_LOAD(S_buf(i_ix(i_処理)))
             Picture箱.Refresh()
         Else
@@ -261,7 +261,7 @@ Partial Public Class ICATer
         ' push.
         If 0 <= i_処理 And i_処理 < MAX_処理 Then
             i_処理 += 1 : IX_buf += 1
-            If IX_buf > 50 Then IX_buf = 0
+            If IX_buf > MAX_buf Then IX_buf = 0
             ibuf_LOAD(S_buf(i_ix(i_処理)))
             Picture箱.Refresh()
         Else

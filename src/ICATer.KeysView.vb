@@ -149,7 +149,7 @@ nxt_i:
 	End Sub
 
 	Public Sub duplicate_BoxesAsTurbo()
-		Dim i As Integer, j As Integer, ib As Integer, il As Integer, ir As Integer, k As Integer
+		Dim i As Integer
 		Dim nbox As Integer
 		Dim ib_new() As Integer '複製箱番号テーブル
 		Dim numBox%
@@ -631,7 +631,6 @@ nxt_i:
 
 	Sub ミニマップ指定座標表示(i行 As Double, i列 As Double)
 		Dim i As Integer, ip As Integer, sz1 As Integer, sz2 As Integer
-		Dim jp As Integer
 		Dim boxx As String, boxy As String
 		Dim Line2x As Double, Line2y As Double
 

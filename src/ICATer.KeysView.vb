@@ -42,7 +42,7 @@ Partial Public Class ICATer
 	End Sub
 
 	Public Sub duplicate_Boxes()
-		Dim i As Integer, j As Integer, ib As Integer, il As Integer, ir As Integer
+		Dim i As Integer
 		Dim nbox As Integer
 		Dim nbw As Integer
 		Dim ib_new() As Integer '複製箱番号テーブル
@@ -57,24 +57,21 @@ Partial Public Class ICATer
 			For i = 0 To n_関係
 				Select Case S_関係(i).key
 					Case 1
-						ib = S_関係(i).i関係タイプ
-						Select Case ib
+						Select Case S_関係(i).i関係タイプ
 							Case 7, 8, 9, 12
 								GoTo nxt_i
 							Case Else
 								GoTo nxt_i
 						End Select
 					Case 2
-						il = S_関係(i).i関係タイプ
-						Select Case il
+						Select Case S_関係(i).i関係タイプ
 							Case 7, 8, 9, 12
 								GoTo nxt_i
 							Case Else
 								GoTo nxt_i
 						End Select
 					Case 3
-						ir = S_関係(i).i関係タイプ
-						Select Case ir
+						Select Case S_関係(i).i関係タイプ
 							Case 2, 3
 								GoTo nxt_i
 							Case Else
@@ -115,8 +112,7 @@ nxt_i:
 			With S_関係(i)
 				Select Case .key
 					Case 3
-						j = .i関係タイプ
-						Select Case j
+						Select Case .i関係タイプ
 							Case 2, 3
 							Case Else
 								copy_関係(S_関係(i), ib_new)
@@ -632,7 +628,6 @@ nxt_i:
 	Sub ミニマップ指定座標表示(i行 As Double, i列 As Double)
 		Dim i As Integer, ip As Integer, sz1 As Integer, sz2 As Integer
 		Dim boxx As String, boxy As String
-		Dim Line2x As Double, Line2y As Double
 
 		ip = 0
 		sz1 = 0
@@ -653,11 +648,9 @@ nxt_i:
 				End If
 			End With
 		Next
-		Line2x = i列
-		Line2y = i行
 		' The arguments scale the largest box X and Y found. For example, i列 0.5 with a largest X
 		' of 4000 centres the view near X 2000.
-		set_表示原点(Line2x * sz1 - Lget_W2Z(ClientSize.Width / 2), Line2y * sz2 - Lget_W2Z(ClientSize.Height / 2))
+		set_表示原点(i列 * sz1 - Lget_W2Z(ClientSize.Width / 2), i行 * sz2 - Lget_W2Z(ClientSize.Height / 2))
 
 	End Sub
 

@@ -23,14 +23,14 @@ Partial Public Class ICATer
 				.i幅高(1) = clp_dc_buf(cbuf, ip)
 				.i色 = iget_Color(clp_dc_buf(cbuf, ip))
 				cFontName = clp_dc_buf(cbuf, ip)
-				bItalic = clp_dc_buf(cbuf, ip)
 				bBold = clp_dc_buf(cbuf, ip)
+				bItalic = clp_dc_buf(cbuf, ip)
 				iSize = clp_dc_buf(cbuf, ip)
 				If bItalic And bBold Then
 					.iFont = New Font(cFontName, iSize, System.Drawing.FontStyle.Bold Or System.Drawing.FontStyle.Italic)
-				ElseIf bItalic Then
-					.iFont = New Font(cFontName, iSize, System.Drawing.FontStyle.Bold)
 				ElseIf bBold Then
+					.iFont = New Font(cFontName, iSize, System.Drawing.FontStyle.Bold)
+				ElseIf bItalic Then
 					.iFont = New Font(cFontName, iSize, System.Drawing.FontStyle.Italic)
 				Else
 					.iFont = New Font(cFontName, iSize)

@@ -140,7 +140,7 @@ nxt_i:
 		End If
 
 		i処理_PUSH(True)
-		i_Comモード = 9
+		i_Comモード = Ｎ操作モード.Ｎ選択
 		Picture箱.Refresh()
 	End Sub
 
@@ -185,7 +185,7 @@ nxt_i:
 
 		set_タイプ(13)
 		i処理_PUSH(True)
-		i_Comモード = 9
+		i_Comモード = Ｎ操作モード.Ｎ選択
 		Picture箱.Refresh()
 	End Sub
 

@@ -570,8 +570,8 @@ Partial Public Class ICATer
     End Sub
 
     Private Sub cmd_クリップボードから箱名一括設定()
-        Dim Nobox As Integer
-        sort_箱座標順(Nobox)
+        Dim i方向 As Integer
+        sort_箱座標順(i方向)
         reset_一括箱名()
     End Sub
     Private Sub cmd_切り取り()
@@ -607,15 +607,15 @@ Partial Public Class ICATer
         Dim i実行回転 As Integer
         Dim i先元 As Integer
         Dim i先入力 As Integer
-        Dim iケーブルA() As String
+        Dim cクリップA() As String
         Dim cBoxA() As String
         Dim c名入力 As String
         Dim i箱数クリップ As Integer
         i箱数クリップ = 0
-        cget_クリップボード(iケーブルA)
+        cget_クリップボード(cクリップA)
         ' The array filled by cget_クリップボード must not be Nothing here, because its Length is read
         ' directly.
-        i箱数クリップ = iケーブルA.Length
+        i箱数クリップ = cクリップA.Length
 
 
         With S_箱(N_選箱A(1))
@@ -637,7 +637,7 @@ Partial Public Class ICATer
                     ' Clipboard names are used in order while any are left. With 3 names and 5
                     ' boxes, boxes 4 and 5 get an empty name.
                     If i箱数クリップ >= i実行回転 And Formサブセット.bsb_クリップ Then
-                        c名入力 = iケーブルA(i実行回転 - 1)
+                        c名入力 = cクリップA(i実行回転 - 1)
                     Else
                         c名入力 = ""
                     End If

@@ -779,8 +779,6 @@ Partial Public Class ICATer
     Private Sub cmd_等間隔()
         Dim k As Integer
         Dim i方向 As Integer
-        Dim l座標_Getold(1) As Long
-        Dim l座標_Set_New(1) As Long
         Dim cBuf As String
         Dim id等間隔 As Integer
 

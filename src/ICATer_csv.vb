@@ -61,9 +61,8 @@ Partial Public Class ICATer		'2.13
 			If iret = 0 Then		'2.229
 				If MsgBox("箱リストを出力しました。" & vbCrLf & filename & vbCrLf & vbCrLf & "関連付けされたアプリケーションでcsvファイルを開きますか？", _
 				MsgBoxStyle.OkCancel) = MsgBoxResult.Ok Then
-					Dim f_P As System.Diagnostics.Process
 					' Starting the .csv path opens it with the associated application.
-					f_P = System.Diagnostics.Process.Start(filename)
+					System.Diagnostics.Process.Start(filename)
 				End If
 			End If
 
@@ -129,8 +128,7 @@ Partial Public Class ICATer		'2.13
 			If i = 0 Then		'2.229
 				If MsgBox("アトリビュートリストを出力しました。" & vbCrLf & filename & vbCrLf & vbCrLf & "関連付けされたアプリケーションでcsvファイルを開きますか？", _
 				MsgBoxStyle.OkCancel) = MsgBoxResult.Ok Then
-					Dim f_P As System.Diagnostics.Process
-					f_P = System.Diagnostics.Process.Start(filename)
+					System.Diagnostics.Process.Start(filename)
 				End If
 			End If
 		End If

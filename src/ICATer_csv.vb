@@ -303,17 +303,15 @@ Partial Public Class ICATer		'2.13
 
 	Private Function cget_itdFile(ByRef cfilename As String) As String		'2.221
 		Dim i As Integer
-		Dim c_tmp As String
-		Dim cfolder As String
+		Dim cfile As String
 
 		i = 0
-		cfolder = ""
+		cfile = ""
 		' Returns the last "\"-separated segment. For example, "C:\a\b.csv" gives "b.csv".
 		Do While i <= cfilename.Length()
-			c_tmp = get_CSVF_1Uint(cfilename, "\", i)
-			cfolder = c_tmp		'2.23
+			cfile = get_CSVF_1Uint(cfilename, "\", i)		'2.23
 		Loop
-		Return (cfolder)		'2.23
+		Return (cfile)		'2.23
 	End Function
 
 	Public Function cget_buf_csv(ByRef cbuf As Sbuf) As String		'2.24

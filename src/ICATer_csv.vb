@@ -511,9 +511,9 @@ Partial Public Class ICATer		'2.13
 		c_filen = get_ファイル名("開くファイルを選択してください", "csv", False, "")
 		If Not c_filen = "" Then
 			Call Class共通.Read_ファイル(c_filen, buf.buf, buf.nbyt)
-			Dim c_行 As String = System.Text.Encoding.GetEncoding(932).GetString(buf.buf)	'V1.05
+			Dim c_全file As String = System.Text.Encoding.GetEncoding(932).GetString(buf.buf)	'V1.05
 
-			Call CSV_File_読み込み(c_行)		'2.26
+			Call CSV_File_読み込み(c_全file)		'2.26
 
 		End If
 	End Sub	'''  ※処理結果：（図\）編集元にRE定義ビューを生成する

@@ -182,9 +182,7 @@ Public Class FormアトリビュートL
     Private Sub Txt前提_KeyDown(sender As Object, e As KeyEventArgs) Handles Txt前提.KeyDown
         ' These multiline boxes get Ctrl+A select-all from this handler.
         If e.KeyCode = Keys.A AndAlso e.Control Then
-            Dim tb As TextBox
-            tb = DirectCast(sender, TextBox)
-            tb.SelectAll()
+            DirectCast(sender, TextBox).SelectAll()
         End If
     End Sub
     Private Sub Txt前提_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Txt前提.TextChanged
@@ -199,9 +197,7 @@ Public Class FormアトリビュートL
 
     Private Sub Txtロック_KeyDown(sender As Object, e As KeyEventArgs) Handles Txtロック.KeyDown
         If e.KeyCode = Keys.A AndAlso e.Control Then
-            Dim tb As TextBox
-            tb = DirectCast(sender, TextBox)
-            tb.SelectAll()
+            DirectCast(sender, TextBox).SelectAll()
         End If
     End Sub
     Private Sub Txtロック_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Txtロック.TextChanged
@@ -214,9 +210,7 @@ Public Class FormアトリビュートL
     '==========
     Private Sub Txt計算式_KeyDown(sender As Object, e As KeyEventArgs) Handles Txt計算式.KeyDown
         If e.KeyCode = Keys.A AndAlso e.Control Then
-            Dim tb As TextBox
-            tb = DirectCast(sender, TextBox)
-            tb.SelectAll()
+            DirectCast(sender, TextBox).SelectAll()
         End If
     End Sub
 
@@ -231,9 +225,7 @@ Public Class FormアトリビュートL
 
     Private Sub Txt備考_KeyDown(sender As Object, e As KeyEventArgs) Handles Txt備考.KeyDown
         If e.KeyCode = Keys.A AndAlso e.Control Then
-            Dim tb As TextBox
-            tb = DirectCast(sender, TextBox)
-            tb.SelectAll()
+            DirectCast(sender, TextBox).SelectAll()
         End If
     End Sub
 

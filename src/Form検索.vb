@@ -263,7 +263,6 @@ Public Class Form検索
     ''' ListV検索_Click
     ''' </summary>
     Private Sub ListV検索_Click(sender As Object, e As EventArgs) Handles ListV検索.Click
-        Dim bflag As Boolean = False
         Dim c属性 As String
         For Each Item As ListViewItem In ListV検索.SelectedItems
             ' Rows from the memo search are the only ones whose No column is "0". Boxes are

@@ -73,7 +73,6 @@ Public Class Form物理チェック一覧
     End Sub
 
     Private Sub ListV検索_Click(sender As Object, e As EventArgs) Handles ListV検索.Click
-        Dim bMode修正中 As Boolean = False
         For Each itm As ListViewItem In ListV検索.SelectedItems
             ' The sub-item indexes must match the column order in set_listAll, and those columns
             ' must hold numbers for CInt.

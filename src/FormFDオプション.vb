@@ -151,20 +151,20 @@ Public Class FormFDオプション
     Private Sub set_cmbatr(ByRef cmbbox As ComboBox)
         Dim i As Integer
         Dim jmax As Integer
-        Dim casyoku() As ICATer.S細属性
+        Dim w細属性() As ICATer.S細属性
         Dim cdata() As String
         With ICATer.S_箱(nobox)
             ' For example, nL=3 and nR=2 give jmax=4: L fields fill 0..2 and R fields fill 3..4.
             ' With no fields, jmax is -1 and the list is emptied.
             jmax = .nL + .nR - 1
             If (jmax > -1) Then
-                ReDim casyoku(jmax)
+                ReDim w細属性(jmax)
                 ReDim cdata(jmax)
-                ICATer.Copy_細属性a(.L_細属性, casyoku, .nL, 0)
-                ICATer.Copy_細属性a(.R_細属性, casyoku, .nR, .nL)
+                ICATer.Copy_細属性a(.L_細属性, w細属性, .nL, 0)
+                ICATer.Copy_細属性a(.R_細属性, w細属性, .nR, .nL)
 
                 For i = 0 To jmax
-                    cdata(i) = casyoku(i).c物理名称
+                    cdata(i) = w細属性(i).c物理名称
                 Next
                 set_cmbBox(cmbbox, cdata)
                 ' No field is preselected, so the key and sequence buttons stay inert until the

@@ -172,7 +172,7 @@ Public Class Form検索
                         If bchk_検索(ICATer.S_箱(ic).c区分根拠, cdata) Then
                             ' The rationale is listed only for boxes where ICATer.bexist_箱関係(ic,
                             ' 11) holds, even when the text matches.
-                            If ICATer.bexist_箱関係(ic, 11) Then
+                            If ICATer.bexist_箱関係(ic, E関係.e_従属) Then
                                 set_list1(ni, ICATer.S_箱(ic).c区分根拠, ICATer.S_箱(ic).cBox名, CStr(0), cc_KK, CStr(ic), CStr(0))
                             End If
                         End If
@@ -263,7 +263,6 @@ Public Class Form検索
     ''' ListV検索_Click
     ''' </summary>
     Private Sub ListV検索_Click(sender As Object, e As EventArgs) Handles ListV検索.Click
-        Dim bflag As Boolean = False
         Dim c属性 As String
         For Each Item As ListViewItem In ListV検索.SelectedItems
             ' Rows from the memo search are the only ones whose No column is "0". Boxes are

@@ -518,7 +518,7 @@ Partial Public Class ICATer
         Dim Npset() As Integer
 
         Dim TLngS As Integer
-        Dim bk_chk As Integer
+        Dim i関係タイプ As Integer
         ' With two boxes already selected, a new box from Drop_新箱 is linked into the relation
         ' between them. It takes the attributes of both ends.
         If N_選箱A(0) = 2 Then
@@ -554,12 +554,12 @@ Partial Public Class ICATer
 
                                     ' Results 2 and 3 create an intermediate box named from both
                                     ' boxes. All other results link the two boxes directly.
-                                    bk_chk = iget_関係タイプ(S_箱(N_選箱A(1)).iタイプ, S_箱(N_選箱A(2)).iタイプ)
-                                    Select Case bk_chk
-                                        Case 2
+                                    i関係タイプ = iget_関係タイプ(S_箱(N_選箱A(1)).iタイプ, S_箱(N_選箱A(2)).iタイプ)
+                                    Select Case i関係タイプ
+                                        Case ic_対照表
                                             Call create_新箱(create_箱名(S_箱(N_選箱A(1)).cBox名, S_箱(N_選箱A(2)).cBox名), 2, 0, False)
 
-                                        Case 3
+                                        Case ic_対応表
                                             Call create_新箱(create_箱名(S_箱(N_選箱A(1)).cBox名, S_箱(N_選箱A(2)).cBox名), 3, 1, False)
 
                                         Case Else
@@ -568,11 +568,11 @@ Partial Public Class ICATer
                                             ' For result 30, attributes and inheritance flow from
                                             ' the second box to the first. Otherwise they flow
                                             ' from the first to the second.
-                                            If bk_chk = 30 Then
-                                                Call ReUesd_細属性(S_箱(N_選箱A(2)).nL, S_箱(N_選箱A(2)).L_細属性, S_箱(N_選箱A(1)).nL, S_箱(N_選箱A(1)).L_細属性, bk_chk, False)
+                                            If i関係タイプ = ic_先行 Then
+                                                Call ReUesd_細属性(S_箱(N_選箱A(2)).nL, S_箱(N_選箱A(2)).L_細属性, S_箱(N_選箱A(1)).nL, S_箱(N_選箱A(1)).L_細属性, i関係タイプ, False)
                                                 Call ReUesd_継承(N_選箱A(2), N_選箱A(1), 11)
                                             Else
-                                                Call ReUesd_細属性(S_箱(N_選箱A(1)).nL, S_箱(N_選箱A(1)).L_細属性, S_箱(N_選箱A(2)).nL, S_箱(N_選箱A(2)).L_細属性, bk_chk, False)
+                                                Call ReUesd_細属性(S_箱(N_選箱A(1)).nL, S_箱(N_選箱A(1)).L_細属性, S_箱(N_選箱A(2)).nL, S_箱(N_選箱A(2)).L_細属性, i関係タイプ, False)
                                                 Call ReUesd_継承(N_選箱A(1), N_選箱A(2), 11)
                                             End If
 
@@ -604,7 +604,7 @@ Partial Public Class ICATer
     Private Sub edt_線プロパティ()
         Dim bk_chk As Boolean = False
         ' Type 11 relations open the subset dialog instead of the cardinality dialog.
-        If S_関係(L_選関係).i関係タイプ = 11 Then
+        If S_関係(L_選関係).i関係タイプ = E関係.e_従属 Then
             If N_選箱A(0) = 0 Then
                 Call add_箱(S_関係(L_選関係).i箱情報(0).Nobox)
                 Call add_箱(S_関係(L_選関係).i箱情報(1).Nobox)
@@ -847,8 +847,6 @@ Partial Public Class ICATer
     End Sub
 
     Private Sub Draw_座標()
-        Dim A As Pen
-        A = New Pen(Color.Black, 1)
 
         Picture箱.Refresh()
 

@@ -669,7 +669,7 @@ Partial Public Class ICATer
                         ' The loop covers nodes 0 to 14. A node whose i点区分 is 0 is unused and
                         ' is left as it is.
                         For j = 0 To 14
-                            If .Node(j).i点区分 <> 0 Then
+                            If .Node(j).i点区分 <> E点区分.e_無し Then
                                 If .Node(j).Nobox = N_選箱A(2) Then
                                     .Node(j).Nobox = N_選箱A(3)
                                 End If
@@ -717,7 +717,7 @@ Partial Public Class ICATer
         For i = 0 To n_関係
             With S_関係(i)
                 If .b有効 Then
-                    If .i関係タイプ = 2 And Not bexist_選(N選箱, .i箱情報(2).Nobox) Then
+                    If .i関係タイプ = ic_対照表 And Not bexist_選(N選箱, .i箱情報(2).Nobox) Then
                         If .i箱情報(0).Nobox = nobox Then
                             add_選(N選箱, .i箱情報(2).Nobox)
                             get_関連対照表(N選箱, .i箱情報(2).Nobox)

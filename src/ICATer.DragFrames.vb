@@ -363,7 +363,7 @@ Partial Public Class ICATer
         Dim xx As Long, XY As Long
         Dim xXx As Long, xXY As Long, xXe As Long, xYe As Long
         Dim bX As Boolean, bY As Boolean, bY2 As Boolean
-        Dim nobox As Integer, ipoint As Long
+        Dim i次node As Integer, ipoint As Long
         get_線分(S_選Node, xs, ys, xe, ye, L_選線)
         exchg(xs, xe, bX)
         exchg(ys, ye, bY)
@@ -427,23 +427,23 @@ Partial Public Class ICATer
                             ' the next node, unless bchk_線移動NG refuses, in which case it is
                             ' clamped to the start. Within 4 it is only clamped.
                             If XY + id_変Y + 4 < xXY Then    '枠外に移動
-                                nobox = iget_次ノード(S_関係(L_選関係).Node, .inode, bY2, ipoint)
-                                If bchk_線移動NG(.inode, nobox) Then
+                                i次node = iget_次ノード(S_関係(L_選関係).Node, .inode, bY2, ipoint)
+                                If bchk_線移動NG(.inode, i次node) Then
                                     id_変Y = xXY - XY
                                 Else
                                     id_変Y = -.i長     '同じ辺の外へ
-                                    mv_線足(S_関係(L_選関係), nobox, 1, ipoint)
+                                    mv_線足(S_関係(L_選関係), i次node, 1, ipoint)
                                     reset_ノード02足隣辺移動(L_選関係, L_選箱)
                                 End If
 
                             ElseIf XY + id_変Y < xXY Then    '始点を含む
                                 id_変Y = xXY - XY
                             ElseIf XY + id_変Y - 4 > xYe Then    '終点越え
-                                nobox = iget_次ノード(S_関係(L_選関係).Node, .inode, Not bY2, ipoint)
-                                If bchk_線移動NG(.inode, nobox) Then
+                                i次node = iget_次ノード(S_関係(L_選関係).Node, .inode, Not bY2, ipoint)
+                                If bchk_線移動NG(.inode, i次node) Then
                                     id_変Y = xYe - XY
                                 Else
-                                    mv_線足(S_関係(L_選関係), nobox, 3, ipoint)
+                                    mv_線足(S_関係(L_選関係), i次node, 3, ipoint)
                                     reset_ノード02足隣辺移動(L_選関係, L_選箱)
                                 End If
 
@@ -454,22 +454,22 @@ Partial Public Class ICATer
                             End If
                         Case 1, 3      '
                             If xx + id_変X + 4 < xXx Then    '枠外に移動
-                                nobox = iget_次ノード(S_関係(L_選関係).Node, .inode, bX, ipoint)
-                                If bchk_線移動NG(.inode, nobox) Then
+                                i次node = iget_次ノード(S_関係(L_選関係).Node, .inode, bX, ipoint)
+                                If bchk_線移動NG(.inode, i次node) Then
                                     id_変X = xXx - xx
                                 Else
-                                    mv_線足(S_関係(L_選関係), nobox, 2, ipoint)
+                                    mv_線足(S_関係(L_選関係), i次node, 2, ipoint)
                                     reset_ノード02足隣辺移動(L_選関係, L_選箱)
                                 End If
 
                             ElseIf xx + id_変X < xXx Then    '始点を含む
                                 id_変X = xXx - xx
                             ElseIf xx + id_変X - 4 > xXe Then    '終点越え
-                                nobox = iget_次ノード(S_関係(L_選関係).Node, .inode, Not bX, ipoint)
-                                If bchk_線移動NG(.inode, nobox) Then
+                                i次node = iget_次ノード(S_関係(L_選関係).Node, .inode, Not bX, ipoint)
+                                If bchk_線移動NG(.inode, i次node) Then
                                     id_変X = xXe - xx
                                 Else
-                                    mv_線足(S_関係(L_選関係), nobox, 0, ipoint)
+                                    mv_線足(S_関係(L_選関係), i次node, 0, ipoint)
                                     reset_ノード02足隣辺移動(L_選関係, L_選箱)
                                 End If
 
@@ -494,13 +494,13 @@ Partial Public Class ICATer
         nobox = S_関係(L選関係).i箱情報(L選箱).Nobox
         ' For a type 11 relation starting at this box, every valid type 11 relation with the same
         ' start box is moved with it, using the same L選箱 index in each.
-        If S_関係(L選関係).i関係タイプ = 11 And S_関係(L選関係).i箱情報(0).Nobox = nobox Then       '分岐
+        If S_関係(L選関係).i関係タイプ = E関係.e_従属 And S_関係(L選関係).i箱情報(0).Nobox = nobox Then       '分岐
             Dim i分岐 As Integer
             ' The loop runs from 0 through n_関係 inclusive.
             For i分岐 = 0 To n_関係
                 With S_関係(i分岐)
                     If .b有効 Then
-                        If .i箱情報(0).Nobox = nobox And .b有効 And .i関係タイプ = 11 Then
+                        If .i箱情報(0).Nobox = nobox And .b有効 And .i関係タイプ = E関係.e_従属 Then
                             Draw_変形線箱足krl(i分岐, L選箱, iv幅高, ipXY, ic辺)
                         End If
                     End If

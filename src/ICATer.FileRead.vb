@@ -122,8 +122,8 @@ Partial Public Class ICATer
                 S_関係(i).L色 = get_buf_i(ibuf, ip, 4)
                 S_関係(i).Ls色 = get_buf_i(ibuf, ip, 4)
             Else
-                S_関係(i).L色 = 8421504
-                S_関係(i).Ls色 = 8421504
+                S_関係(i).L色 = c_L色初期値
+                S_関係(i).Ls色 = c_L色初期値
             End If
         End If
 
@@ -154,7 +154,7 @@ Partial Public Class ICATer
         ' must match the writer exactly.
         If ((iVer * 100 + iRev) >= 3) Then
             node.i点区分 = get_buf_i(ibuf, ip, 4)
-            If node.i点区分 <> 0 Then
+            If node.i点区分 <> E点区分.e_無し Then
                 node.lP(0) = get_buf_i(ibuf, ip, 8)
                 node.lP(1) = get_buf_i(ibuf, ip, 8)
                 node.i算法 = get_buf_i(ibuf, ip, 4)
@@ -364,8 +364,8 @@ Partial Public Class ICATer
         Dim icD As Integer
 
         ' Bytes 18 and 2 hold the format version, read back as 0 * 100 + 14 = 14.
-        ibuf.buf(18) = 0
-        ibuf.buf(2) = 14
+        ibuf.buf(ix_ver) = File_Format_Ver
+        ibuf.buf(ix_rev) = File_Format_rev
         ' The end marker is written before the length is taken, so the stored length includes it.
         Call add_buf_i(ibuf, io_終了, 4)
         icD = ibuf.nbyt
@@ -393,7 +393,7 @@ Partial Public Class ICATer
         iTemp = 0
         If UBound(ibuf) < 19 Then
             iTemp = 0
-        ElseIf (ibuf(18) * 100 + ibuf(2)) > 14 Then
+        ElseIf (ibuf(ix_ver) * 100 + ibuf(ix_rev)) > 14 Then
             iTemp = -1
         Else
             For ix = 0 To 7
@@ -415,8 +415,7 @@ Partial Public Class ICATer
     '//////////////////////////////////////////////////
     Private Sub add_buf_s(ByRef ibuf As Sbuf, ByVal cb As String)
         Dim ibuf_s() As Byte       ' 変換前(Shift JISに変換する文字列)
-        Dim obuf_s() As Byte       ' 変換後(Shift JISに変換した結果)
-        Dim nByte, ix As Integer
+        Dim nByte As Integer
 
         ' The prefix is a byte count in code page 932, not a character count. An empty string
         ' writes length 0, which get_buf_s reads back as "".
@@ -599,7 +598,6 @@ Partial Public Class ICATer
     '//////////////////////////////////////////////////
     Private Function get_ファイル名(ByVal cmsg As String, ByVal csfx As String, Optional ByVal bNew As Boolean = False, Optional ByVal cnmdf As String = "") As String
         Dim ibox As FileDialog
-        Dim cf, cd, cn, cm, ct As String
 
         If bNew = True Then
             ibox = New SaveFileDialog()
@@ -770,8 +768,8 @@ Partial Public Class ICATer
             ' returns False.
             If b = True Then
                 '表示フラグによる表示および罫線による絞込
-                If S_関係(n).i関係タイプ = 2 Or
-                                S_関係(n).i関係タイプ = 3 Then
+                If S_関係(n).i関係タイプ = ic_対照表 Or
+                                S_関係(n).i関係タイプ = ic_対応表 Then
                 Else
                     bget_pr_Pt = False
                     Exit Function
@@ -857,7 +855,7 @@ Partial Public Class ICATer
 
     Private Sub set_印刷設定()
         Dim psItem As Printing.PaperKind
-        Dim psExitst, ibol As Boolean
+        Dim psExitst As Boolean
 
         psExitst = False
 
@@ -943,7 +941,7 @@ Partial Public Class ICATer
         e.Graphics.ScaleTransform(S_印刷.Pfacter, S_印刷.Pfacter)
 
         e.Graphics.DrawString(ix & "-" & JX, myfont, BrushBlack, 5,
-            iget_iサイズ(1) - j_clik名)
+            iget_iサイズ(1) - 25)
 
 
         If i_cnt = 2 Then
@@ -977,7 +975,7 @@ Partial Public Class ICATer
             Next
         End If
 
-        mpSolid = New System.Drawing.SolidBrush(System.Drawing.Color.FromArgb(io_終了, io_終了, io_終了))
+        mpSolid = New System.Drawing.SolidBrush(System.Drawing.Color.FromArgb(255, 255, 255))
         mpSolid.Dispose()
         BrushBlack.Dispose()
         myfont.Dispose()
@@ -1006,13 +1004,13 @@ Partial Public Class ICATer
 
         Select Case irc
 
-            Case 1
+            Case vbOK
                 irc = 0
                 '印刷
                 If Dialog画板.ShowDialog() = Windows.Forms.DialogResult.OK Then
                     Call do_印刷()
                 End If
-            Case 6
+            Case vbYes
                 'プレビュー
                 Call do_プレビュー()
             Case Else

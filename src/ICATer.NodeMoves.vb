@@ -10,7 +10,7 @@ Partial Public Class ICATer
                 Case 2
                 Case 3
                     Select Case S_関係(i関係).i関係タイプ
-                        Case 2, 3
+                        Case ic_対照表, ic_対応表
                             ' Both ends moved together, so only the branch legs in sNode shift,
                             ' taken from side 3.
                             reset_ノード02箱移動(S_関係(i関係).sNode, S_関係(i関係).i箱情報, 3, 0, id_変X, id_変Y)
@@ -64,7 +64,6 @@ Partial Public Class ICATer
         Dim i選ndA As Integer
         Dim i選ndB As Integer
         Dim id移動 As Integer
-        Dim i辺方向 As Integer
         Dim i辺方向4 As Integer
         Dim id辺方向4 As Integer
         Dim i方向 As Integer
@@ -75,17 +74,15 @@ Partial Public Class ICATer
         With S_関係(i関係)
             '影響なしの場合
 
-            If .i関係タイプ = 11 Then
+            If .i関係タイプ = E関係.e_従属 Then
                 reset_サブセット(i関係, .i箱情報(0).Nobox)
                 Exit Sub
             End If
-            'step1
             set_ノード向き(i選箱, i先後, i選ndA, i選ndB, id移動)
             get_線座標ary(.Node, nd各点, i選nd終端, id移動)
             ' If a straight line can be made, no bend point needs moving.
             reset_ノード直線トライ(bok)
             If bok = True Then Exit Sub
-            'step2
             'i関係タイプに関係なくi関係内全.箱に関し足隣の辺を移動する
             If i選nd終端 = 4 Then
                 If bchk_オレ(nd各点(0).lP(0) - id変X, nd各点(0).lP(1) - id変Y, nd各点(1).lP(0) - id変X, nd各点(1).lP(1) - id変Y _
@@ -160,7 +157,6 @@ Partial Public Class ICATer
     ''' bok is True exactly when bchk_近点直線関係 accepts the relation with 300.
     ''' </summary>
     Private Sub reset_ノード直線トライ2(ByRef bok As Boolean)
-        Dim i1 As Integer
         With S_関係(L_選関係)
 
 
@@ -222,7 +218,7 @@ Partial Public Class ICATer
                     Select Case S_関係(i関係).i関係タイプ
                         ' Only three-way types 2 and 3 have a branch box, so bit 4 is never set
                         ' for other types.
-                        Case 2, 3
+                        Case ic_対照表, ic_対応表
                             If N選箱A(i選箱) = S_関係(i関係).i箱情報(2).Nobox Then _
                                 S_関係(i関係).key += 4
                         Case Else
@@ -241,14 +237,12 @@ Partial Public Class ICATer
         'i隣方向は追加したノードの方向 なければ遠点方向
         Dim i起点 As Integer
         Dim i終点 As Integer
-        Dim itrue_endt As Integer
+        Dim i点 As Integer
         Dim i方向 As Integer
-        Dim i辺方向 As Integer
+        Dim i辺端 As Integer
         Dim i遠辺方向 As Integer
         Dim i追加点数 As Integer = 0
         Dim i新nd As Integer
-        Dim itrue_endl As Integer
-        Dim i未使nd数 As Integer
 
         ' Sides 0 and 2 work from the start of the array (node 1) forward, and side 1 works from
         ' the end (node 14) backward.
@@ -268,7 +262,7 @@ Partial Public Class ICATer
             End If
             i起点 = i隣点 + 1
             i終点 = 12
-            i辺方向 = 0
+            i辺端 = 0
         Else
             i方向 = iget_線方向(Node, 14)
             i隣点 = 14 - (i箱情報(i先後).n未使nd + 1)
@@ -283,7 +277,7 @@ Partial Public Class ICATer
             End If
             i起点 = 2
             i終点 = i隣点 - 1
-            i辺方向 = 14
+            i辺端 = 14
         End If
 
         '追加point移動
@@ -309,7 +303,7 @@ Partial Public Class ICATer
         ' With nothing added, the neighbour moves along the far-side direction. The sign depends
         ' on whether it belongs to the same box as the edge node.
         If i追加点数 = 0 Then
-            If Node(i辺方向).Nobox = Node(i隣点).Nobox Then
+            If Node(i辺端).Nobox = Node(i隣点).Nobox Then
                 Node(i隣点).lP(0) -= idX * i_足方向(i遠辺方向, 5)
                 Node(i隣点).lP(1) -= idY * i_足方向(i遠辺方向, 4)
             Else
@@ -322,14 +316,14 @@ Partial Public Class ICATer
         End If
         '隣点変更
         '指定nd範囲の移動
-        For itrue_endt = i起点 To i終点
+        For i点 = i起点 To i終点
             ' Only used points of the same box as the edge node (0 or 14) in the range follow the
             ' move.
-            If Node(i辺方向).Nobox = Node(itrue_endt).Nobox And Node(itrue_endt).i点区分 <> 0 Then
-                Node(itrue_endt).lP(0) -= idX
-                Node(itrue_endt).lP(1) -= idY
+            If Node(i辺端).Nobox = Node(i点).Nobox And Node(i点).i点区分 <> 0 Then
+                Node(i点).lP(0) -= idX
+                Node(i点).lP(1) -= idY
             End If
-        Next itrue_endt
+        Next i点
     End Sub
     '仕様：i先後移動辺の足隣の線を移動する
     '未使nd数の考慮までも
@@ -340,24 +334,21 @@ Partial Public Class ICATer
         'i隣方向は追加したノードの方向 なければ遠点方向
         Dim i起点 As Integer
         Dim i終点 As Integer
-        Dim itrue_endt As Integer
+        Dim i点 As Integer
         Dim i方向 As Integer
-        Dim i辺方向 As Integer
-        Dim itrue_endl As Integer
-        Dim i未使nd数 As Integer
-        Dim i遠点情報 As Integer
+        Dim i辺端 As Integer
         If i先後 = 0 Or i先後 = 2 Then
             i隣点 = i箱情報(i先後).n未使nd + 2
             i起点 = i隣点 + 1
             i終点 = 12
             i方向 = iget_線方向(Node, i隣点)
-            i辺方向 = 0
+            i辺端 = 0
         Else
             i隣点 = 14 - (i箱情報(i先後).n未使nd + 1)
             i起点 = 2
             i終点 = i隣点 - 1
             i方向 = iget_線方向(Node, 13)
-            i辺方向 = 14
+            i辺端 = 14
         End If
         ' Without a middle corner, the direction is rotated a quarter turn, the same as
         ' iget_方向90度回転.
@@ -376,19 +367,19 @@ Partial Public Class ICATer
         If Node(i隣点).i点区分 = 0 Then
             add_ノード(Node, i箱情報, i先後, i隣点)
         End If
-        If Node(i辺方向).Nobox = Node(i隣点).Nobox Then
+        If Node(i辺端).Nobox = Node(i隣点).Nobox Then
             Node(i隣点).lP(0) -= id_変X * i_足方向(i方向, 5)
             Node(i隣点).lP(1) -= id_変Y * i_足方向(i方向, 4)
         Else
             Node(i隣点).lP(0) += id_変X * i_足方向(i方向, 4)
             Node(i隣点).lP(1) += id_変Y * i_足方向(i方向, 5)
         End If
-        For itrue_endt = i起点 To i終点
-            If Node(i辺方向).Nobox = Node(itrue_endt).Nobox And Node(itrue_endt).i点区分 <> 0 Then
-                Node(itrue_endt).lP(0) -= id_変X
-                Node(itrue_endt).lP(1) -= id_変Y
+        For i点 = i起点 To i終点
+            If Node(i辺端).Nobox = Node(i点).Nobox And Node(i点).i点区分 <> 0 Then
+                Node(i点).lP(0) -= id_変X
+                Node(i点).lP(1) -= id_変Y
             End If
-        Next itrue_endt
+        Next i点
     End Sub
     Private Sub reset_ノード02箱移動chk(ByRef i関係 As S関係, ByVal i先後 As Integer, ByVal jp As Integer)
 
@@ -401,7 +392,7 @@ Partial Public Class ICATer
 
     End Sub
     Private Sub reset_ノード03箱移動(ByRef i関係 As S関係, ByVal i先後 As Integer)
-        Dim itrue_endt As Integer
+        Dim i点 As Integer
         Dim i起点 As Integer
         Dim i終点 As Integer
         Dim ia As Integer
@@ -429,7 +420,7 @@ Partial Public Class ICATer
             Else
                 i遠点AB = 7
             End If
-            itrue_endt = 2
+            i点 = 2
             ia = i遠点AB
             ib = i遠点AB + 1
             i起点 = i遠点AB + 2
@@ -445,7 +436,7 @@ Partial Public Class ICATer
             Else
                 i開始 = 7
             End If
-            itrue_endt = i開始
+            i点 = i開始
             ia = 12
             ib = i開始 - 1
             i起点 = 2
@@ -464,12 +455,12 @@ Partial Public Class ICATer
         If i関係.Node(i遠点AB).i点区分 = 0 Then
             add_ノード(i関係.Node, i関係.i箱情報, i先後, i遠点AB)
         End If
-        For itrue_endt = itrue_endt To ia
-            If i関係.Node(itrue_endt).i点区分 <> 0 And Nobox = i関係.Node(itrue_endt).Nobox Then
-                i関係.Node(itrue_endt).lP(0) += id_変X
-                i関係.Node(itrue_endt).lP(1) += id_変Y
+        For i点 = i点 To ia
+            If i関係.Node(i点).i点区分 <> 0 And Nobox = i関係.Node(i点).Nobox Then
+                i関係.Node(i点).lP(0) += id_変X
+                i関係.Node(i点).lP(1) += id_変Y
             End If
-        Next itrue_endt
+        Next i点
         If i関係.Node(i辺端).Nobox = i関係.Node(ib).Nobox Then
 
             i関係.Node(ib).lP(0) -= id_変X * i_足方向(i辺方向, 4)
@@ -478,20 +469,20 @@ Partial Public Class ICATer
             i関係.Node(ib).lP(0) += id_変X * i_足方向(i辺方向, 5)
             i関係.Node(ib).lP(1) += id_変Y * i_足方向(i辺方向, 4)
         End If
-        For itrue_endt = i起点 To i終点
-            If i関係.Node(i辺端).Nobox = i関係.Node(itrue_endt).Nobox And i関係.Node(itrue_endt).i点区分 <> 0 Then
-                i関係.Node(itrue_endt).lP(0) -= id_変X
-                i関係.Node(itrue_endt).lP(1) -= id_変Y
+        For i点 = i起点 To i終点
+            If i関係.Node(i辺端).Nobox = i関係.Node(i点).Nobox And i関係.Node(i点).i点区分 <> 0 Then
+                i関係.Node(i点).lP(0) -= id_変X
+                i関係.Node(i点).lP(1) -= id_変Y
             End If
-        Next itrue_endt
+        Next i点
 
         ' Branch legs belonging to the moved box are shifted the same way in sNode.
-        For itrue_endt = 2 To 14
-            If Nobox = i関係.sNode(itrue_endt).Nobox And i関係.sNode(itrue_endt).i点区分 <> 0 Then
-                i関係.sNode(itrue_endt).lP(0) += id_変X
-                i関係.sNode(itrue_endt).lP(1) += id_変Y
+        For i点 = 2 To 14
+            If Nobox = i関係.sNode(i点).Nobox And i関係.sNode(i点).i点区分 <> 0 Then
+                i関係.sNode(i点).lP(0) += id_変X
+                i関係.sNode(i点).lP(1) += id_変Y
             End If
-        Next itrue_endt
+        Next i点
     End Sub
     ''' <summary>
     ''' Steps +1 when bexc is True, otherwise -1, and skips unused points. A used point must exist
@@ -640,7 +631,7 @@ Partial Public Class ICATer
 
                     reset_ノード01基本(S_関係(i関係), .Node, 0) '足、外枠の作成
                     Select Case S_関係(i関係).i関係タイプ
-                        Case 2, 3
+                        Case ic_対照表, ic_対応表
                             create_新箱関係(i関係, S_関係(i関係).i箱情報(2).Nobox)
                         Case Else
                     End Select
@@ -648,7 +639,7 @@ Partial Public Class ICATer
 
 
                     Select Case S_関係(i関係).i関係タイプ
-                        Case 2, 3
+                        Case ic_対照表, ic_対応表
                             If bchk_結線(.sNode) = False Then
                                 create_新箱関係(i関係, S_関係(i関係).i箱情報(2).Nobox)
                             End If
@@ -698,7 +689,7 @@ Partial Public Class ICATer
     End Function
     Private Sub reset_結線再計算(ByRef i関係 As Integer, ByVal i先後 As Integer)
 
-        If S_関係(i関係).i関係タイプ = 11 Then
+        If S_関係(i関係).i関係タイプ = E関係.e_従属 Then
             reset_サブセット(i関係, S_関係(i関係).i箱情報(0).Nobox)
             Exit Sub
         End If
@@ -710,7 +701,7 @@ Partial Public Class ICATer
                 reset_ノード01基本(S_関係(i関係), S_関係(i関係).Node, i先後) '足、外枠の作成
                 reset_node(S_関係(i関係), S_関係(i関係).Node, 0, 1)
                 Select Case S_関係(i関係).i関係タイプ
-                    Case 2, 3
+                    Case ic_対照表, ic_対応表
                         create_新箱関係(i関係, S_関係(i関係).i箱情報(2).Nobox)
                     Case Else
                 End Select
@@ -743,7 +734,7 @@ Partial Public Class ICATer
                     reset_node(S_関係(np), S_関係(np).Node, 0, 1)
 
                     Select Case S_関係(np).i関係タイプ
-                        Case 2, 3
+                        Case ic_対照表, ic_対応表
                             create_新箱関係(np, S_関係(np).i箱情報(2).Nobox)
 
                         Case Else
@@ -751,13 +742,13 @@ Partial Public Class ICATer
                 Case 2
                     reset_node(S_関係(np), S_関係(np).Node, 0, 1)
                     Select Case S_関係(np).i関係タイプ
-                        Case 2, 3
+                        Case ic_対照表, ic_対応表
                             create_新箱関係(np, S_関係(np).i箱情報(2).Nobox)
                         Case Else
                     End Select
                 Case 3
                     Select Case S_関係(np).i関係タイプ
-                        Case 2, 3
+                        Case ic_対照表, ic_対応表
                             create_新箱関係(np, S_関係(np).i箱情報(2).Nobox)
                         Case Else
                     End Select
@@ -774,7 +765,7 @@ Partial Public Class ICATer
     End Sub
     Private Sub reset_極め結線(ByRef i関係 As Integer, ByVal i先後 As Integer)
 
-        If S_関係(i関係).i関係タイプ = 11 Then
+        If S_関係(i関係).i関係タイプ = E関係.e_従属 Then
             reset_サブセット(i関係, S_関係(i関係).i箱情報(0).Nobox)
             Exit Sub
         End If
@@ -784,7 +775,7 @@ Partial Public Class ICATer
                 reset_極めノード(S_関係(i関係), S_関係(i関係).Node, i先後)
 
                 Select Case S_関係(i関係).i関係タイプ
-                    Case 2, 3
+                    Case ic_対照表, ic_対応表
                         create_新箱関係(i関係, S_関係(i関係).i箱情報(2).Nobox)
                     Case Else
                 End Select
@@ -810,7 +801,6 @@ Partial Public Class ICATer
         'i隣方向は追加したノードの方向 なければ遠点方向
         Dim i隣辺点 As Integer
         Dim i隣点 As Integer
-        Dim itrue_endt As Integer
         Dim i隣線方向 As Integer
         Dim i隣点1 As Integer
 
@@ -863,10 +853,7 @@ Partial Public Class ICATer
     Private Sub reset_ノード00基本(ByRef i関係 As S関係, ByRef Node() As Sノード, ByVal i辺 As Integer, ByVal Nobox As Integer)
         Dim ioxy_起 As Long
         Dim ioxy_終 As Long
-        Dim i方 As Integer
         Dim i方点 As Integer
-        Dim i終点 As Integer
-        Dim i起点 As Integer
         Dim ioxy_基起 As Long
         Dim ioxy_基終 As Long
         Dim id0 As Long
@@ -895,10 +882,7 @@ Partial Public Class ICATer
         End If
     End Sub
     Private Sub reset_ノード01基本(ByRef i関係 As S関係, ByRef node() As Sノード, ByVal i先後 As Integer)
-        Dim i先 As Integer
         Dim i辺 As Integer
-        Dim i起点 As Integer
-        Dim i終点 As Integer
         Dim ioxy_起 As Long
         Dim ioxy_終 As Long
         Dim ioxy_基起 As Long

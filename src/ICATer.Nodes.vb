@@ -5,7 +5,7 @@ Partial Public Class ICATer
     Private Sub reset_極めノード(ByRef i関係 As S関係, ByRef node() As Sノード, ByVal i先後 As Integer)
         Dim lPs(1), lPe(1) As Long
         Dim ips(1), ipe(1), ip(1) As Integer
-        Dim ipra, ipre, ixy, iPage, jPage, iWay, ib, jpra, jpre, i仮点数 As Integer
+        Dim ipra, ipre, iPage, jPage, iWay, ib, jpra, jpre, i仮点数 As Integer
         Dim NodeA(14), NodeA仮(14) As Sノード
         Dim lpa(1), l_Inc(1) As Long
         Dim bok As Boolean
@@ -23,10 +23,9 @@ Partial Public Class ICATer
             set_仮ノード(NodeA仮, NodeA(0).lP, NodeA(0).Nobox)
             set_仮ノード(NodeA仮, NodeA(1).lP, NodeA(1).Nobox)
             set_仮ノード(NodeA仮, l_Inc, NodeA(1).Nobox)
-            ixy = i仮点数 - 1
             ' Walks back from the box end to the first segment that crosses a page or belongs to
             ' another box; that segment's crossing becomes lpa.
-            For ib = ixy To 1 Step -1
+            For ib = i仮点数 - 1 To 1 Step -1
                 If iget_2Pページ(NodeA(ib).lP, NodeA(ib - 1).lP, ips, ipe, ip) > 0 Or NodeA(ib - 1).Nobox <> NodeA(i仮点数 - 1).Nobox Then
                     If ib = i仮点数 - 1 Then ' 当該箱の手前の角
                         ipra = ib
@@ -159,7 +158,7 @@ Partial Public Class ICATer
     End Function
     Private Function iget_2Pページ(ByVal iPs() As Long, ByVal iPe() As Long, ByRef iページ() As Integer, _
                                      ByRef iページabsS() As Integer, ByRef iページabsE() As Integer) As Integer
-        Dim i, s(1) As Integer
+        Dim i As Integer
         iget_ページ(iPs, iページabsS)
         iget_ページ(iPe, iページabsE)
         iget_2Pページ = 0
@@ -308,13 +307,13 @@ Partial Public Class ICATer
     End Sub
     Private Sub create_ノード(ByRef Node() As Sノード)
         ' Leaves end nodes 0 and 14 untouched, since they hold the legs.
-        For cnt5 As Integer = 1 To 13
-            clear_ノード(Node(cnt5))
+        For i As Integer = 1 To 13
+            clear_ノード(Node(i))
         Next
     End Sub
     Private Sub create_ノードALL(ByRef Node() As Sノード)
-        For cnt5 As Integer = 0 To 14
-            clear_ノード(Node(cnt5))
+        For i As Integer = 0 To 14
+            clear_ノード(Node(i))
         Next
     End Sub
     '始点足
@@ -335,7 +334,7 @@ Partial Public Class ICATer
         End If
     End Sub
     Private Sub chk_直線足(ByRef i箱情報 As S箱情報, ByVal i辺 As Integer, ByVal ixy As Long, ByRef i長 As Integer)
-        Dim ixy2, i As Integer
+        Dim ixy2 As Integer
         i長 = -1
         Select Case i辺
             ' Legs on sides 0 and 2 slide along y; the others slide along x.
@@ -434,7 +433,7 @@ Partial Public Class ICATer
         Dim bexc As Boolean
         'Wala 最適位置を求める面倒はパス。
         get_線分(S_関係(i関係).sNode, ixs, iys, ixe, iye, L選線)
-        Dim ipage As Integer
+        Dim i辺 As Integer
         Dim id二乗 As Long = -1
         With S_箱(S_関係(i関係).i箱情報(2).Nobox)
             If ixs = ixe Then
@@ -443,14 +442,14 @@ Partial Public Class ICATer
                 If ixs < .lP(0) Or .lP(0) + .i幅高(0) < ixs Then
                     Exit Sub
                 End If
-                ipage = 1
+                i辺 = 1
                 i足長 = ixs - .lP(0)
                 xin = ixs
             Else
                 If iys < .lP(1) Or .lP(1) + .i幅高(1) < iys Then
                     Exit Sub
                 End If
-                ipage = 0
+                i辺 = 0
                 i足長 = iys - .lP(1)
                 yin = iys
             End If
@@ -513,11 +512,11 @@ Partial Public Class ICATer
                     (S_箱(S_関係(i関係).i箱情報(2).Nobox).lP(1) + S_箱(S_関係(i関係).i箱情報(2).Nobox).i幅高(1) / 2), _
                     xin, yin, xin2, yin2)
 
-            If ipage = 1 Then
+            If i辺 = 1 Then
                 ' d_45 splits the direction into 45-degree sectors. The leg on box 3 leaves from
                 ' the side opposite box 2's leg: 1 pairs with 3, 0 with 2.
                 If d_45 < yin2 Then
-                    ipage = 3
+                    i辺 = 3
                     ipra = 1
                 Else
                     ipra = 3
@@ -528,7 +527,7 @@ Partial Public Class ICATer
                 If d_45 < xin2 Then
                     ipra = 2
                 Else
-                    ipage = 2
+                    i辺 = 2
                     ipra = 0
                 End If
                 exchg(iy, iy2, bexc)
@@ -536,7 +535,7 @@ Partial Public Class ICATer
             End If
             S_関係(i関係).i箱情報(3).i辺 = ipra
 
-            set_足辺長(S_関係(i関係).i箱情報(2), ipage, i足長)
+            set_足辺長(S_関係(i関係).i箱情報(2), i辺, i足長)
             ' The flag on the old node must be cleared before inode is overwritten, so that only
             ' one node carries b新箱.
             S_関係(i関係).Node(S_関係(i関係).i箱情報(3).inode).b新箱 = False

@@ -115,7 +115,7 @@ Partial Public Class ICATer
         ' The copy lets Cancel restore the slot. After OK it also supplies the old attribute
         ' number and physical name for comparison.
         Copy_細属性(w細属性, wk細属性)
-        Dim i_属 As Integer
+        Dim i属性 As Integer
 
         ' Captured before the dialog, because the name and format are compared with the edited
         ' values afterwards.
@@ -126,9 +126,9 @@ Partial Public Class ICATer
             Copy_細属性(FormアトリビュートL.w細属性, w細属性)
             ' The edited name is looked up among existing attributes. A hit re-points this
             ' slot to that attribute; a miss renames the attribute the slot already points to.
-            Call get_属性(FormアトリビュートL.c属性名, i_属)
-            If i_属 > -1 Then
-                w細属性.No属性 = i_属
+            Call get_属性(FormアトリビュートL.c属性名, i属性)
+            If i属性 > -1 Then
+                w細属性.No属性 = i属性
                 If wk細属性.No属性 <> w細属性.No属性 Then
                     Call chg_属性NO(wk細属性.No属性, w細属性.No属性)
                 End If
@@ -628,7 +628,7 @@ Lb_found:
             Dim w_s As Long
             w_s = S_箱(N_選箱A(1)).i幅高(ip幅高)
             For i = 2 To N_選箱A(0)
-                w_s = Math.Max(w_s, CLng(S_箱(N_選箱A(i)).i幅高(ip幅高)))
+                w_s = Math.Max(w_s, S_箱(N_選箱A(i)).i幅高(ip幅高))
             Next
             For i = 1 To N_選箱A(0)
                 If S_箱(N_選箱A(i)).i幅高(ip幅高) <> w_s Then
@@ -786,9 +786,9 @@ Lb_found:
         i = MsgBox(c項目msg, MsgBoxStyle.YesNoCancel)
 
         If i = vbYes Then
-            i拡張属性 = &H22 ''ic_複写
+            i拡張属性 = ic_複写
         ElseIf i = vbNo Then
-            i拡張属性 = &H21 ''ic_導出
+            i拡張属性 = ic_導出
         Else
             i拡張属性 = &H20
         End If

@@ -522,7 +522,7 @@ Partial Public Class ICATer
 
             ' Only relation types 2 and 3 use a third box, i箱情報(2). Other types hide that item.
             Select Case S_関係(L_選関係).i関係タイプ
-                Case 2, 3
+                Case ic_対照表, ic_対応表
                     Psm_箱名生.Visible = True
                     Psm_箱名生.Text = S_箱(S_関係(L_選関係).i箱情報(2).Nobox).cBox名
                     Psm_箱名生.Name = S_関係(L_選関係).i箱情報(2).Nobox
@@ -586,8 +586,8 @@ Partial Public Class ICATer
     Private Sub ibuf_LOAD(ByRef buf As Sbuf)
         Dim NByte As Integer
         Dim ip As Integer
-        Dim t As Integer
-        Dim l As Integer
+        Dim iVer As Integer
+        Dim iRev As Integer
 
 
         ' Records start at byte 20, after the fixed header. A rejected header ends the load before
@@ -610,8 +610,8 @@ Partial Public Class ICATer
         End If
 
         ' Header bytes 18 and 2 are read once and passed unchanged to every record reader.
-        t = buf.buf(18)
-        l = buf.buf(2)
+        iVer = buf.buf(ix_ver)
+        iRev = buf.buf(ix_rev)
         ICATer_n初期化()
         ' The loop ends only when ip reaches NByte. In cases 1 to 6 nothing here moves ip, so
         ' get_buf_i or the record reader must advance it past each record, or the loop never ends.
@@ -619,28 +619,28 @@ Partial Public Class ICATer
             Select Case get_buf_i(buf, ip, 4)
 
 
-                Case 1
+                Case io_箱
 
-                    fget_箱(buf, ip, t, l)
+                    fget_箱(buf, ip, iVer, iRev)
 
 
-                Case 2
+                Case io_属性
 
-                    fget_属性(buf, ip, t, l)
-                Case 3
+                    fget_属性(buf, ip, iVer, iRev)
+                Case io_関係
 
-                    fget_関係(buf, ip, t, l)
-                Case 4
+                    fget_関係(buf, ip, iVer, iRev)
+                Case io_メモ
 
-                    fget_メモ(buf, ip, t, l)
-                Case 5
+                    fget_メモ(buf, ip, iVer, iRev)
+                Case io_印刷
 
-                    fget_印刷(buf, ip, t, l)
+                    fget_印刷(buf, ip, iVer, iRev)
                     ' Print settings are applied as soon as their record is read, not after the
                     ' whole file is loaded.
                     set_印刷設定()
-                Case 6
-                    fget_設定(buf, ip, t, l)
+                Case io_設定
+                    fget_設定(buf, ip, iVer, iRev)
 
                 Case io_終了
                     ip = NByte

@@ -145,7 +145,6 @@ Partial Public Class ICATer
         '                                辺2(下辺)
         Dim i各ページ先頭位置x(1), i各ページ先頭位置y(1) As Integer
         Dim i辺P1X(1) As Integer
-        Dim D関係 As Double
         Dim d新箱関係 As Double
         '対象２図形中心点-Vector
         Dim d中心Vx, d中心Vy As Double
@@ -159,7 +158,7 @@ Partial Public Class ICATer
 
             Select Case .i関係タイプ
 
-                Case 2, 3    '①②-3(２箱集合))
+                Case ic_対照表, ic_対応表    '①②-3(２箱集合))
 
                     If n_新箱 > -1 Then
                         get_Vec(S_箱(NoBox1).lP(0) + S_箱(NoBox1).i幅高(0) / 2, S_箱(NoBox1).lP(1) + S_箱(NoBox1).i幅高(1) / 2, S_新箱(n_新箱).lP(0) + S_新箱(n_新箱).i幅高(0) / 2, S_新箱(n_新箱).lP(1) + S_新箱(n_新箱).i幅高(1) / 2, d代理Vx, d代理Vy)
@@ -323,13 +322,13 @@ Partial Public Class ICATer
     '       ----------
     '----------------------------------------
     Private Sub add_サブセット(ByVal NoBox1 As Integer, ByVal NoBox2 As Integer)
-        Dim i先後, i関係, i親箱関係 As Integer
+        Dim i関係, iページ, i親箱関係 As Integer
         '親箱関係有りの時、、、１箱＆その足
         get_スーパセット(NoBox1, i親箱関係)
         '関係No取得ーー＞個数
-        i先後 = get_関係No()
-        With S_関係(i先後)
-            .i関係タイプ = 11
+        i関係 = get_関係No()
+        With S_関係(i関係)
+            .i関係タイプ = E関係.e_従属
             .i箱情報(0).Nobox = NoBox1
             .i箱情報(1).Nobox = NoBox2
             .b有効 = True
@@ -361,12 +360,12 @@ Partial Public Class ICATer
                         .i箱情報(1).i長 = S_箱(NoBox2).i幅高(0) / 2
                 End Select
             Else
-                create_足位置(NoBox1, NoBox2, i先後, True, i関係)
+                create_足位置(NoBox1, NoBox2, i関係, True, iページ)
             End If
         End With
 
         'ノード作成
-        reset_ノード01基本(S_関係(i先後), S_関係(i先後).Node, 0)
+        reset_ノード01基本(S_関係(i関係), S_関係(i関係).Node, 0)
 
     End Sub
     '----------------------------------------
@@ -383,7 +382,7 @@ Partial Public Class ICATer
     '    SKB2とSKB3が足/線で接続されている
     '----------------------------------------
     Private Function bchk_サブセット(ByVal NoBox1 As Integer, ByRef NoBoxA() As Integer, ByRef ic辺先 As Integer, ByRef ic辺後 As Integer) As Boolean
-        Dim i選択No, k箱, i再選択, k型 As Integer
+        Dim k箱, i再選択, k型 As Integer
         Dim i位相X, i位相Y As Integer
 
         k型 = S_箱(NoBox1).iタイプ
@@ -473,23 +472,23 @@ Partial Public Class ICATer
     ''' Makes one type-11 line from NoBox1 to each box in NoBoxA. An empty array makes no lines.
     ''' </summary>
     Private Sub create_サブセット(ByVal NoBox1 As Integer, ByVal NoBoxA() As Integer, ByVal ic辺先 As Integer, ByVal ic辺後 As Integer)
-        Dim NoBox2, k箱, i先後, 親箱関係 As Integer
+        Dim NoBox2, k箱, i関係, 親箱関係 As Integer
         '親箱関係有りの時、、、１箱＆その足
         get_スーパセット(NoBox1, 親箱関係)
         For k箱 = 0 To UBound(NoBoxA)
             NoBox2 = NoBoxA(k箱)
             '関係No取得ーー＞個数
-            i先後 = get_関係No()
+            i関係 = get_関係No()
 
-            With S_関係(i先後)
+            With S_関係(i関係)
                 '--------------
-                .i関係タイプ = 11
+                .i関係タイプ = E関係.e_従属
                 .i箱情報(0).Nobox = NoBox1
                 .i箱情報(1).Nobox = NoBox2
                 .b有効 = True
                 ' 8421504 is the same grey as RGB(128, 128, 128): 128 + 128*256 + 128*65536.
-                .L色 = 8421504
-                .Ls色 = 8421504
+                .L色 = c_L色初期値
+                .Ls色 = c_L色初期値
                 '---- ノード作成 ----
                 create_ノード(.Node)
                 '未使用足番号 設定
@@ -502,15 +501,15 @@ Partial Public Class ICATer
                     .i箱情報(0).i長 = S_関係(親箱関係).i箱情報(0).i長
                 Else
                     set_足位置(.i箱情報(0), ic辺先)
-                    親箱関係 = i先後
+                    親箱関係 = i関係
                 End If
                 set_足位置(.i箱情報(1), ic辺後)
                 'ここでノード01を登録している
                 set_ノードMode(.Node(0), 1, 7, NoBox1, False)
                 set_ノードMode(.Node(14), 3, 7, NoBox2, False)
-                create_足(S_関係(i先後), 0)
+                create_足(S_関係(i関係), 0)
                 'ノード作成
-                reset_ノード01基本(S_関係(i先後), S_関係(i先後).Node, 0)
+                reset_ノード01基本(S_関係(i関係), S_関係(i関係).Node, 0)
             End With
         Next
     End Sub
@@ -562,7 +561,7 @@ Partial Public Class ICATer
         For i関 = 0 To n_関係
             With S_関係(i関)
                 If .b有効 Then
-                    If .i箱情報(0).Nobox = Nobox And .i関係タイプ = 11 Then
+                    If .i箱情報(0).Nobox = Nobox And .i関係タイプ = E関係.e_従属 Then
                         iSP = i関
                         Exit For
                     End If
@@ -579,7 +578,7 @@ Partial Public Class ICATer
         For i関 = 0 To n_関係
             With S_関係(i関)
                 If .b有効 Then
-                    If .i箱情報(1).Nobox = Nobox And .i関係タイプ = 11 Then
+                    If .i箱情報(1).Nobox = Nobox And .i関係タイプ = E関係.e_従属 Then
                         iSP = i関
                         Exit For
                     End If
@@ -593,20 +592,20 @@ Partial Public Class ICATer
     ''' then rebuilds the nodes of all of them, i関係 included, so sibling lines stay on one leg.
     ''' </summary>
     Private Sub reset_サブセット(ByVal i関係 As Integer, ByVal NoBox1 As Integer)
-        Dim i先後 As Integer
+        Dim i関 As Integer
 
-        For i先後 = 0 To n_関係
-            With S_関係(i先後)
+        For i関 = 0 To n_関係
+            With S_関係(i関)
                 If .b有効 Then
-                    If .i関係タイプ = 11 And .i箱情報(0).Nobox = NoBox1 Then
-                        If i関係 <> i先後 Then
+                    If .i関係タイプ = E関係.e_従属 And .i箱情報(0).Nobox = NoBox1 Then
+                        If i関係 <> i関 Then
                             '---------------------------------------------------------
                             .i箱情報(0).i辺 = S_関係(i関係).i箱情報(0).i辺
                             .i箱情報(0).i長 = S_関係(i関係).i箱情報(0).i長
                             '---------------------------------------------------------
                         End If
                         'ノード作成
-                        reset_ノード01基本(S_関係(i先後), S_関係(i先後).Node, 0)
+                        reset_ノード01基本(S_関係(i関), S_関係(i関).Node, 0)
                     End If
                 End If
             End With
@@ -710,7 +709,7 @@ Partial Public Class ICATer
                     reset_ノード01基本(S_関係(i関係), S_関係(i関係).Node, 0)
 
                     Select Case S_関係(L_選関係).i関係タイプ
-                        Case 2, 3
+                        Case ic_対照表, ic_対応表
                             create_新箱関係(i関係, S_関係(i関係).i箱情報(2).Nobox)
                     End Select
                 End If
@@ -720,7 +719,7 @@ Partial Public Class ICATer
 
     End Sub
     Private Sub create_新箱関係(ByVal i関係 As Integer, ByVal NoBox1 As Integer)
-        Dim i箱線条, L選線No As Integer
+        Dim L選線No As Integer
         Dim lX1, LY1, lX2, LY2 As Long
         Dim i位相X As Integer
         Dim i位相Y As Integer

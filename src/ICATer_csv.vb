@@ -61,9 +61,8 @@ Partial Public Class ICATer		'2.13
 			If iret = 0 Then		'2.229
 				If MsgBox("箱リストを出力しました。" & vbCrLf & filename & vbCrLf & vbCrLf & "関連付けされたアプリケーションでcsvファイルを開きますか？", _
 				MsgBoxStyle.OkCancel) = MsgBoxResult.Ok Then
-					Dim f_P As System.Diagnostics.Process
 					' Starting the .csv path opens it with the associated application.
-					f_P = System.Diagnostics.Process.Start(filename)
+					System.Diagnostics.Process.Start(filename)
 				End If
 			End If
 
@@ -129,8 +128,7 @@ Partial Public Class ICATer		'2.13
 			If i = 0 Then		'2.229
 				If MsgBox("アトリビュートリストを出力しました。" & vbCrLf & filename & vbCrLf & vbCrLf & "関連付けされたアプリケーションでcsvファイルを開きますか？", _
 				MsgBoxStyle.OkCancel) = MsgBoxResult.Ok Then
-					Dim f_P As System.Diagnostics.Process
-					f_P = System.Diagnostics.Process.Start(filename)
+					System.Diagnostics.Process.Start(filename)
 				End If
 			End If
 		End If
@@ -305,17 +303,15 @@ Partial Public Class ICATer		'2.13
 
 	Private Function cget_itdFile(ByRef cfilename As String) As String		'2.221
 		Dim i As Integer
-		Dim c_tmp As String
-		Dim cfolder As String
+		Dim cfile As String
 
 		i = 0
-		cfolder = ""
+		cfile = ""
 		' Returns the last "\"-separated segment. For example, "C:\a\b.csv" gives "b.csv".
 		Do While i <= cfilename.Length()
-			c_tmp = get_CSVF_1Uint(cfilename, "\", i)
-			cfolder = c_tmp		'2.23
+			cfile = get_CSVF_1Uint(cfilename, "\", i)		'2.23
 		Loop
-		Return (cfolder)		'2.23
+		Return (cfile)		'2.23
 	End Function
 
 	Public Function cget_buf_csv(ByRef cbuf As Sbuf) As String		'2.24
@@ -515,9 +511,9 @@ Partial Public Class ICATer		'2.13
 		c_filen = get_ファイル名("開くファイルを選択してください", "csv", False, "")
 		If Not c_filen = "" Then
 			Call Class共通.Read_ファイル(c_filen, buf.buf, buf.nbyt)
-			Dim c_行 As String = System.Text.Encoding.GetEncoding(932).GetString(buf.buf)	'V1.05
+			Dim c_全file As String = System.Text.Encoding.GetEncoding(932).GetString(buf.buf)	'V1.05
 
-			Call CSV_File_読み込み(c_行)		'2.26
+			Call CSV_File_読み込み(c_全file)		'2.26
 
 		End If
 	End Sub	'''  ※処理結果：（図\）編集元にRE定義ビューを生成する

@@ -138,7 +138,7 @@ Partial Public Class ICATer
 		Dim i As Integer
 		Dim bAll As Boolean = True
 		Dim j As Integer
-		If (ICATer_env And 8) Then
+		If (ICATer_env And ICATer_条無継承) Then
 
 		Else
 			j = nf - 1

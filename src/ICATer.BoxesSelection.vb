@@ -22,7 +22,7 @@ Partial Public Class ICATer
         Dim i幅 As Integer
 
         ' Bit 2 of ICATer_SYSTEM switches the displayed name to c表箱名.
-        If (ICATer_SYSTEM And 2) Then
+        If (ICATer_SYSTEM And ICATer_物理表示) Then
             cdt = sBox.c表箱名
         Else
             cdt = sBox.cBox名
@@ -53,7 +53,7 @@ Partial Public Class ICATer
                .lP(0) + 4 + ((.i幅高(0) - ph - 16) / 2), _
                .lP(1) + 4) ' Entity名
             ' With bit 1 and b実装区分 the physical name is also drawn 20 px above the box.
-            If (ICATer_SYSTEM And 1 And .b実装区分) Then
+            If (ICATer_SYSTEM And ICATer_物名表示 And .b実装区分) Then
                 Paint_DrawString(e, .c表箱名, f, Brush_Box, _
                   .lP(0) + 4, _
                   .lP(1) - 16 - 4) ' Entity名(物理名称表示)

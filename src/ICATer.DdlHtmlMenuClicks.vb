@@ -341,8 +341,8 @@ Partial Public Class ICATer
 
     Private Sub Psm_強調表示_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
         ' Bit 32 is toggled, and the menu text shows the resulting state.
-        ICATer_SYSTEM = ICATer_SYSTEM Xor 32
-        If (ICATer_SYSTEM And 32) Then
+        ICATer_SYSTEM = ICATer_SYSTEM Xor ICATer_強調表示
+        If (ICATer_SYSTEM And ICATer_強調表示) Then
             Me.ToolStripMenuItem実装強調表示.Text = "実装強調表示 ON          Shift+X"
         Else
             Me.ToolStripMenuItem実装強調表示.Text = "実装強調表示 OFF         Shift+X"
@@ -354,7 +354,7 @@ Partial Public Class ICATer
 
     End Sub
     Private Sub Psm_物名表示_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        ICATer_SYSTEM = ICATer_SYSTEM Xor 1
+        ICATer_SYSTEM = ICATer_SYSTEM Xor ICATer_物名表示
 
         PopUp_右false()
         Picture箱.Refresh()
@@ -362,7 +362,7 @@ Partial Public Class ICATer
     End Sub
 
     Private Sub Psm_物理表示_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        ICATer_SYSTEM = ICATer_SYSTEM Xor 2
+        ICATer_SYSTEM = ICATer_SYSTEM Xor ICATer_物理表示
 
         PopUp_右false()
         Picture箱.Refresh()
@@ -370,8 +370,8 @@ Partial Public Class ICATer
     End Sub
 
     Private Sub Psm_メモ表示_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        ICATer_SYSTEM = ICATer_SYSTEM Xor 4
-        If (ICATer_SYSTEM And 4) Then
+        ICATer_SYSTEM = ICATer_SYSTEM Xor ICATer_メモ表示
+        If (ICATer_SYSTEM And ICATer_メモ表示) Then
             Me.ToolStripMenuItemメモ表示非表示.Text = "メモ表示 ON                          Shift+M"
         Else
             Me.ToolStripMenuItemメモ表示非表示.Text = "メモ表示 OFF                         Shift+M"
@@ -383,9 +383,9 @@ Partial Public Class ICATer
     End Sub
 
     Private Sub Psm_NULL色表示_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        ICATer_SYSTEM = ICATer_SYSTEM Xor 8
+        ICATer_SYSTEM = ICATer_SYSTEM Xor ICATer_NULL色表示
 
-        If (ICATer_SYSTEM And 8) Then
+        If (ICATer_SYSTEM And ICATer_NULL色表示) Then
             Me.ToolStripMenuItemNULL可項目強調表示.Text = "NULL項目強調表示 ON      Shift+N"
         Else
             Me.ToolStripMenuItemNULL可項目強調表示.Text = "NULL項目強調表示 OFF     Shift+N"
@@ -398,8 +398,8 @@ Partial Public Class ICATer
     End Sub
 
     Private Sub Psm_箱色表示_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        ICATer_SYSTEM = ICATer_SYSTEM Xor 16
-        If (ICATer_SYSTEM And 16) Then
+        ICATer_SYSTEM = ICATer_SYSTEM Xor ICATer_箱色表示
+        If (ICATer_SYSTEM And ICATer_箱色表示) Then
             ' Cloning gives i_色 its own array, so changes to the current colours never alter
             ' the standard or monochrome tables.
             i_色 = i_色_白黒.Clone()
@@ -504,7 +504,7 @@ Partial Public Class ICATer
 
     Private Sub Psm_kR継承_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
         ' Bit 8 of ICATer_env is toggled without a redraw.
-        ICATer_env = ICATer_env Xor 8
+        ICATer_env = ICATer_env Xor ICATer_条無継承
     End Sub
 
     Private Sub Psm_DBG_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)

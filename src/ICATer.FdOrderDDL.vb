@@ -326,7 +326,7 @@ Partial Public Class ICATer
                         ' Foreign keys are written only after every create table, so a reference
                         ' never names a table created later in the script. They are written only
                         ' when bit 2^20 of ICATer_env is set.
-                        If (ICATer_env And 1048576) <> 0 Then
+                        If (ICATer_env And ICATer_DDL_FKEY) <> 0 Then
                             create_DDL_参照(csvbuf, N_選箱A(i), nk)
                             add_buf_csv(csvbuf, c_改行)
                         End If

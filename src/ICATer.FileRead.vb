@@ -312,7 +312,7 @@ Partial Public Class ICATer
         cICATer_Ver = get_buf_s(ibuf, ip)
         ICATer_SYSTEM = get_buf_i(ibuf, ip, 4)
         'اوو SYSTEMによる箱色チェック
-        If (ICATer_SYSTEM And 16) Then
+        If (ICATer_SYSTEM And ICATer_箱色表示) Then
             i_色 = i_色_白黒.Clone()
             ToolStripMenuItem箱色.Text = "箱色表示切替 (現在：TM標準配色)"
         Else
@@ -635,11 +635,11 @@ Partial Public Class ICATer
         ICATer_SYSTEM = 0
 
         '初期表示状態
-        ICATer_SYSTEM = ICATer_SYSTEM Xor 2
-        ICATer_SYSTEM = ICATer_SYSTEM Xor 4
-        ICATer_SYSTEM = ICATer_SYSTEM Xor 16
+        ICATer_SYSTEM = ICATer_SYSTEM Xor ICATer_物理表示
+        ICATer_SYSTEM = ICATer_SYSTEM Xor ICATer_メモ表示
+        ICATer_SYSTEM = ICATer_SYSTEM Xor ICATer_箱色表示
         'اوو ファイル読込時 SYSTEMによる箱色チェック
-        If (ICATer_SYSTEM And 16) Then
+        If (ICATer_SYSTEM And ICATer_箱色表示) Then
             i_色 = i_色_白黒.Clone()
             ToolStripMenuItem箱色.Text = "箱色表示切替 (現在：TM標準配色)"
         Else
@@ -678,17 +678,17 @@ Partial Public Class ICATer
         Call set_開始終了日(c_終日)
     End Sub
     Private Sub set_表示状態()
-        If ICATer_SYSTEM And 32 Then
+        If ICATer_SYSTEM And ICATer_強調表示 Then
             ToolStripMenuItem実装強調表示.Text = "実装強調表示 ON          Shift+X"
         Else
             ToolStripMenuItem実装強調表示.Text = "実装強調表示 OFF         Shift+X"
         End If
-        If ICATer_SYSTEM And 8 Then
+        If ICATer_SYSTEM And ICATer_NULL色表示 Then
             ToolStripMenuItemNULL可項目強調表示.Text = "NULL項目強調表示 ON      Shift+N"
         Else
             ToolStripMenuItemNULL可項目強調表示.Text = "NULL項目強調表示 OFF     Shift+N"
         End If
-        If ICATer_SYSTEM And 4 Then
+        If ICATer_SYSTEM And ICATer_メモ表示 Then
             ToolStripMenuItemメモ表示非表示.Text = "メモ表示 ON                          Shift+M"
         Else
             ToolStripMenuItemメモ表示非表示.Text = "メモ表示 OFF                         Shift+M"

@@ -296,7 +296,7 @@ Partial Public Class ICATer
         cICATer_Ver = "2.230104 前回保存時刻＝" + time.ToString("yyMMdd HH:mm:ss")
         chg_タイトル(buf)
         ' Bit value 4 of ICATer_env turns on a confirmation showing the byte count written.
-        If (ICATer_env And 2 ^ 2) <> 0 Then
+        If (ICATer_env And ICATer_保存ダロ) <> 0 Then
             MsgBox("書込み完了しました　" & buf.nbyt)
         End If
     End Sub

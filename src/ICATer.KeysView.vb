@@ -326,28 +326,28 @@ nxt_i:
 		ElseIf e.Shift Then
 			Select Case e.KeyCode
 				Case Keys.S
-					If (ICATer_SYSTEM And 2) <> 0 Then
-						If (ICATer_SYSTEM And 1) <> 0 Then
+					If (ICATer_SYSTEM And ICATer_物理表示) <> 0 Then
+						If (ICATer_SYSTEM And ICATer_物名表示) <> 0 Then
 							' Bits 1 and 2 step as a two-bit counter going down: 0 becomes 3, then
 							' 2, then 1, then 0 again.
-							ICATer_SYSTEM = ICATer_SYSTEM Xor 1
+							ICATer_SYSTEM = ICATer_SYSTEM Xor ICATer_物名表示
 						Else
-							ICATer_SYSTEM = ICATer_SYSTEM Xor 1
-							ICATer_SYSTEM = ICATer_SYSTEM Xor 2
+							ICATer_SYSTEM = ICATer_SYSTEM Xor ICATer_物名表示
+							ICATer_SYSTEM = ICATer_SYSTEM Xor ICATer_物理表示
 						End If
 					Else
-						If (ICATer_SYSTEM And 1) <> 0 Then
-							ICATer_SYSTEM = ICATer_SYSTEM Xor 1
+						If (ICATer_SYSTEM And ICATer_物名表示) <> 0 Then
+							ICATer_SYSTEM = ICATer_SYSTEM Xor ICATer_物名表示
 						Else
-							ICATer_SYSTEM = ICATer_SYSTEM Xor 2
-							ICATer_SYSTEM = ICATer_SYSTEM Xor 1
+							ICATer_SYSTEM = ICATer_SYSTEM Xor ICATer_物理表示
+							ICATer_SYSTEM = ICATer_SYSTEM Xor ICATer_物名表示
 						End If
 					End If
 					Picture箱.Refresh()
 				Case Keys.D
 					'箱色区分変更Shift+D
-					ICATer_SYSTEM = ICATer_SYSTEM Xor 16
-					If (ICATer_SYSTEM And 16) <> 0 Then
+					ICATer_SYSTEM = ICATer_SYSTEM Xor ICATer_箱色表示
+					If (ICATer_SYSTEM And ICATer_箱色表示) <> 0 Then
 						i_色 = i_色_白黒.Clone
 						ToolStripMenuItem箱色.Text = "箱色表示切替  TM標準配色     Shift+D"
 					Else
@@ -358,8 +358,8 @@ nxt_i:
 					Picture箱.Refresh()
 					i処理_PUSH(True)
 				Case Keys.X
-					ICATer_SYSTEM = ICATer_SYSTEM Xor 32
-					If (ICATer_SYSTEM And 32) <> 0 Then
+					ICATer_SYSTEM = ICATer_SYSTEM Xor ICATer_強調表示
+					If (ICATer_SYSTEM And ICATer_強調表示) <> 0 Then
 						ToolStripMenuItem実装強調表示.Text = "実装強調表示 ON          Shift+X"
 					Else
 						ToolStripMenuItem実装強調表示.Text = "実装強調表示 OFF         Shift+X"
@@ -368,8 +368,8 @@ nxt_i:
 					Picture箱.Refresh()
 					i処理_PUSH(True)
 				Case Keys.M
-					ICATer_SYSTEM = ICATer_SYSTEM Xor 4
-					If (ICATer_SYSTEM And 4) <> 0 Then
+					ICATer_SYSTEM = ICATer_SYSTEM Xor ICATer_メモ表示
+					If (ICATer_SYSTEM And ICATer_メモ表示) <> 0 Then
 						ToolStripMenuItemメモ表示非表示.Text = "メモ表示 ON                           Shift+M"
 					Else
 						ToolStripMenuItemメモ表示非表示.Text = "メモ表示 OFF                          Shift+M"
@@ -379,8 +379,8 @@ nxt_i:
 					i処理_PUSH(True)
 
 				Case Keys.N
-					ICATer_SYSTEM = ICATer_SYSTEM Xor 8
-					If (ICATer_SYSTEM And 8) <> 0 Then
+					ICATer_SYSTEM = ICATer_SYSTEM Xor ICATer_NULL色表示
+					If (ICATer_SYSTEM And ICATer_NULL色表示) <> 0 Then
 						ToolStripMenuItemNULL可項目強調表示.Text = "NULL項目強調表示 ON      Shift+N"
 					Else
 						ToolStripMenuItemNULL可項目強調表示.Text = "NULL項目強調表示 OFF     Shift+N"

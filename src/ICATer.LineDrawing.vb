@@ -116,7 +116,7 @@ Partial Public Class ICATer
                     sFont = Font_Box
                     fFont = Font_Box名
                     brush対応表 = Brush_対応表
-                    If ICATer_SYSTEM And 16 Then
+                    If ICATer_SYSTEM And ICATer_箱色表示 Then
                         hBrush = Brush_Box白黒
                     Else
                         hBrush = Brush_Box
@@ -130,9 +130,9 @@ Partial Public Class ICATer
                         Else
                             krPen = pen_非実装
                         End If
-                        If ICATer_SYSTEM And 32 Then
+                        If ICATer_SYSTEM And ICATer_強調表示 Then
                             bBrush.Dispose()
-                            If ICATer_SYSTEM And 16 Then
+                            If ICATer_SYSTEM And ICATer_箱色表示 Then
                                 bBrush = New SolidBrush(Drawing.Color.LightGray)
                                 sPen = pen_非実装白黒
                                 krPen = pen_非実装白黒

@@ -683,18 +683,18 @@ Partial Public Class ICATer
     Private Sub cmd_物理表示切替()
         ' The low two bits of ICATer_SYSTEM step through 0, 3, 2, 1 and back to 0 on each call.
         ' Higher bits are never touched.
-        If (ICATer_SYSTEM And 2) Then
-            If (ICATer_SYSTEM And 1) Then
-                ICATer_SYSTEM = ICATer_SYSTEM Xor 1
+        If (ICATer_SYSTEM And ICATer_物理表示) Then
+            If (ICATer_SYSTEM And ICATer_物名表示) Then
+                ICATer_SYSTEM = ICATer_SYSTEM Xor ICATer_物名表示
             Else
-                ICATer_SYSTEM = ICATer_SYSTEM Xor 1
-                ICATer_SYSTEM = ICATer_SYSTEM Xor 2
+                ICATer_SYSTEM = ICATer_SYSTEM Xor ICATer_物名表示
+                ICATer_SYSTEM = ICATer_SYSTEM Xor ICATer_物理表示
             End If
-        ElseIf (ICATer_SYSTEM And 1) Then
-            ICATer_SYSTEM = ICATer_SYSTEM Xor 1
+        ElseIf (ICATer_SYSTEM And ICATer_物名表示) Then
+            ICATer_SYSTEM = ICATer_SYSTEM Xor ICATer_物名表示
         Else
-            ICATer_SYSTEM = ICATer_SYSTEM Xor 2
-            ICATer_SYSTEM = ICATer_SYSTEM Xor 1
+            ICATer_SYSTEM = ICATer_SYSTEM Xor ICATer_物理表示
+            ICATer_SYSTEM = ICATer_SYSTEM Xor ICATer_物名表示
         End If
         Picture箱.Refresh()
     End Sub

@@ -25,7 +25,7 @@ Partial Public Class ICATer
 		Dim l終点Y As Long
 
 		With S_関係(L_選関係)
-			If (ICATer_env And 2) <> 0 Then
+			If (ICATer_env And ICATer_結線紙枠) <> 0 Then
 				'GRID合わせ
 				get_線座標(.Node, lXY(0), lXY(1), L_選線)
 				If id_変X = 0 Then j = 1 Else j = 0 'GRID進行方向
@@ -545,7 +545,7 @@ Partial Public Class ICATer
         e.Graphics.ResetTransform()
         e.Graphics.ScaleTransform(facter, facter, Drawing2D.MatrixOrder.Append)
 
-        If (ICATer_env And 1) <> 0 Then
+        If (ICATer_env And ICATer_紙枠表示) <> 0 Then
             For i_x = 0 To MAX_用紙横
                 ' Grid lines alternate between the paper pen and yellow.
                 If i_x Mod 2 = 0 Then
@@ -646,7 +646,7 @@ Partial Public Class ICATer
 
                 ' Bit 16 of ICATer_SYSTEM selects monochrome. Bit 32 greys out unimplemented
                 ' boxes.
-                If (ICATer_SYSTEM And 16) <> 0 Then
+                If (ICATer_SYSTEM And ICATer_箱色表示) <> 0 Then
                     brush枠 = Brush_Box白黒
                 Else
                     brush枠 = Brush_Box
@@ -658,9 +658,9 @@ Partial Public Class ICATer
                     Else
                         pen枠実物理 = pen_非実装
                     End If
-                    If (ICATer_SYSTEM And 32) <> 0 Then
+                    If (ICATer_SYSTEM And ICATer_強調表示) <> 0 Then
                         myBrush.Dispose()
-                        If (ICATer_SYSTEM And 16) <> 0 Then
+                        If (ICATer_SYSTEM And ICATer_箱色表示) <> 0 Then
                             myBrush = New SolidBrush(Color.LightGray)
                             pen系 = pen_非実装白黒
                             pen枠実物理 = pen_非実装白黒
@@ -688,7 +688,7 @@ Partial Public Class ICATer
                     Paint_DrawLine(e, pen系, .lP(0), .lP(1) + .ih, .lP(0) + .i幅高(0), .lP(1) + .ih)
                     Paint_DrawLine(e, pen系, .lP(0) + .iV, .lP(1) + .ih, .lP(0) + .iV, .lP(1) + .i幅高(1))
                     If (ifacter > 20) Then
-                        If (ICATer_SYSTEM And 16) <> 0 Then
+                        If (ICATer_SYSTEM And ICATer_箱色表示) <> 0 Then
                             ReDraw_項目名(S_箱(NoBox), font線, brush枠, e)
                         Else
                             If .iタイプ = 3 Then
@@ -699,7 +699,7 @@ Partial Public Class ICATer
                         End If
                     End If
                 End If
-                If (ICATer_SYSTEM And 16) <> 0 Then
+                If (ICATer_SYSTEM And ICATer_箱色表示) <> 0 Then
                     ReDraw_Entity名(S_箱(NoBox), font表示, brush枠, e)
                 Else
                     If .iタイプ = 3 Then
@@ -796,7 +796,7 @@ Partial Public Class ICATer
         Dim brush As SolidBrush
         ' Memos are shown only when bit 4 of ICATer_SYSTEM is set, and only if inside the visible
         ' range.
-        If (ICATer_SYSTEM And 4) <> 0 Then
+        If (ICATer_SYSTEM And ICATer_メモ表示) <> 0 Then
 
             If wメモ.b有効 = True Then
                 If bchk_表示範囲2P(wメモ.lP(0), wメモ.lP(1), wメモ.lP(0) + wメモ.i幅高(0), wメモ.lP(1) + wメモ.i幅高(1)) = True Then

@@ -402,7 +402,7 @@ L_err:
                 Else
                     ' A box not marked for implementation is still output when it has a physical
                     ' name and bit &H200000 is set in ICATer_env.
-                    If (ICATer_env And &H200000) <> 0 Then
+                    If (ICATer_env And ICATer_DDL_非実) <> 0 Then
                         Return True
                     Else
                         Return False

@@ -494,7 +494,7 @@ Partial Public Class ICATer
     Private Sub PopUp_空右click()
         ' Bit 8 of ICATer_env holds the state. The label shows the current state followed by the
         ' state a click would switch to.
-        If (ICATer_env And 8) <> 0 Then
+        If (ICATer_env And ICATer_条無継承) <> 0 Then
             Psm_kR継承.Text = "(R)無条件継承 On ⇒ Off"
         Else
             Psm_kR継承.Text = "(R)無条件継承 Off ⇒ On"

@@ -392,20 +392,20 @@ Partial Public Class ICATer		'2.13
 					Case "ページ枠表示:ON"	'ページ枠線制御			'V1.03 1.30.00
 						' Flags are toggled with Xor, so a line repeated in the settings file
 						' switches the flag back off.
-						ICATer_env = ICATer_env Xor 1
+						ICATer_env = ICATer_env Xor ICATer_紙枠表示
 					Case "結線ページ枠線:ON"	' ページ枠線制御	'V1.03 1.30.00
-						ICATer_env = ICATer_env Xor 2					'1.31.10
+						ICATer_env = ICATer_env Xor ICATer_結線紙枠					'1.31.10
 					Case "ページ枠線色:ブルー"	'V1.03 1.30.02
 						pen_紙 = New Pen(Color.Blue, 1)
 					Case "保存時ダイアログ:ON" '環境設定dialog		'V5.22
-						ICATer_env = ICATer_env Xor 4
+						ICATer_env = ICATer_env Xor ICATer_保存ダロ
 					Case "無条件(R)継承:ON" '環境設定dialog		'22,11,06
-						ICATer_env = ICATer_env Xor 8
+						ICATer_env = ICATer_env Xor ICATer_条無継承
 
 					Case "DDL_FKEY:ON"		'2.20--------- DDL fkey出力のHint 2.01 add---------------
-						ICATer_env = ICATer_env Xor &H100000				'V5.30 03.port
+						ICATer_env = ICATer_env Xor ICATer_DDL_FKEY				'V5.30 03.port
 					Case "DDL_非実装出力:ON"		'view DD一覧から非実装定義を抑制する2.25
-						ICATer_env = ICATer_env Xor &H200000	'2.25
+						ICATer_env = ICATer_env Xor ICATer_DDL_非実	'2.25
 
 					Case "ID:個体指定子"		'V5.30 fix11
 						c_ID = "個体指定子追加"
@@ -462,7 +462,7 @@ Partial Public Class ICATer		'2.13
 						End If
 
 					Case "実装強調表示:ON"		'V1.05A
-						ICATer_SYSTEM = ICATer_SYSTEM Xor 32		'V1.06.0
+						ICATer_SYSTEM = ICATer_SYSTEM Xor ICATer_強調表示		'V1.06.0
 					Case "FWモード:ON"		'V1.00
 
 						ICATer_env = ICATer_env Xor ICATer_FWMD_CHK		'V5.35

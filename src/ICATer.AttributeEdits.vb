@@ -506,15 +506,15 @@ Partial Public Class ICATer
 		exchg(p始点.X, p終点.X, bexc)
 		exchg(p始点.Y, p終点.Y, bexc)
 	End Sub
-	Private Sub exchg(ByRef mn As VariantType, ByRef mx As VariantType, ByRef bexc As Boolean)
+	Private Sub exchg(ByRef mn As Long, ByRef mx As Long, ByRef bexc As Boolean)
 		bexc = False
 		If mn > mx Then
 			exchg_krl(mn, mx)
 			bexc = True
 		End If
 	End Sub
-	Private Sub exchg_krl(ByRef mn As VariantType, ByRef mx As VariantType)
-		Dim mm As VariantType
+	Private Sub exchg_krl(ByRef mn As Long, ByRef mx As Long)
+		Dim mm As Long
 		mm = mn
 		mn = mx
 		mx = mm

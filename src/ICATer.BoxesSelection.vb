@@ -150,8 +150,8 @@ Partial Public Class ICATer
             End If
         End If
     End Function
-    Private Function bchk_P範囲(ByVal ix As VariantType, ByVal iy As VariantType, _
-       ByVal i0x As VariantType, ByVal i0y As VariantType, ByVal i1x As VariantType, ByVal i1y As VariantType, _
+    Private Function bchk_P範囲(ByVal ix As Long, ByVal iy As Long, _
+       ByVal i0x As Long, ByVal i0y As Long, ByVal i1x As Long, ByVal i1y As Long, _
        ByVal itol As Integer) As Boolean
         Dim btemp As Boolean
 

@@ -303,7 +303,7 @@ Partial Public Class ICATer
         Node.lP = New Long(1) {}
         ' i算法 0 marks the slot free for set_仮ノード and ends the scan in reset_仮2ノード. Allocating lP
         ' first lets a node that has no array yet be cleared.
-        set_ノード(Node, VariantType.Empty, VariantType.Empty, 0, 0, -1, False)
+        set_ノード(Node, 0, 0, 0, 0, -1, False)
     End Sub
     Private Sub create_ノード(ByRef Node() As Sノード)
         ' Leaves end nodes 0 and 14 untouched, since they hold the legs.
@@ -557,10 +557,8 @@ Partial Public Class ICATer
             End If
         Next
     End Sub
-    Private Sub set_ノード(ByRef Node As Sノード, ByVal ixl As VariantType, ByVal iyl As VariantType, ByVal i点区分 As Integer, _
+    Private Sub set_ノード(ByRef Node As Sノード, ByVal ixl As Long, ByVal iyl As Long, ByVal i点区分 As Integer, _
                            ByVal i算法 As Integer, ByVal Nobox As Integer, ByVal b新箱 As Boolean)
-        ' Coordinates pass through VariantType parameters, which are Integer-based, so they must
-        ' fit in Int32.
         Node.lP(0) = ixl
         Node.lP(1) = iyl
         set_ノードMode(Node, i点区分, i算法, Nobox, b新箱)

@@ -171,7 +171,7 @@ Public Class Form検索
                     If CkbE根拠.Checked Then
                         If bchk_検索(ICATer.S_箱(ic).c区分根拠, cdata) Then
                             ' The rationale is listed only for boxes where ICATer.bexist_箱関係(ic,
-                            ' 11) holds, even when the text matches.
+                            ' E関係.e_従属) holds, even when the text matches.
                             If ICATer.bexist_箱関係(ic, E関係.e_従属) Then
                                 set_list1(ni, ICATer.S_箱(ic).c区分根拠, ICATer.S_箱(ic).cBox名, CStr(0), cc_KK, CStr(ic), CStr(0))
                             End If

@@ -765,20 +765,20 @@ Partial Public Class ICATer
                         Call reset_node(S_関係(TLngCount), S_関係(TLngCount).Node, 0, 1)
                         Select Case S_関係(TLngCount).i関係タイプ
                             '2-1 1対1 3-1多対1 
-                            Case ICATer関係_サブセット, ICATer関係_同一
+                            Case ic_対照表, ic_対応表
                                 Call create_新箱関係(TLngCount, S_関係(TLngCount).i箱情報(2).Nobox)
                         End Select
                     Case 3 '1位被
                         Call reset_node(S_関係(TLngCount), S_関係(TLngCount).Node, 0, 1)
                         Select Case S_関係(TLngCount).i関係タイプ
                             '1-2 1対1 1-3 1対多
-                            Case ICATer関係_サブセット, ICATer関係_同一
+                            Case ic_対照表, ic_対応表
                                 Call create_新箱関係(TLngCount, S_関係(TLngCount).i箱情報(2).Nobox)
                         End Select
                     Case 4 '多位提
                         Select Case S_関係(TLngCount).i関係タイプ
                             '2-2 多対多
-                            Case ICATer関係_サブセット, ICATer関係_同一
+                            Case ic_対照表, ic_対応表
                                 Call create_新箱関係(TLngCount, S_関係(TLngCount).i箱情報(2).Nobox)
                         End Select
 

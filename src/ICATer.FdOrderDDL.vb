@@ -638,9 +638,9 @@ Partial Public Class ICATer
             Next i
             For i = 1 To N_選箱A(0)
                 If bchk_物理非実装(N_選箱A(i)) Then
-                    ' A table name fails when it is longer than j_スクロ (27) characters, empty, or
+                    ' A table name fails when it is longer than 27 characters, empty, or
                     ' contains a comma, line break, period or "・".
-                    If S_箱(N_選箱A(i)).c表箱名.Length > j_スクロ Or S_箱(N_選箱A(i)).c表箱名 = "" Or bchk_制御文字(S_箱(N_選箱A(i)).c表箱名) = False Then
+                    If S_箱(N_選箱A(i)).c表箱名.Length > 27 Or S_箱(N_選箱A(i)).c表箱名 = "" Or bchk_制御文字(S_箱(N_選箱A(i)).c表箱名) = False Then
                         add_選(i選箱, N_選箱A(i))
                     End If
                     chk_物理項(i選項, S_箱(N_選箱A(i)).L_細属性, N_選箱A(i), 0, S_箱(N_選箱A(i)).nL)
@@ -676,7 +676,7 @@ Partial Public Class ICATer
             Next i
             For i = 1 To n_箱
                 If bchk_物理非実装(i) Then
-                    If S_箱(i).c表箱名.Length > j_スクロ Or S_箱(i).c表箱名 = "" Or bchk_制御文字(S_箱(i).c表箱名) = False Then
+                    If S_箱(i).c表箱名.Length > 27 Or S_箱(i).c表箱名 = "" Or bchk_制御文字(S_箱(i).c表箱名) = False Then
                         add_選(i選箱, i)
                     End If
                     chk_物理項(i選項, S_箱(i).L_細属性, i, 0, S_箱(i).nL)

@@ -235,7 +235,7 @@ Partial Public Class ICATer
     Private Sub Reset_色線(ByRef pen色線 As Pen)
         With pen色線
             Select Case .Color
-                Case Drawing.Color.FromArgb(io_終了, 0, 0, 128), Drawing.Color.FromArgb(io_終了, 0, 0, 0)
+                Case Drawing.Color.FromArgb(255, 0, 0, 128), Drawing.Color.FromArgb(255, 0, 0, 0)
                     pen色線.Width = 1.0!
                 Case Else
                     pen色線.Width = 1.0!

@@ -1,11 +1,5 @@
 Partial Public Class ICATer
 
-    ''' <summary>
-    ''' Relation types that carry a branch box in i箱情報(2) and a second route in sNode.
-    ''' </summary>
-    Private Const ICATer関係_サブセット As Integer = ic_対照表
-    Private Const ICATer関係_同一 As Integer = ic_対応表
-
 #Region "スロット取得"
     ''' <summary>
     ''' Boxes start at 1, so the returned slot is never 0. The list only grows; a cancelled box

@@ -597,7 +597,7 @@ L_err:
 
     Private Sub set_FD_atr(ByRef cbuf As Sbuf, w細属性 As S細属性)
         Dim ctyp As String
-        add_buf_csv(cbuf, S_属性(w細属性.No属性).c属性名 & cget_空白(S_属性(w細属性.No属性).c属性名, j_clik名))
+        add_buf_csv(cbuf, S_属性(w細属性.No属性).c属性名 & cget_空白(S_属性(w細属性.No属性).c属性名, 25))
         add_buf_csv(cbuf, "," & w細属性.c物理名称 & cget_空白(w細属性.c物理名称, 20))
         ctyp = cFD_DD記号(iget_DD形式(w細属性.cデータ形式))
         Select Case w細属性.cデータ形式

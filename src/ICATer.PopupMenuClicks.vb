@@ -257,11 +257,11 @@ Lb_found:
                     If Not IsNothing(S_関係(i).i箱情報(j)) And S_関係(i).i箱情報(j).Nobox = N_選箱A(1) Then
                         ' The four tests are separate Ifs checked in order. A node matching
                         ' several is redrawn more than once, and a later test sees coordinates
-                        ' an earlier one moved. RGB(io_終了, 0, 0) is full red.
+                        ' an earlier one moved. RGB(255, 0, 0) is full red.
                         If S_関係(i).Node(14).lP(1) = S_箱(N_選箱A(1)).i幅高(1) Then
                             '  −−　ノード駆動の場合（線の変型）　−−−−−−−−−−−−−
                             '    　　ノードを全部駆動する
-                            S_関係(i).L色 = RGB(io_終了, 0, 0)
+                            S_関係(i).L色 = RGB(255, 0, 0)
                             S_関係(i).Node(14).lP(0) = S_箱(N_選箱A(1)).i幅高(0) / 2
                             S_関係(i).Node(13).lP(0) = S_箱(N_選箱A(1)).i幅高(0) / 2
                             ' Drop_変形線 takes no argument; the relation index reaches it
@@ -272,7 +272,7 @@ Lb_found:
                         If S_関係(i).Node(14).lP(0) = S_箱(N_選箱A(1)).i幅高(0) Then
                             '  −−　ノード駆動の場合（線の変型）　−−−−−−−−−−−−−
                             '    　　ノードを全部駆動する
-                            S_関係(i).L色 = RGB(io_終了, 0, 0)
+                            S_関係(i).L色 = RGB(255, 0, 0)
                             S_関係(i).Node(14).lP(1) = S_箱(N_選箱A(1)).i幅高(1) / 2
                             S_関係(i).Node(13).lP(1) = S_箱(N_選箱A(1)).i幅高(1) / 2
                             L_選関係 = i
@@ -281,14 +281,14 @@ Lb_found:
                         If S_関係(i).Node(14).lP(0) = 0 Then
                             '  −−　ノード駆動の場合（線の変型）　−−−−−−−−−−−−−
                             '    　　ノードを全部駆動する
-                            S_関係(i).L色 = RGB(io_終了, 0, 0)
+                            S_関係(i).L色 = RGB(255, 0, 0)
                             L_選関係 = i
                             Call Drop_変形線()
                         End If
                         If S_関係(i).Node(14).lP(1) = 0 Then
                             '  −−　ノード駆動の場合（線の変型）　−−−−−−−−−−−−−
                             '    　　ノードを全部駆動する
-                            S_関係(i).L色 = RGB(io_終了, 0, 0)
+                            S_関係(i).L色 = RGB(255, 0, 0)
                             L_選関係 = i
                             Call Drop_変形線()
                         End If

@@ -27,18 +27,18 @@ Partial Public Class ICATer
             '＞＞移動中≪≪
 			If bAuto_Scroll = False Then
 				Select Case i_Comモード
-					Case 16, 24
+					Case j_項移動, j_clik項
 						Picture箱.Refresh()
 						' The mode is set to 16 before Draw_移動属性 runs, because that routine may
 						' reset it to 0 to cancel the drag. The next left click then drops the
 						' attribute through case 16.
-						i_Comモード = 16
+						i_Comモード = j_項移動
 						Draw_移動属性()
 						
-					Case 20
+					Case j_箱変形
 						Draw_変形枠()
 						
-					Case 10, 17, 19, 22, 25
+					Case j_箱選択, j_複移動, j_図移動, j_clik箱, j_clik名
 						Draw_移動etc()
 
 					Case 9
@@ -48,25 +48,25 @@ Partial Public Class ICATer
 						' moves the selection.
 						Select Case ID_選辺
 							Case 0, 3, 10
-								i_Comモード = 20
+								i_Comモード = j_箱変形
 								Draw_変形枠()
 							Case Else
 								Draw_移動etc()
 						End Select
 						
-					Case 1, 21
+					Case j_箱作成, 21
                         Draw_範囲(sender, e)
 
-                    Case 23
+                    Case j_clik線
                         Picture箱.Refresh()
                         Draw_変形線()
 						
-					Case 12, 13, 26
+					Case j_AA移動, j_AA修正, j_clikAA
                         Picture箱.Refresh()
                         Draw_移動メモ枠()
                         ' Modes 13 and 26 fold into 12 once dragging starts, so the click that
                         ' ends the drag drops the memo.
-                        i_Comモード = 12
+                        i_Comモード = j_AA移動
 						
 				End Select
 			End If
@@ -77,7 +77,7 @@ Partial Public Class ICATer
             Else
                 '＞＞単純マウス移動中≪≪
                 Select Case i_Comモード
-                    Case 8
+                    Case j_関係付
                         Picture箱.Refresh()
                         ' N_選箱A(0) holds the count of selected boxes, and elements 1 onward hold
                         ' their indices. The preview appears only once two boxes are chosen.
@@ -89,16 +89,16 @@ Partial Public Class ICATer
                             Draw_新生枠()
                         End If
 
-                    Case 7
+                    Case i_AA作成
                         Picture箱.Refresh()
                         Draw_作成メモ枠()
 
-                    Case 28
+                    Case j_ペース
                         Picture箱.Refresh()
                         Lget_ペースト移動量()
                         Draw_新生枠()
 
-                    Case 2, 3, 4, 5, 6, 30
+                    Case i_VE作成, i_MO作成, i_SS作成, i_RC作成, i_HD作成, i_R_HD作成
                         Picture箱.Refresh()
                         L_mi(0) = 0
                         L_mi(1) = 0
@@ -182,7 +182,7 @@ Partial Public Class ICATer
         If e.Button <> MouseButtons.Left Then Exit Sub
         Call get_箱(L_NO, L_loc)
         Select Case i_Comモード
-            Case 1 To 8, 28 To 30
+            Case j_箱作成 To j_関係付, j_ペース To i_R_HD作成
                 Exit Sub
             Case j_箱名修, j_属性修
                 Call upd_属性()
@@ -192,7 +192,7 @@ Partial Public Class ICATer
                     Exit Sub
                 End If
         End Select
-        If L_NO > 0 AndAlso bkey_Ctl AndAlso (i_Comモード = 9 Or i_Comモード = 22) AndAlso Not bchk_箱選択(L_NO) Then
+        If L_NO > 0 AndAlso bkey_Ctl AndAlso (i_Comモード = j_複選択 Or i_Comモード = j_clik箱) AndAlso Not bchk_箱選択(L_NO) Then
             Call add_箱(L_NO)
             i_Comモード = 9
             Exit Sub
@@ -231,22 +231,22 @@ Partial Public Class ICATer
 		If i_Comマウス = &H100000 Then
             '========================================
             Select Case i_Comモード
-                Case 14
+                Case j_箱名修
 
-                Case 24
+                Case j_clik項
                     Picture箱.Refresh()
                     Call Draw_属性()
 
-                Case 15
+                Case j_属性修
 
                     ' N_選箱A(N_選箱A(0)) is the last selected box.
                     Call edt_属性2(N_選箱A(N_選箱A(0)), i_属, i_属性区分)
                     Call clear_モード()
 
-                Case 16
+                Case j_項移動
                     Call Drop_属性()
 
-                Case 19
+                Case j_図移動
                     Call Drop_メモ()
                     Call Drop_図形()
                     ' The selection stays active only while more than one box or memo remains
@@ -255,30 +255,30 @@ Partial Public Class ICATer
                         i_Comモード = 9
                         Picture箱.Refresh()
                     Else
-                        i_Comモード = 0
+                        i_Comモード = j_フリー
                     End If
 
                 Case 10
 
 
-                Case 12
+                Case j_AA移動
                     Call Drop_メモ()
                     Call i処理_PUSH(True)
                     Call clear_メモ()
 
-                Case 22, 25
+                Case j_clik箱, j_clik名
                     Call get_箱(L_NO, L_loc)
                     If L_NO > 0 Then
                         Call set_箱(L_NO, L_loc)    '選択単一移動変動
                         Picture箱.Refresh()
                     End If
                     ' Mode 25 becomes 22, so further clicks keep adding boxes to the selection.
-                    i_Comモード = 22    '＞＞複選択始点≪≪
+                    i_Comモード = j_clik箱    '＞＞複選択始点≪≪
 
-                Case 20
+                Case j_箱変形
                     Call Drop_変形箱()
 
-                Case 23
+                Case j_clik線
                     ' With no displacement the line is only repainted, and no undo step is pushed.
                     If id_変X = 0 And id_変Y = 0 Then
                         Picture箱.Refresh()
@@ -287,9 +287,9 @@ Partial Public Class ICATer
                     End If
 
                     '---------------------------------------
-                Case 1
+                Case j_箱作成
                     Call Create_Box()
-                    i_Comモード = 0
+                    i_Comモード = j_フリー
 
 
                 Case 21
@@ -311,13 +311,13 @@ Partial Public Class ICATer
                         Call clear_モード()
                     End If
 
-                Case 8
+                Case j_関係付
                     Call set_関係() '<=終点の解釈できれば同じ関数
 
-                Case 28
+                Case j_ペース
                     Call Drop_ペースト()
 
-                Case 4
+                Case i_SS作成
                     Call Drop_新箱(Npset)
                     '////次で可能か？＞複数一度に
                     Ni = iget_位相(S_箱(N_選箱A(1)).lP(0), S_箱(N_選箱A(1)).lP(0) + S_箱(N_選箱A(1)).i幅高(0), S_箱(Npset(0)).lP(0), S_箱(Npset(UBound(Npset))).lP(0) + S_箱(Npset(UBound(Npset))).i幅高(0))
@@ -336,7 +336,7 @@ Partial Public Class ICATer
 
                     Call i処理_PUSH(True)
 
-                Case 2, 3
+                Case i_VE作成, i_MO作成
                     fm_関係付.im_先 = -1
                     fm_関係付.im_後 = -1
                     fm_関係付.i0_先 = 1
@@ -350,7 +350,7 @@ Partial Public Class ICATer
                     End If
                     Call i処理_PUSH(True)
 
-                Case 6
+                Case i_HD作成
                     fm_関係付.im_先 = 1
                     fm_関係付.im_後 = 9
                     fm_関係付.i0_先 = 1
@@ -361,7 +361,7 @@ Partial Public Class ICATer
                     Call ReUesd_細属性(S_箱(N_選箱A(1)).nL, S_箱(N_選箱A(1)).L_細属性, S_箱(Npset(0)).nL, S_箱(Npset(0)).L_細属性, S_関係(TLngS).i関係タイプ, False)
                     Call i処理_PUSH(True)
 
-                Case 30
+                Case i_R_HD作成
                     fm_関係付.im_先 = 1
                     fm_関係付.im_後 = 9
                     fm_関係付.i0_先 = 1
@@ -372,7 +372,7 @@ Partial Public Class ICATer
                     Call ReUesd_細属性(S_箱(N_選箱A(1)).nL, S_箱(N_選箱A(1)).L_細属性, S_箱(Npset(0)).nL, S_箱(Npset(0)).L_細属性, S_関係(TLngS).i関係タイプ, False)
                     Call i処理_PUSH(True) '//未完＞選択複数時
 
-                Case 5
+                Case i_RC作成
                     fm_関係付.im_先 = 9
                     fm_関係付.im_後 = 0
                     fm_関係付.i0_先 = 1
@@ -385,15 +385,15 @@ Partial Public Class ICATer
 
                     Call i処理_PUSH(True) '//未完＞選択複数時
 
-                Case 7
+                Case i_AA作成
                     Call create_メモ(get_W2Z(m_drg終点))
                     Call i処理_PUSH(True)
 
-                Case 26
+                Case j_clikAA
                     Call Draw_メモ枠()
-                    i_Comモード = 13
+                    i_Comモード = j_AA修正
 
-                Case 29
+                Case j_繋ぎ換
                     Call get_箱(L_NO, L_loc)
                     i_Comモード = j_繋ぎ換
                     ' Clicking the first selected box keeps reconnect mode. Only boxes of type 0,
@@ -421,7 +421,7 @@ Partial Public Class ICATer
                 ' Finishing a scroll returns to the saved mode only for selection or drag modes.
                 ' Any other mode is cleared.
                 Select Case i_Comモード保存
-                    Case 9, 10, 22, 23, 24
+                    Case j_複選択, j_箱選択, j_clik箱, j_clik線, j_clik項
                         i_Comモード = i_Comモード保存
                     Case Else
                         Call clear_モード()
@@ -447,7 +447,7 @@ Partial Public Class ICATer
                             If i_属 > -1 Then
                                 Call PopUp_属右click()
                             Else
-                                i_Comモード = 22
+                                i_Comモード = j_clik箱
                                 Call PopUp_箱右click()
                             End If
                         ElseIf N_選メA(0) > 0 Then
@@ -647,7 +647,7 @@ Partial Public Class ICATer
             End If
         End If
         ' Editing always ends in idle mode, whether the dialog was confirmed or cancelled.
-        i_Comモード = 0
+        i_Comモード = j_フリー
     End Sub
 
     Private Sub Create_Box()
@@ -859,10 +859,10 @@ Partial Public Class ICATer
         ' With an attribute picked, the drag moves that attribute in mode 24. Otherwise it moves
         ' the selected boxes and memos together in mode 19.
         If i_属 > -1 Then
-            i_Comモード = 24
+            i_Comモード = j_clik項
             Call Draw_移動属性()
         Else
-            i_Comモード = 19
+            i_Comモード = j_図移動
             Call Draw_移動枠()
             Call Draw_移動メモ枠()
         End If
@@ -891,11 +891,11 @@ Partial Public Class ICATer
                     If L_I.iタイプ = 13 Then
                     ElseIf (Ni = 0 Or Ni = 1) Then
                     Else
-                        i_Comモード = 0
+                        i_Comモード = j_フリー
                         Exit Sub
                     End If
                 Else
-                    i_Comモード = 0
+                    i_Comモード = j_フリー
                     Exit Sub
                 End If
 

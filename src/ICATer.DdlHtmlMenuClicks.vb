@@ -295,7 +295,7 @@ Partial Public Class ICATer
     End Sub
     Private Sub Psm_箱作成Clicked(ByVal sender As System.Object, ByVal e As System.EventArgs)
 
-        i_Comモード = 1
+        i_Comモード = j_箱作成
         PopUp_右false()
         ' The new box starts at the cursor position, converted to picture-box coordinates, and
         ' is 200 by 100 pixels.
@@ -309,7 +309,7 @@ Partial Public Class ICATer
 
     Private Sub Psm_関係接続Clicked(ByVal sender As System.Object, ByVal e As System.EventArgs)
 
-        i_Comモード = 8
+        i_Comモード = j_関係付
         clear_箱()
         PopUp_右false()
 
@@ -330,7 +330,7 @@ Partial Public Class ICATer
 
         If Formメモ.ShowDialog(Me, "") = DialogResult.OK Then
             ' The memo placement mode is entered only when the memo dialog is confirmed.
-            i_Comモード = 7
+            i_Comモード = i_AA作成
         Else
         End If
 

@@ -291,7 +291,7 @@ Partial Public Class ICATer
             Select Case i_Comモード
                 ' Only these modes write the clipboard. In any other mode the clipboard is left as
                 ' it was.
-                Case 9, 10, 22
+                Case j_複選択, j_箱選択, j_clik箱
                     b = True
                     init_buf(clipbuf)
                     For Nobox = 1 To N_選箱A(0)
@@ -317,7 +317,7 @@ Partial Public Class ICATer
         Dim b As Boolean = False
         If N_選箱A(0) > 0 Then
             Select Case i_Comモード
-                Case 9, 10, 22
+                Case j_複選択, j_箱選択, j_clik箱
                     b = True
                     init_buf(clipbuf)
                     For Nobox = 1 To N_選箱A(0)
@@ -392,7 +392,7 @@ Partial Public Class ICATer
 
         ' In attribute mode only the name of the one focused attribute is copied, not the
         ' box-and-relation format, so it cannot be pasted back as diagram parts.
-        If i_Comモード = 24 And i_属 > -1 Then 	'属性のクリップボード保存
+        If i_Comモード = j_clik項 And i_属 > -1 Then 	'属性のクリップボード保存
             b = True
             init_buf(clipbuf)
 
@@ -451,7 +451,7 @@ Partial Public Class ICATer
             If N_選箱A(0) > 0 Or N_選メA(0) > 0 Then	'詳細内容をCLPBにセット
                 clear_選(N_選項A)
                 Select Case i_Comモード
-                    Case 9, 10, 13, 22
+                    Case j_複選択, j_箱選択, j_AA修正, j_clik箱
                         b = True
                         init_buf(clipbuf)
                         ' The write order here is version, time, boxes, attributes, relations,
@@ -579,7 +579,7 @@ Partial Public Class ICATer
         Select Case i_Comモード
             ' Cut runs only in these modes. In attribute mode 24 it does nothing, even though copy
             ' alone would copy the attribute name.
-            Case 9, 10, 13, 22
+            Case j_複選択, j_箱選択, j_AA修正, j_clik箱
                 cmd_コピー()
                 delete_図形()
         End Select
@@ -599,7 +599,7 @@ Partial Public Class ICATer
         i処理_POP()
     End Sub
     Private Sub cmd_再帰作成()
-        i_Comモード = 5
+        i_Comモード = i_RC作成
         create_新箱(S_箱(N_選箱A(1)).cBox名 + ".再帰表", 4, S_箱(N_選箱A(1)).eタイプ, False)
         PopUp_右false()
     End Sub
@@ -621,7 +621,7 @@ Partial Public Class ICATer
         With S_箱(N_選箱A(1))
             set_区分候補(S_箱(N_選箱A(1)), i先元, cBoxA, c名入力)
             If Formサブセット.ShowDialog(Me, c名入力, i先元, cBoxA, False, False, 3) = Windows.Forms.DialogResult.OK Then
-                i_Comモード = 4
+                i_Comモード = i_SS作成
                 n_新箱 = -1
                 ' Choices 0 and 2 set the input side to 0 and the source side to 1. Every other
                 ' choice swaps them.
@@ -657,12 +657,12 @@ Partial Public Class ICATer
         ' box in mode 30. Any other type does nothing and leaves the popup as it is.
         Select Case S_箱(N_選箱A(1)).iタイプ
             Case 1, 5, 6, 8
-                i_Comモード = 6
+                i_Comモード = i_HD作成
                 create_新箱(S_箱(N_選箱A(1)).cBox名 + ".Dtl", 6, 1, False)
 
                 PopUp_右false()
             Case 0, 18, 19
-                i_Comモード = 30
+                i_Comモード = i_R_HD作成
                 create_新箱(S_箱(N_選箱A(1)).cBox名 + ".Dtl", 19, 0, False)
                 PopUp_右false()
 
@@ -670,13 +670,13 @@ Partial Public Class ICATer
         End Select
     End Sub
     Private Sub cmd_MO作成()
-        i_Comモード = 3
+        i_Comモード = i_MO作成
         create_新箱(S_箱(N_選箱A(1)).cBox名 + ".MO", 12, 1, False)
 
         PopUp_右false()
     End Sub
     Private Sub cmd_クラス作成()
-        i_Comモード = 2
+        i_Comモード = i_VE作成
         create_新箱(S_箱(N_選箱A(1)).cBox名 + ".クラス", 9, 1, False)
         PopUp_右false()
     End Sub

@@ -379,33 +379,33 @@ Partial Public Class ICATer
 		' nobox starts at 0, so a relation that reports no box deletes none.
 		Dim nobox As Integer
 		Select Case i_Comモード
-			Case 23
+			Case j_clik線
 				delete_関係(S_関係(L_選関係), nobox)
 				If 1 <= nobox Then delete_箱(nobox)
-				i_Comモード = 0
+				i_Comモード = j_フリー
 				i処理_PUSH(True)
-			Case 10, 22
+			Case j_箱選択, j_clik箱
 				delete_選箱()
-				i_Comモード = 0
+				i_Comモード = j_フリー
 				i処理_PUSH(True)
 			Case 9
 				delete_選箱()
 				delete_メモ()
-				i_Comモード = 0
+				i_Comモード = j_フリー
 				i処理_PUSH(True)
-			Case 24
+			Case j_clik項
 				delete_属性()
 				' next_属性 restores this mode. It redraws if an attribute has shifted into the
 				' deleted index; otherwise it clears the mode.
 				i_Comモード保存 = i_Comモード
 				i処理_PUSH(True)
 				next_属性()
-			Case 13
+			Case j_AA修正
 				delete_メモ()
-				i_Comモード = 0
+				i_Comモード = j_フリー
 				i処理_PUSH(True)
-			Case 11
-			Case 12
+			Case j_線変形
+			Case j_AA移動
 			Case Else
 		End Select
 

@@ -328,18 +328,18 @@ Partial Public Class ICATer
         ' the row and name tests.
         Select Case i辺
             Case 0, 3, 5, 6, 10 ' 0:R,3:d,5:iH,6:IV,10:rd
-                i_Comモード = 20 ' 箱大小モード
+                i_Comモード = j_箱変形 ' 箱大小モード
             Case 1, 2
-                i_Comモード = 22 ' 箱動モード
+                i_Comモード = j_clik箱 ' 箱動モード
             Case Else
                 i_属 = iget_属(Nobox, i_属性区分)
                 If (i_属 > -1) Then
-                    i_Comモード = 24
+                    i_Comモード = j_clik項
                 Else
                     If (iget_箱名(Nobox) = 0) Then
                         i_Comモード = j_clik名
                     Else
-                        i_Comモード = 22 ' 箱動モード
+                        i_Comモード = j_clik箱 ' 箱動モード
                     End If
                 End If
         End Select
@@ -752,7 +752,7 @@ Partial Public Class ICATer
         If bChge Then
             Call i処理_PUSH(True)
         Else
-            i_Comモード = 0
+            i_Comモード = j_フリー
         End If
         Me.Text名称入力.Enabled = False
         Me.Text名称入力.Visible = False

@@ -667,11 +667,11 @@ nxt_i:
 			' Attribute rows are 16 units high below the header height ih.
 			oy = 16 * i_属 + S_箱(ibox).ih
 			i_属性区分 = i属性区分
-			i_Comモード = 24
+			i_Comモード = j_clik項
 		Else
 			ox = S_箱(ibox).i幅高(0) / 2
 			oy = S_箱(ibox).i幅高(1) / 2
-			i_Comモード = 22
+			i_Comモード = j_clik箱
 			i_属 = -1
 		End If
 

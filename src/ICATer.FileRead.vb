@@ -657,7 +657,7 @@ Partial Public Class ICATer
         bkey_Sft = False
         bkey_Alt = False
         i_保存 = -1
-        i_Comモード = 0
+        i_Comモード = j_フリー
 
         S_印刷.iPsz = 1
         S_印刷.i方向 = 0

@@ -236,7 +236,7 @@ Partial Public Class ICATer
         Select Case i_Comモード
             Case Ｎ操作モード.Ｎ選択, Ｎ操作モード.Ｎ選択_一括解除
             Case Else
-                i_Comモード = 0
+                i_Comモード = j_フリー
         End Select
 
         ' Any pushed edit counts as unsaved work for the prompt in bchk_保存.

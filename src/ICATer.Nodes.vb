@@ -293,7 +293,7 @@ Partial Public Class ICATer
         Next
     End Sub
     Private Sub clear_モード()
-        i_Comモード = 0
+        i_Comモード = j_フリー
         clear_メモ()
         clear_箱()
         i_属 = -1

@@ -584,12 +584,12 @@ Partial Public Class ICATer
             Next 'i_x
         End If
         Select Case i_Comモード
-            Case 8 To 10, 22, 25, 29
+            Case j_関係付 To j_箱選択, j_clik箱, j_clik名, j_繋ぎ換
                 Draw_枠影(e)
                 Draw_メモ影(e)
             Case j_clik線
                 Draw_線影(e)
-            Case 24
+            Case j_clik項
                 Draw_属性()
         End Select
 

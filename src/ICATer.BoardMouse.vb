@@ -54,7 +54,7 @@ Partial Public Class ICATer
 								Draw_移動etc()
 						End Select
 						
-					Case j_箱作成, 21
+					Case j_箱作成, j_clik空
                         Draw_範囲(sender, e)
 
                     Case j_clik線
@@ -217,7 +217,7 @@ Partial Public Class ICATer
         If L_選関係 > -1 Then
             i_Comモード = j_clik線
         Else
-            i_Comモード = 21
+            i_Comモード = j_clik空
         End If
     End Sub
 
@@ -292,7 +292,7 @@ Partial Public Class ICATer
                     i_Comモード = j_フリー
 
 
-                Case 21
+                Case j_clik空
                     Call get_範囲内図形()
                     If N_選箱A(0) > 0 Or N_選メA(0) > 0 Then
                         i_Comモード = 9

@@ -347,7 +347,7 @@ Partial Public Class ICATer
 
                     Next Nobox
 
-                Case 24
+                Case j_clik項
                     ' As in cmd_コピー, nothing is written while no attribute is focused.
                     If i_属 < 0 Then Exit Select
                     init_buf(clipbuf)

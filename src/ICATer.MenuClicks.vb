@@ -514,13 +514,13 @@ Partial Public Class ICATer
                     While (iGet < iLen)
                         cBuf = clp_dc_buf(c, iGet)
                         Select Case cBuf
-                            Case 1	'箱情報
+                            Case io_箱	'箱情報
                                 clp_dc_箱(c, iGet)
-                            Case 2	'属性情報
+                            Case io_属性	'属性情報
                                 clp_dc_属性(c, iGet)
-                            Case 3	'関係情報
+                            Case io_関係	'関係情報
                                 clp_dc_関係(c, iGet)
-                            Case 4	'メモ情報
+                            Case io_メモ	'メモ情報
                                 clp_dc_メモ(c, iGet)
                             ' Both the end tag (255) and any unknown tag stop decoding. Sections
                             ' after an unrecognised tag are dropped, not skipped.

@@ -61,11 +61,11 @@ Public Class FormアトリビュートL
         ' leaves no kind checked.
         If w細属性.i属性区分 = 2 Then
             GroupBox1.Visible = True
-            If w細属性.i拡張属性 = 32 Then
+            If w細属性.i拡張属性 = ICATer.ic_一般 Then
                 Radio一般.Checked = True
-            ElseIf w細属性.i拡張属性 = 33 Then
+            ElseIf w細属性.i拡張属性 = ICATer.ic_導出 Then
                 Radio導出.Checked = True
-            ElseIf w細属性.i拡張属性 = 34 Then
+            ElseIf w細属性.i拡張属性 = ICATer.ic_複写 Then
                 Radio複写.Checked = True
             End If
         Else
@@ -239,7 +239,7 @@ Public Class FormアトリビュートL
     '【Radio一般項目】
     '==========
     Private Sub Radio一般_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Radio一般.CheckedChanged
-        w細属性.i拡張属性 = 32
+        w細属性.i拡張属性 = ICATer.ic_一般
         BtnOK.Enabled = True
         Me.AcceptButton = Me.BtnOK
     End Sub
@@ -247,7 +247,7 @@ Public Class FormアトリビュートL
     '【Radio導出】
     '==========
     Private Sub Radio導出_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Radio導出.CheckedChanged
-        w細属性.i拡張属性 = 33
+        w細属性.i拡張属性 = ICATer.ic_導出
         BtnOK.Enabled = True
         Me.AcceptButton = Me.BtnOK
     End Sub
@@ -256,7 +256,7 @@ Public Class FormアトリビュートL
     '==========
     Private Sub Radio複写_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Radio複写.CheckedChanged
         If Radio複写.Checked Then
-            w細属性.i拡張属性 = 34
+            w細属性.i拡張属性 = ICATer.ic_複写
             BtnOK.Enabled = True
             Me.AcceptButton = Me.BtnOK
         End If

@@ -259,9 +259,9 @@ Public Class Formプロパティ
 
                 ' Kind 2 shows D for extended kind 33 and C for 34. Kind 1 shows R.
                 If w細属性(i).i属性区分 = 2 Then
-                    If w細属性(i).i拡張属性 = 33 Then
+                    If w細属性(i).i拡張属性 = ICATer.ic_導出 Then
                         .Items(i).SubItems.Add("D")
-                    ElseIf w細属性(i).i拡張属性 = 34 Then
+                    ElseIf w細属性(i).i拡張属性 = ICATer.ic_複写 Then
                         .Items(i).SubItems.Add("C")
                     Else
                         .Items(i).SubItems.Add("")
@@ -299,9 +299,9 @@ Public Class Formプロパティ
         ' CheckedChanged but not Click, so the Click handlers that write i拡張属性 do not run.
         For Each item As ListViewItem In ListV_R.SelectedItems
 
-            If s箱.R_細属性(item.Index).i拡張属性 = 32 Then
+            If s箱.R_細属性(item.Index).i拡張属性 = ICATer.ic_一般 Then
                 Radio一般項目.Checked = True
-            ElseIf s箱.R_細属性(item.Index).i拡張属性 = 33 Then
+            ElseIf s箱.R_細属性(item.Index).i拡張属性 = ICATer.ic_導出 Then
                 Radio計算項目.Checked = True
             Else
                 Radio重複項目.Checked = True
@@ -652,7 +652,7 @@ Public Class Formプロパティ
     Private Sub Radio一般項目_Click(sender As Object, e As EventArgs) Handles Radio一般項目.Click
         If Radio一般項目.Checked = True Then
             For Each item As ListViewItem In ListV_R.SelectedItems
-                s箱.R_細属性(item.Index).i拡張属性 = 32
+                s箱.R_細属性(item.Index).i拡張属性 = ICATer.ic_一般
                 BtnOK.Enabled = True
                 set_listAll()
                 Btn除外.Visible = False
@@ -665,7 +665,7 @@ Public Class Formプロパティ
     Private Sub Radio計算項目_Click(sender As Object, e As EventArgs) Handles Radio計算項目.Click
         If Radio計算項目.Checked = True Then
             For Each item As ListViewItem In ListV_R.SelectedItems
-                s箱.R_細属性(item.Index).i拡張属性 = 33
+                s箱.R_細属性(item.Index).i拡張属性 = ICATer.ic_導出
                 BtnOK.Enabled = True
                 set_listAll()
                 Btn除外.Visible = False
@@ -677,7 +677,7 @@ Public Class Formプロパティ
     Private Sub Radio重複項目_Click(sender As Object, e As EventArgs) Handles Radio重複項目.Click
         If Radio重複項目.Checked = True Then
             For Each item As ListViewItem In ListV_R.SelectedItems
-                s箱.R_細属性(item.Index).i拡張属性 = 34
+                s箱.R_細属性(item.Index).i拡張属性 = ICATer.ic_複写
                 BtnOK.Enabled = True
                 set_listAll()
                 Btn除外.Visible = False

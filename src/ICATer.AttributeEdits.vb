@@ -284,7 +284,7 @@ Partial Public Class ICATer
 			End If
 			細属性(ix) = w細属性
 			細属性(ix).iUix = 0
-			細属性(ix).i拡張属性 = 32
+			細属性(ix).i拡張属性 = ic_一般
 			細属性(ix).i強制Flg = 0
 			細属性(ix).bReuse = False
 			細属性(ix).bNotNull = False

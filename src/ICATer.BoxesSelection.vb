@@ -663,7 +663,7 @@ Partial Public Class ICATer
    ByVal i強制Flg As Integer, ByVal iUix As Integer, ByVal bReuse As Boolean, _
    ByRef i属性 As Integer, ByRef iタイプ As Integer, Optional ByVal Nochk As Boolean = False)
         Dim iret As Integer
-        Dim i拡張属性 As Integer = 32
+        Dim i拡張属性 As Integer = ic_一般
         Call get_属性(cname, i属性)
         If i属性 = -1 Then
             Call set_属性(cname, i属性, i属性区分)

@@ -755,9 +755,9 @@ Lb_found:
     End Sub
 
     Private Sub Pm_属一般切替Clicked(sender As Object, e As EventArgs)
-        ' &H20 marks the general kind beside ic_導出 and ic_複写. These switches act only on the
+        ' ic_一般 marks the general kind beside ic_導出 and ic_複写. These switches act only on the
         ' right-side list.
-        S_箱(N_選箱A(1)).R_細属性(i_属).i拡張属性 = &H20
+        S_箱(N_選箱A(1)).R_細属性(i_属).i拡張属性 = ic_一般
         Call i処理_PUSH(True)
     End Sub
 
@@ -790,7 +790,7 @@ Lb_found:
         ElseIf i = vbNo Then
             i拡張属性 = ic_導出
         Else
-            i拡張属性 = &H20
+            i拡張属性 = ic_一般
         End If
     End Sub
 

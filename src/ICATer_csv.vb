@@ -186,9 +186,9 @@ Partial Public Class ICATer		'2.13
 		End Select
 		' Values 33 and 34 replace the ID/Re label.
 		Select Case W細属性.i拡張属性
-			Case 33
+			Case ic_導出
 				c_lbl = ",(D)"
-			Case 34
+			Case ic_複写
 				c_lbl = ",(C)"
 		End Select
 		add_buf_csv(csvbuf, c_lbl)

@@ -89,7 +89,7 @@ Partial Public Class ICATer
 					Select Case S_関係(j).i関係タイプ
 						' In types 2 and 3, box 2 receives attributes from both end boxes 0 and 1.
 						' In other types, box 1 receives from box 0.
-						Case 2, 3
+						Case ic_対照表, ic_対応表
 							If S_関係(j).i箱情報(2).Nobox = N選箱(i) Then
 								ReUesd_細属性(S_箱(S_関係(j).i箱情報(0).Nobox).nL, S_箱(S_関係(j).i箱情報(0).Nobox).L_細属性, S_箱(N選箱(i)).nL, S_箱(N選箱(i)).L_細属性, S_関係(j).i関係タイプ, True)
 								ReUesd_細属性(S_箱(S_関係(j).i箱情報(1).Nobox).nL, S_箱(S_関係(j).i箱情報(1).Nobox).L_細属性, S_箱(N選箱(i)).nL, S_箱(N選箱(i)).L_細属性, S_関係(j).i関係タイプ, True)
@@ -116,7 +116,7 @@ Partial Public Class ICATer
 							' attributes into every child. The descent stops at children of type 0
 							' or 2.
 							Select Case S_箱(S_関係(j).i箱情報(1).Nobox).iタイプ
-								Case 0, 2
+								Case ic_リソース, ic_対照表
 								Case Else
 									ReUesd_細属性(S_箱(nobox0).nL, S_箱(nobox0).L_細属性, S_箱(S_関係(j).i箱情報(1).Nobox).nL, S_箱(S_関係(j).i箱情報(1).Nobox).L_細属性, E関係.e_従属, True)
 									ReUesd_継承(nobox0, S_関係(j).i箱情報(1).Nobox, S_関係(j).i関係タイプ)
@@ -165,7 +165,7 @@ Partial Public Class ICATer
 				' Types 5, 6, 10, 11 and 18 keep the source category. Every other type marks the
 				' copy as 1, the category that clear_ReUesd removes.
 				Select Case iタイプ
-					Case 5, 6, 10, 11, 18
+					Case ic_HDR, ic_DTL, ic_SPセット, 11, ic_R_HDR
 						t細属性(nt).i属性区分 = f細属性(i).i属性区分
 					Case Else
 						t細属性(nt).i属性区分 = 1
@@ -256,7 +256,7 @@ Partial Public Class ICATer
 			With S_箱(i)
 				If .b有効 And 0 < .nL Then
 					Select Case .iタイプ
-						Case 0, 1
+						Case ic_リソース, ic_イベント
 							For j = 0 To .nL - 1
 								' Returns False as soon as the number is already a category 0
 								' attribute of a valid type 0 or 1 box, and True when it is not
@@ -433,7 +433,7 @@ Partial Public Class ICATer
 					End If
 				Else
 					Select Case S_関係(i).i関係タイプ
-						Case 2, 3
+						Case ic_対照表, ic_対応表
 							' A type 2 or 3 relation is also removed when this box is its third
 							' box, even though it is neither end.
 							If S_関係(i).i箱情報(2).Nobox = nobox Then delete_関係(S_関係(i), nobox)
@@ -450,11 +450,11 @@ Partial Public Class ICATer
 	''' </summary>
 	Private Sub delete_関係(ByRef w関係 As S関係, ByRef nobox As Integer)
 		Select Case w関係.i関係タイプ
-			Case 2, 3
+			Case ic_対照表, ic_対応表
 				nobox = w関係.i箱情報(2).Nobox
 			Case 11
 				Select Case S_箱(w関係.i箱情報(0).Nobox).iタイプ
-					Case 2, 3
+					Case ic_対照表, ic_対応表
 						nobox = w関係.i箱情報(1).Nobox
 					Case Else
 				End Select
@@ -637,7 +637,7 @@ Partial Public Class ICATer
 							End If
 						Next j
 						Select Case .i関係タイプ
-							Case 2, 3, 4
+							Case ic_対照表, ic_対応表, ic_再帰
 								For j = 1 To 13
 									get_線座標(.sNode, lp(0), lp(1), j)
 									If .sNode(j).i点区分 <> 0 Then
@@ -698,7 +698,7 @@ Partial Public Class ICATer
 							If .Node(j).i点区分 <> 0 Then set_範囲(lp)
 						Next j
 						Select Case .i関係タイプ
-							Case 2, 3, 4
+							Case ic_対照表, ic_対応表, ic_再帰
 								For j = 1 To 13
 									get_線座標(.sNode, lp(0), lp(1), j)
 									If .sNode(j).i点区分 <> 0 Then set_範囲(lp)
@@ -763,11 +763,11 @@ Partial Public Class ICATer
 	End Function
 
 	Private Sub Psm_リソースClicked(ByVal sender As System.Object, ByVal e As System.EventArgs)
-		set_タイプ(0)
+		set_タイプ(ic_リソース)
 		PopUp_右false()
 	End Sub
 	Private Sub Psm_イベントClicked(ByVal sender As System.Object, ByVal e As System.EventArgs)
-		set_タイプ(1)
+		set_タイプ(ic_イベント)
 		PopUp_右false()
 	End Sub
 End Class

@@ -341,7 +341,7 @@ Partial Public Class ICATer
                     fm_関係付.im_後 = -1
                     fm_関係付.i0_先 = 1
                     fm_関係付.i0_後 = 1
-                    If fm_関係付.ShowDialog(Me, 32, S_箱(N_選箱A(1)), S_新箱(0)) = System.Windows.Forms.DialogResult.OK Then
+                    If fm_関係付.ShowDialog(Me, ic_関係, S_箱(N_選箱A(1)), S_新箱(0)) = System.Windows.Forms.DialogResult.OK Then
                         Call Drop_新箱(Npset)
                         Call create_関係(N_選箱A(1), Npset(0), TLngS)
                         '---
@@ -357,7 +357,7 @@ Partial Public Class ICATer
                     fm_関係付.i0_後 = 1
                     Call Drop_新箱(Npset)
                     Call create_関係(N_選箱A(1), Npset(0), TLngS)
-                    S_関係(TLngS).i関係タイプ = 5
+                    S_関係(TLngS).i関係タイプ = ic_HDR
                     Call ReUesd_細属性(S_箱(N_選箱A(1)).nL, S_箱(N_選箱A(1)).L_細属性, S_箱(Npset(0)).nL, S_箱(Npset(0)).L_細属性, S_関係(TLngS).i関係タイプ, False)
                     Call i処理_PUSH(True)
 
@@ -368,7 +368,7 @@ Partial Public Class ICATer
                     fm_関係付.i0_後 = 1
                     Call Drop_新箱(Npset)
                     Call create_関係(N_選箱A(1), Npset(0), TLngS)
-                    S_関係(TLngS).i関係タイプ = 18
+                    S_関係(TLngS).i関係タイプ = ic_R_HDR
                     Call ReUesd_細属性(S_箱(N_選箱A(1)).nL, S_箱(N_選箱A(1)).L_細属性, S_箱(Npset(0)).nL, S_箱(Npset(0)).L_細属性, S_関係(TLngS).i関係タイプ, False)
                     Call i処理_PUSH(True) '//未完＞選択複数時
 
@@ -379,7 +379,7 @@ Partial Public Class ICATer
                     fm_関係付.i0_後 = 1
                     Call Drop_新箱(Npset)
                     Call create_関係(N_選箱A(1), Npset(0), TLngS)
-                    S_関係(TLngS).i関係タイプ = 4
+                    S_関係(TLngS).i関係タイプ = ic_再帰
                     Call ReUesd_細属性(S_箱(N_選箱A(1)).nL, S_箱(N_選箱A(1)).L_細属性, S_箱(Npset(0)).nL, S_箱(Npset(0)).L_細属性, S_関係(TLngS).i関係タイプ, True)
                     Call ReUesd_細属性(S_箱(N_選箱A(1)).nL, S_箱(N_選箱A(1)).L_細属性, S_箱(Npset(0)).nL, S_箱(Npset(0)).L_細属性, S_関係(TLngS).i関係タイプ, True)
 
@@ -401,7 +401,7 @@ Partial Public Class ICATer
                     If L_NO = N_選箱A(1) Then
                     ElseIf L_NO > 0 Then
                         Select Case S_箱(L_NO).iタイプ
-                            Case 0, 2, 7
+                            Case ic_リソース, ic_対照表, ic_VER
                                 Call get_繋ぎ換え箱(L_NO)
                             Case Else
                         End Select
@@ -545,7 +545,7 @@ Partial Public Class ICATer
                             fm_関係付.im_後 = -1
                             fm_関係付.i0_先 = 1
                             fm_関係付.i0_後 = 1
-                            If fm_関係付.ShowDialog(Me, 16, S_箱(N_選箱A(1)), S_箱(N_選箱A(2))) = System.Windows.Forms.DialogResult.OK Then
+                            If fm_関係付.ShowDialog(Me, ic_未定義, S_箱(N_選箱A(1)), S_箱(N_選箱A(2))) = System.Windows.Forms.DialogResult.OK Then
                                 If fm_関係付.b_サブセット = True Then
                                     Call add_サブセット(N_選箱A(1), N_選箱A(2))
                                     Call i処理_PUSH(True)
@@ -557,10 +557,10 @@ Partial Public Class ICATer
                                     i関係タイプ = iget_関係タイプ(S_箱(N_選箱A(1)).iタイプ, S_箱(N_選箱A(2)).iタイプ)
                                     Select Case i関係タイプ
                                         Case ic_対照表
-                                            Call create_新箱(create_箱名(S_箱(N_選箱A(1)).cBox名, S_箱(N_選箱A(2)).cBox名), 2, 0, False)
+                                            Call create_新箱(create_箱名(S_箱(N_選箱A(1)).cBox名, S_箱(N_選箱A(2)).cBox名), ic_対照表, ic_リソース, False)
 
                                         Case ic_対応表
-                                            Call create_新箱(create_箱名(S_箱(N_選箱A(1)).cBox名, S_箱(N_選箱A(2)).cBox名), 3, 1, False)
+                                            Call create_新箱(create_箱名(S_箱(N_選箱A(1)).cBox名, S_箱(N_選箱A(2)).cBox名), ic_対応表, ic_イベント, False)
 
                                         Case Else
                                             Call create_関係(N_選箱A(1), N_選箱A(2), TLngS)
@@ -635,7 +635,7 @@ Partial Public Class ICATer
             fm_関係付.i0_先 = S_関係(L_選関係).i箱情報(0).iLMN
             fm_関係付.i0_後 = S_関係(L_選関係).i箱情報(1).iLMN
 
-            If fm_関係付.ShowDialog(Me, 32, S_箱(S_関係(L_選関係).i箱情報(0).Nobox), S_箱(S_関係(L_選関係).i箱情報(1).Nobox)) = System.Windows.Forms.DialogResult.OK Then
+            If fm_関係付.ShowDialog(Me, ic_関係, S_箱(S_関係(L_選関係).i箱情報(0).Nobox), S_箱(S_関係(L_選関係).i箱情報(1).Nobox)) = System.Windows.Forms.DialogResult.OK Then
                 ' Or, not OrElse, so all four bchk_関係変更 calls run even after one reports a change.
                 bk_chk = bchk_関係変更(S_関係(L_選関係).i箱情報(0).iUMN, fm_関係付.im_先)
                 bk_chk = bk_chk Or bchk_関係変更(S_関係(L_選関係).i箱情報(1).iUMN, fm_関係付.im_後)
@@ -671,7 +671,7 @@ Partial Public Class ICATer
             S_箱(ns).i幅高(1) = -S_箱(ns).i幅高(1)
         End If
 
-        Call init_Box(S_箱(ns), "", 15, 15)
+        Call init_Box(S_箱(ns), "", ic_未分類, ic_未分類)
         ' On cancel the slot from get_箱No is kept but marked invalid with b有効 False. The undo push
         ' below still runs.
         If Formプロパティ.ShowDialog(Me, S_箱(ns), 16, False, ns) = System.Windows.Forms.DialogResult.OK Then
@@ -683,7 +683,7 @@ Partial Public Class ICATer
         End If
         ' Type 14 boxes are stretched to iget_箱max高. The last height argument is the difference
         ' from the current height. On cancel, iタイプ is still the 15 set by init_Box.
-        If S_箱(ns).iタイプ = 14 Then
+        If S_箱(ns).iタイプ = ic_概念 Then
             Call reset_変形箱(ns, 0, 0, 0, iget_箱max高(ns) - S_箱(ns).i幅高(1), 0, 0)
         End If
 
@@ -838,7 +838,7 @@ Partial Public Class ICATer
                 Call ReDraw_影Line_Krl(pen_赤線, .Node, e)
                 Select Case .i関係タイプ
                     ' Types 2, 3 and 4 also highlight the secondary node path sNode.
-                    Case 2, 3, 4
+                    Case ic_対照表, ic_対応表, ic_再帰
                         Call ReDraw_影Line_Krl(pen_赤線, .sNode, e)
                 End Select
             End If
@@ -888,7 +888,7 @@ Partial Public Class ICATer
                 ' It is also cancelled on a row other than 0 or 1, unless the box is type 13.
                 If (N_選箱A(1) = L) Then
                     bk_I = iget_属(L, Ni)
-                    If L_I.iタイプ = 13 Then
+                    If L_I.iタイプ = ic_ターボ Then
                     ElseIf (Ni = 0 Or Ni = 1) Then
                     Else
                         i_Comモード = 0

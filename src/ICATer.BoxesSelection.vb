@@ -668,7 +668,7 @@ Partial Public Class ICATer
         If i属性 = -1 Then
             Call set_属性(cname, i属性, i属性区分)
         ElseIf (i属性区分 = ic_AT And bchk_Uesd(i属性)) Then
-            If (iタイプ = 15) Then
+            If (iタイプ = ic_未分類) Then
                 i拡張属性 = ic_複写
             Else
                 If (Nochk = False) Then

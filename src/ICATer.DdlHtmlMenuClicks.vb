@@ -146,24 +146,24 @@ Partial Public Class ICATer
         ' Only type 0 boxes produce screen content. For every other type bHTML stays False,
         ' and no file is asked for or written.
         Select Case S_箱(nobox).iタイプ
-            Case 0
+            Case ic_リソース
 
                 Create_画面HTML_リソース(HTMLbuf, nobox)
                 bHTML = True
 
-            Case 1
-            Case 2
-            Case 3
-            Case 4
-            Case 5
-            Case 6
-            Case 18
-            Case 19
-            Case 7, 8, 9
-            Case 12
-            Case 17
-            Case 10
-            Case 11
+            Case ic_イベント
+            Case ic_対照表
+            Case ic_対応表
+            Case ic_再帰
+            Case ic_HDR
+            Case ic_DTL
+            Case ic_R_HDR
+            Case ic_R_DTL
+            Case ic_VER, ic_VEE, ic_VE
+            Case ic_MO
+            Case ic_名称
+            Case ic_SPセット
+            Case ic_SBセット
 
             Case Else
         End Select
@@ -648,7 +648,7 @@ Partial Public Class ICATer
         ' This runs only when exactly three boxes are selected and the first has type 2. In
         ' N_選箱A, index 0 is the count, 1 is that type-2 box, 2 is the box being replaced and 3
         ' is its replacement. Otherwise nothing changes except that the menu is closed.
-        If S_箱(N_選箱A(1)).iタイプ = 2 And N_選箱A(0) = 3 Then
+        If S_箱(N_選箱A(1)).iタイプ = ic_対照表 And N_選箱A(0) = 3 Then
             ' Ref選箱 starts from the type-2 box, and boxes reached from each re-linked relation
             ' are added below. The update after the loop runs only when its count is above 0.
             set_選(Ref選箱, N_選箱A(1))

@@ -17,7 +17,7 @@ Partial Public Class ICATer
             With S_箱(i)
                 If .b有効 Then
                     Select Case .iタイプ
-                        Case 1, 5 'スループット
+                        Case ic_イベント, ic_HDR 'スループット
                             add_選(i選E, i)
                     End Select
                 End If
@@ -42,7 +42,7 @@ Partial Public Class ICATer
             With S_箱(i)
                 If .b有効 Then
                     Select Case .iタイプ
-                        Case 1, 5, 6, 8
+                        Case ic_イベント, ic_HDR, ic_DTL, ic_VEE
                         Case Else : Continue For
                     End Select
                     add_選(i選E, i)
@@ -68,7 +68,7 @@ Partial Public Class ICATer
                     If .i箱情報(0).Nobox = nobox Then
                         '関係者
                         Select Case S_箱(.i箱情報(1).Nobox).iタイプ
-                            Case 1, 5, 6, 7, 8, 9
+                            Case ic_イベント, ic_HDR, ic_DTL, ic_VER, ic_VEE, ic_VE
                                 If bexist_選(i選E, .i箱情報(1).Nobox) = False Then
                                     b = False
                                     add_無条件選(i選E, .i箱情報(1).Nobox)
@@ -77,11 +77,11 @@ Partial Public Class ICATer
                                 End If
                                 ' For type 3 the box at i箱情報(2) is added even when the target was
                                 ' already visited.
-                                If .i関係タイプ = 3 Then
+                                If .i関係タイプ = ic_対応表 Then
                                     add_選(i選E, .i箱情報(2).Nobox) '帳票追加
                                 End If
                                 If b = False Then get_イベント再帰(i選E, .i箱情報(1).Nobox, b済)
-                            Case 4 '条件
+                            Case ic_再帰 '条件
                                 add_選(i選E, .i箱情報(1).Nobox)
                                 get_イベント再帰(i選E, .i箱情報(1).Nobox, b済)
                         End Select
@@ -101,7 +101,7 @@ Partial Public Class ICATer
             With S_箱(i)
                 If .b有効 Then
                     Select Case .iタイプ
-                        Case 0
+                        Case ic_リソース
                             add_選(i選E, i)
                         Case Else
                     End Select
@@ -115,7 +115,7 @@ Partial Public Class ICATer
             With S_箱(i)
                 If .b有効 Then
                     Select Case .iタイプ
-                        Case 17    ''レーン"外部設計書"
+                        Case ic_名称    ''レーン"外部設計書"
                             add_選(i選E, i)
                         Case Else
                     End Select
@@ -148,16 +148,16 @@ Partial Public Class ICATer
             With S_関係(i)
                 If .b有効 Then
                     Select Case .i関係タイプ
-                        Case 2
+                        Case ic_対照表
                             ' Type 2 matches a box at either end 0 or end 1 and pulls in end 2.
                             If .i箱情報(0).Nobox = nobox Or .i箱情報(1).Nobox = nobox Then
                                 add_選(i選E, .i箱情報(2).Nobox)
                                 get_対照表再帰(i選E, .i箱情報(2).Nobox, b済)
                             End If
-                        Case 4, 18
+                        Case ic_再帰, ic_R_HDR
                             If .i箱情報(0).Nobox = nobox Then
                                 Select Case S_箱(.i箱情報(1).Nobox).iタイプ
-                                    Case 4, 19    ''条件
+                                    Case ic_再帰, ic_R_DTL    ''条件
                                         add_選(i選E, .i箱情報(1).Nobox)
                                         get_対照表再帰(i選E, .i箱情報(1).Nobox, b済)
                                     Case Else
@@ -166,7 +166,7 @@ Partial Public Class ICATer
                         Case Else
                             If .i箱情報(0).Nobox = nobox Then
                                 Select Case S_箱(.i箱情報(1).Nobox).iタイプ
-                                    Case 7    ''DB
+                                    Case ic_VER    ''DB
                                         add_選(i選E, .i箱情報(1).Nobox)
                                         get_対照表再帰(i選E, .i箱情報(1).Nobox, b済)
                                     Case Else
@@ -264,9 +264,9 @@ Partial Public Class ICATer
                     ' Types 2 and 3 have three ends (0 to 2); all other types have two. Types 4
                     ' and 11 carry no cardinality.
                     Select Case .i関係タイプ
-                        Case 2, 3
+                        Case ic_対照表, ic_対応表
                             ni = 2
-                        Case 4, 11
+                        Case ic_再帰, 11
                             ni = 1
                             Rtyp = 0
                         Case Else
@@ -444,14 +444,14 @@ Partial Public Class ICATer
                             ' The relation type decides which i箱情報 ends are parents and which end
                             ' is the child. chk_関係R uses the same mapping, so change both
                             ' together.
-                            Case 2, 3
+                            Case ic_対照表, ic_対応表
                                 If nobox = .i箱情報(2).Nobox Then
                                     'fromは条件、分岐しもと側
                                     add_選(i選F, .i箱情報(0).Nobox)
                                     add_選(i選F, .i箱情報(1).Nobox)
                                     bF = True
                                 End If
-                            Case 4
+                            Case ic_再帰
                                 If nobox = .i箱情報(1).Nobox Then
                                     add_選(i選F, .i箱情報(0).Nobox)
                                     ' Type 4 lists the same parent twice by appending directly
@@ -463,28 +463,28 @@ Partial Public Class ICATer
                                     bF = True
                                     brc = True
                                 End If
-                            Case 5, 7, 8, 9, 11, 12, 31
+                            Case ic_HDR, ic_VER, ic_VEE, ic_VE, 11, ic_MO, ic_後続
                                 If nobox = .i箱情報(1).Nobox Then
                                     add_選(i選F, .i箱情報(0).Nobox)
                                     bF = True
                                 End If
-                            Case 30          'こっちはiself優先
+                            Case ic_先行          'こっちはiself優先
                                 If nobox = .i箱情報(0).Nobox Then
                                     add_選(i選F, .i箱情報(1).Nobox)
                                     bF = True
                                 End If
-                            Case 14
-                            Case 16
-                            Case 6
-                            Case 10
-                            Case 13
-                            Case 15
+                            Case ic_概念
+                            Case ic_未定義
+                            Case ic_DTL
+                            Case ic_SPセット
+                            Case ic_ターボ
+                            Case ic_未分類
                         End Select
 
                         If bF Then
                             For j = 1 To i選F(0)
                                 nf = 0
-                                If S_箱(i選F(j)).iタイプ = 4 Then
+                                If S_箱(i選F(j)).iタイプ = ic_再帰 Then
                                     brc = True
                                 End If
                                 create_DDL_参照krl(c参照, i選F(j), nobox, nf, S_箱(i選F(j)).nL, S_箱(nobox).nL, a参照f, S_箱(i選F(j)).L_細属性, S_箱(nobox).L_細属性, brc)
@@ -770,24 +770,24 @@ Partial Public Class ICATer
                     clear_選(i選F)
                     ' Same parent and child mapping as create_DDL_参照; keep the two in step.
                     Select Case .i関係タイプ
-                        Case 2, 3
+                        Case ic_対照表, ic_対応表
                             add_選(i選F, .i箱情報(0).Nobox)
                             add_選(i選F, .i箱情報(1).Nobox)
                             nt = .i箱情報(2).Nobox
-                        Case 4
+                        Case ic_再帰
                             add_選(i選F, .i箱情報(0).Nobox)
                             i選F(0) += 1
                             ReDim Preserve i選F(i選F(0))
                             i選F(i選F(0)) = .i箱情報(0).Nobox
                             nt = .i箱情報(1).Nobox
-                        Case 5, 7, 8, 9, 11, 12, 31
+                        Case ic_HDR, ic_VER, ic_VEE, ic_VE, 11, ic_MO, ic_後続
                             add_選(i選F, .i箱情報(0).Nobox)
                             nt = .i箱情報(1).Nobox
-                        Case 30
+                        Case ic_先行
                             add_選(i選F, .i箱情報(1).Nobox)
                             nt = .i箱情報(0).Nobox
-                        Case 6
-                        Case 10
+                        Case ic_DTL
+                        Case ic_SPセット
                     End Select
                     clear_bool(a参照f, S_箱(nt).nL, True)
                     clear_bool(a参照t, S_箱(nt).nR, True)

@@ -58,21 +58,21 @@ Partial Public Class ICATer
 				Select Case S_関係(i).key
 					Case 1
 						Select Case S_関係(i).i関係タイプ
-							Case 7, 8, 9, 12
+							Case ic_VER, ic_VEE, ic_VE, ic_MO
 								GoTo nxt_i
 							Case Else
 								GoTo nxt_i
 						End Select
 					Case 2
 						Select Case S_関係(i).i関係タイプ
-							Case 7, 8, 9, 12
+							Case ic_VER, ic_VEE, ic_VE, ic_MO
 								GoTo nxt_i
 							Case Else
 								GoTo nxt_i
 						End Select
 					Case 3
 						Select Case S_関係(i).i関係タイプ
-							Case 2, 3
+							Case ic_対照表, ic_対応表
 								GoTo nxt_i
 							Case Else
 								GoTo nxt_i
@@ -113,7 +113,7 @@ nxt_i:
 				Select Case .key
 					Case 3
 						Select Case .i関係タイプ
-							Case 2, 3
+							Case ic_対照表, ic_対応表
 							Case Else
 								copy_関係(S_関係(i), ib_new)
 						End Select
@@ -183,7 +183,7 @@ nxt_i:
 			Next i
 		End If
 
-		set_タイプ(13)
+		set_タイプ(ic_ターボ)
 		i処理_PUSH(True)
 		i_Comモード = Ｎ操作モード.Ｎ選択
 		Picture箱.Refresh()

@@ -165,14 +165,14 @@ Partial Public Class ICATer
                     e.Graphics.DrawLine(sPen, l_P印刷X(.lP(0)), l_P印刷Y(.lP(1)) + .ih, l_P印刷X(.lP(0)) + .i幅高(0), l_P印刷Y(.lP(1)) + .ih)
                     e.Graphics.DrawLine(sPen, l_P印刷X(.lP(0)) + .iV, l_P印刷Y(.lP(1)) + .ih, l_P印刷X(.lP(0)) + .iV, l_P印刷Y(.lP(1)) + .i幅高(1))
                     ' Type 3 boxes printed in colour use Brush_対応表 for their text.
-                    If .iタイプ = 3 And S_印刷.b白黒 = False Then
+                    If .iタイプ = ic_対応表 And S_印刷.b白黒 = False Then
                         Re印刷_項目名(S_箱(NoBox), sFont, brush対応表, e)
                     Else
                         Re印刷_項目名(S_箱(NoBox), sFont, hBrush, e)
                     End If
 
                 End If
-                If .iタイプ = 3 And S_印刷.b白黒 = False Then
+                If .iタイプ = ic_対応表 And S_印刷.b白黒 = False Then
                     Re印刷_Entity名(S_箱(NoBox), Font_印刷Box名, brush対応表, e)
                 Else
                     Re印刷_Entity名(S_箱(NoBox), Font_印刷Box名, hBrush, e)
@@ -214,7 +214,7 @@ Partial Public Class ICATer
                 Select Case w関係.i関係タイプ
                     ' Types 2, 3 and 4 also carry a second route, sNode, drawn in Ls色 and ended by
                     ' a circle at its node 14. In monochrome the pen stays black.
-                    Case 2, 3, 4
+                    Case ic_対照表, ic_対応表, ic_再帰
                         If S_印刷.b白黒 = False Then
                             pen_色線.Color = iget_Color(w関係.Ls色)
                         End If
@@ -350,10 +350,10 @@ Partial Public Class ICATer
         Dim oty As Long
         With w関係
             Select Case .i関係タイプ
-                Case 4
+                Case ic_再帰
                     Call ReDraw_再帰線(w関係, e)
                     Exit Sub
-                Case 10, 11
+                Case ic_SPセット, 11
                     Exit Sub
                 Case Else
 
@@ -392,10 +392,10 @@ Partial Public Class ICATer
         Dim oty As Long
         With w関係
             Select Case .i関係タイプ
-                Case 4
+                Case ic_再帰
                     Call Re印刷_再帰線(w関係, e)
                     Exit Sub
-                Case 10, 11
+                Case ic_SPセット, 11
                     Exit Sub
                 Case Else
 

@@ -91,7 +91,7 @@ Partial Public Class ICATer
 			' or 1) was changed.
 			If L_選箱 = 0 Or L_選箱 = 1 Then
 				Select Case .i関係タイプ
-                    Case 2, 3
+                    Case ic_対照表, ic_対応表
                         create_新箱関係(L_選関係, .i箱情報(2).Nobox)
 				End Select
 			End If
@@ -631,7 +631,7 @@ Partial Public Class ICATer
 
             If .b有効 = True Then
 
-                If ((.iタイプ = 1) Or (.iタイプ = 5) Or (.iタイプ = 6)) _
+                If ((.iタイプ = ic_イベント) Or (.iタイプ = ic_HDR) Or (.iタイプ = ic_DTL)) _
                And S_箱(NoBox).bSbset = False Then
 
                     myBrush = New SolidBrush(System.Drawing.ColorTranslator.FromHtml("0xFFE0FF"))
@@ -691,7 +691,7 @@ Partial Public Class ICATer
                         If (ICATer_SYSTEM And ICATer_箱色表示) <> 0 Then
                             ReDraw_項目名(S_箱(NoBox), font線, brush枠, e)
                         Else
-                            If .iタイプ = 3 Then
+                            If .iタイプ = ic_対応表 Then
                                 ReDraw_項目名(S_箱(NoBox), font線, brush対応表, e)
                             Else
                                 ReDraw_項目名(S_箱(NoBox), font線, brush枠, e)
@@ -702,7 +702,7 @@ Partial Public Class ICATer
                 If (ICATer_SYSTEM And ICATer_箱色表示) <> 0 Then
                     ReDraw_Entity名(S_箱(NoBox), font表示, brush枠, e)
                 Else
-                    If .iタイプ = 3 Then
+                    If .iタイプ = ic_対応表 Then
                         ReDraw_Entity名(S_箱(NoBox), font表示, brush対応表, e)
                     Else
                         ReDraw_Entity名(S_箱(NoBox), font表示, brush枠, e)
@@ -710,16 +710,16 @@ Partial Public Class ICATer
                     End If
 
                 End If
-                If .iタイプ = 0 _
-                                Or .iタイプ = 1 _
-                                Or .iタイプ = 12 _
-                                Or .iタイプ = 6 _
-                                Or .iタイプ = 19 _
-                                Or .iタイプ = -1 _
-                                Or .iタイプ = 15 _
-                                Or .iタイプ = 16 _
-                                Or .iタイプ = 17 _
-                                Or .iタイプ = 13 _
+                If .iタイプ = ic_リソース _
+                                Or .iタイプ = ic_イベント _
+                                Or .iタイプ = ic_MO _
+                                Or .iタイプ = ic_DTL _
+                                Or .iタイプ = ic_R_DTL _
+                                Or .iタイプ = ic_不明 _
+                                Or .iタイプ = ic_未分類 _
+                                Or .iタイプ = ic_未定義 _
+                                Or .iタイプ = ic_名称 _
+                                Or .iタイプ = ic_ターボ _
                                 Then
                     If S_箱(NoBox).bSbset = False Then
                         ' The symbol is right-aligned 4 units inside the box using its measured
@@ -759,7 +759,7 @@ Partial Public Class ICATer
                 End If
                 ReDraw_Line_Krl(pen_色線, w関係.Node, e)
                 Select Case w関係.i関係タイプ
-                    Case 2, 3, 4
+                    Case ic_対照表, ic_対応表, ic_再帰
                         ReDraw_Line_Krl(pen_色線, w関係.sNode, e)
                         ReDraw_円(pen_色線, w関係.sNode, e)
                 End Select
@@ -777,7 +777,7 @@ Partial Public Class ICATer
         Dim n As Integer
         Select Case w関係.i関係タイプ
             ' Types 2 and 3 also check the third box (index 2), matching their secondary line.
-            Case 2, 3
+            Case ic_対照表, ic_対応表
                 n = 2
             Case Else
                 n = 1

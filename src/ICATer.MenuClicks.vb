@@ -435,7 +435,7 @@ Partial Public Class ICATer
                     Select Case S_関係(i).key
                         Case 3
                             Select Case S_関係(i).i関係タイプ
-                                Case 2, 3
+                                Case ic_対照表, ic_対応表
                                     Continue For
                             End Select
                             add_選(N_選関A, i)
@@ -600,7 +600,7 @@ Partial Public Class ICATer
     End Sub
     Private Sub cmd_再帰作成()
         i_Comモード = 5
-        create_新箱(S_箱(N_選箱A(1)).cBox名 + ".再帰表", 4, S_箱(N_選箱A(1)).eタイプ, False)
+        create_新箱(S_箱(N_選箱A(1)).cBox名 + ".再帰表", ic_再帰, S_箱(N_選箱A(1)).eタイプ, False)
         PopUp_右false()
     End Sub
     Private Sub cmd_サブセット作成()
@@ -656,14 +656,14 @@ Partial Public Class ICATer
         ' Types 1, 5, 6 and 8 create a type 6 box in mode 6. Types 0, 18 and 19 create a type 19
         ' box in mode 30. Any other type does nothing and leaves the popup as it is.
         Select Case S_箱(N_選箱A(1)).iタイプ
-            Case 1, 5, 6, 8
+            Case ic_イベント, ic_HDR, ic_DTL, ic_VEE
                 i_Comモード = 6
-                create_新箱(S_箱(N_選箱A(1)).cBox名 + ".Dtl", 6, 1, False)
+                create_新箱(S_箱(N_選箱A(1)).cBox名 + ".Dtl", ic_DTL, ic_イベント, False)
 
                 PopUp_右false()
-            Case 0, 18, 19
+            Case ic_リソース, ic_R_HDR, ic_R_DTL
                 i_Comモード = 30
-                create_新箱(S_箱(N_選箱A(1)).cBox名 + ".Dtl", 19, 0, False)
+                create_新箱(S_箱(N_選箱A(1)).cBox名 + ".Dtl", ic_R_DTL, ic_リソース, False)
                 PopUp_右false()
 
             Case Else
@@ -671,13 +671,13 @@ Partial Public Class ICATer
     End Sub
     Private Sub cmd_MO作成()
         i_Comモード = 3
-        create_新箱(S_箱(N_選箱A(1)).cBox名 + ".MO", 12, 1, False)
+        create_新箱(S_箱(N_選箱A(1)).cBox名 + ".MO", ic_MO, ic_イベント, False)
 
         PopUp_右false()
     End Sub
     Private Sub cmd_クラス作成()
         i_Comモード = 2
-        create_新箱(S_箱(N_選箱A(1)).cBox名 + ".クラス", 9, 1, False)
+        create_新箱(S_箱(N_選箱A(1)).cBox名 + ".クラス", ic_VE, ic_イベント, False)
         PopUp_右false()
     End Sub
     Private Sub cmd_物理表示切替()

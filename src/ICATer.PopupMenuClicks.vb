@@ -12,30 +12,30 @@ Partial Public Class ICATer
 #End Region
 
     Private Sub Psm_未分類Clicked(sender As Object, e As EventArgs)
-        set_タイプ(15)
+        set_タイプ(ic_未分類)
         PopUp_右false()
         Exit Sub
     End Sub
 
     Private Sub Psm_ターボClicked(sender As Object, e As EventArgs)
-        set_タイプ(13)
+        set_タイプ(ic_ターボ)
         PopUp_右false()
         Exit Sub
     End Sub
     Private Sub Psm_後で決Clicked(sender As Object, e As EventArgs)
-        set_タイプ(16)
+        set_タイプ(ic_未定義)
         PopUp_右false()
         Exit Sub
     End Sub
 
     Private Sub Psm_スーパClicked(sender As Object, e As EventArgs)
-        set_タイプ(14)
+        set_タイプ(ic_概念)
         PopUp_右false()
         Exit Sub
     End Sub
 
     Private Sub Psm_名称Clicked(sender As Object, e As EventArgs)
-        set_タイプ(17)
+        set_タイプ(ic_名称)
         PopUp_右false()
         Exit Sub
     End Sub

@@ -280,23 +280,23 @@ Partial Public Class ICATer
 
         Select Case S_箱(N_選箱A(1)).iタイプ
             ' These types keep every item enabled.
-            Case 0, 1, 5, 6, 8, 18, 19
+            Case ic_リソース, ic_イベント, ic_HDR, ic_DTL, ic_VEE, ic_R_HDR, ic_R_DTL
             ' For these types none of the create actions are offered.
-            Case 13, 14, 15, 16, 17
+            Case ic_ターボ, ic_概念, ic_未分類, ic_未定義, ic_名称
                 Pm_VE作成.Enabled = False
                 Pm_サブセット.Enabled = False
                 Pm_再帰作成.Enabled = False
                 Pm_HDRDTL作成.Enabled = False
                 Pm_MO作成.Enabled = False
                 Pm_画面生成.Enabled = False
-            Case 2
+            Case ic_対照表
                 ' Reconnect needs exactly three boxes: this type-2 box first, and two others whose
                 ' types are both in the list.
                 If N_選箱A(0) = 3 Then
                     Select Case S_箱(N_選箱A(2)).iタイプ
-                        Case 0, 2, 4, 7, 18, 19
+                        Case ic_リソース, ic_対照表, ic_再帰, ic_VER, ic_R_HDR, ic_R_DTL
                             Select Case S_箱(N_選箱A(3)).iタイプ
-                                Case 0, 2, 4, 7, 18, 19
+                                Case ic_リソース, ic_対照表, ic_再帰, ic_VER, ic_R_HDR, ic_R_DTL
                                     Pm_繋ぎ変え.Enabled = True
                             End Select
                     End Select

@@ -390,7 +390,7 @@ L_err:
     Private Function bchk_物理非実装(nobox As Integer) As Boolean
         If S_箱(nobox).b有効 = True Then
             Select Case S_箱(nobox).iタイプ
-                Case 15, 16
+                Case ic_未分類, ic_未定義
                     Return False
             End Select
 
@@ -482,7 +482,7 @@ L_err:
                 For il As Integer = 1 To N_選箱A(0)
                     If k = 0 Then
                         Select Case S_箱(N_選箱A(il)).iタイプ
-                            Case 1, 5
+                            Case ic_イベント, ic_HDR
                                 add_選(i_選, N_選箱A(il))
                             Case Else
                         End Select
@@ -522,11 +522,11 @@ L_err:
                 ' Type 4 is accepted by both section 0 and section 1, so it is written in both.
                 If ityp = 0 Then
                     Select Case S_箱(nobox).iタイプ
-                        Case 4
+                        Case ic_再帰
                             create_FD_1箱基盤(cbuf, nobox)
                             create_FD_1箱端末(cbuf, nobox)
                             nrt += 1
-                        Case 0, 2, 7, 17, 18, 19
+                        Case ic_リソース, ic_対照表, ic_VER, ic_名称, ic_R_HDR, ic_R_DTL
                             create_FD_1箱基盤(cbuf, nobox)
                             create_FD_1箱端末(cbuf, nobox)
                             nrt += 1
@@ -535,7 +535,7 @@ L_err:
                 ElseIf ityp = 1 Then
 
                     Select Case S_箱(nobox).iタイプ
-                        Case 1, 3, 4, 5, 6, 8
+                        Case ic_イベント, ic_対応表, ic_再帰, ic_HDR, ic_DTL, ic_VEE
                             create_FD_1箱基盤(cbuf, nobox)
                             create_FD_1箱端末(cbuf, nobox)
                             nrt += 1
@@ -543,7 +543,7 @@ L_err:
                     End Select
                 Else
                     Select Case S_箱(nobox).iタイプ
-                        Case 9, 10, 11, 12, 13
+                        Case ic_VE, ic_SPセット, ic_SBセット, ic_MO, ic_ターボ
                             create_FD_1箱基盤(cbuf, nobox)
                             create_FD_1箱端末(cbuf, nobox)
                             nrt += 1
@@ -728,7 +728,7 @@ L_exit:
         ReDim noprebox(cntprebox - 1)
         If bchk_物理非実装(nobox) = True Then
             Select Case S_箱(nobox).iタイプ
-                Case 1, 5, 6, 8
+                Case ic_イベント, ic_HDR, ic_DTL, ic_VEE
                 Case Else
                     Return bost
             End Select
@@ -741,7 +741,7 @@ L_exit:
                     ' twice.
                     If S_関係(ix).i箱情報(1).Nobox = nobox Then
                         Select Case S_箱(S_関係(ix).i箱情報(0).Nobox).iタイプ
-                            Case 1, 5, 6, 8
+                            Case ic_イベント, ic_HDR, ic_DTL, ic_VEE
                             Case Else
                                 Continue For
 
@@ -767,7 +767,7 @@ L_exit:
         ReDim noprebox(cntprebox - 1)
         If bchk_物理非実装(nobox) = True Then
             Select Case S_箱(nobox).iタイプ
-                Case 1, 5, 6, 8
+                Case ic_イベント, ic_HDR, ic_DTL, ic_VEE
                 Case Else
                     Return bost
             End Select
@@ -778,7 +778,7 @@ L_exit:
                     ' the side-1 boxes that follow.
                     If S_関係(ix).i箱情報(0).Nobox = nobox Then
                         Select Case S_箱(S_関係(ix).i箱情報(1).Nobox).iタイプ
-                            Case 1, 5, 6, 8
+                            Case ic_イベント, ic_HDR, ic_DTL, ic_VEE
                             Case Else
                                 Continue For
                         End Select

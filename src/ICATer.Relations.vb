@@ -387,7 +387,7 @@ Partial Public Class ICATer
 
         k型 = S_箱(NoBox1).iタイプ
         '新箱タイプ=14、新箱接続タイプは選択箱と同じ
-        If k型 = 14 Then k型 = S_箱(N_選箱A(1)).iタイプ
+        If k型 = ic_概念 Then k型 = S_箱(N_選箱A(1)).iタイプ
         ' N_選箱A(0) holds the count, and the boxes are in entries 1 to N_選箱A(0), so at least one
         ' box must be selected.
         If N_選箱A(0) > 1 Then
@@ -412,7 +412,7 @@ Partial Public Class ICATer
         For k箱 = 1 To N_選箱A(0)
             ' When NoBox1 itself is type 14, no type check runs and every selected box is
             ' accepted.
-            If S_箱(NoBox1).iタイプ <> 14 Then
+            If S_箱(NoBox1).iタイプ <> ic_概念 Then
                 'Box1の型とBox2(after再ソート)の型が違っていたら終了
                 If k型 <> S_箱(N_選箱A(k箱)).iタイプ Then Exit Function
             End If

@@ -97,7 +97,7 @@ Partial Public Class ICATer		'2.13
 				If S_箱(j).b有効 And S_箱(j).b実装区分 Then
 					Select Case S_箱(j).iタイプ
 						' Without a selection, only types 0 to 14 and 17 are exported.
-						Case 0 To 14, 17
+						Case ic_リソース To ic_概念, ic_名称
 						Case Else
 							Continue For
 					End Select

@@ -28,7 +28,7 @@ Public Class Formプロパティ
         ' Text still in the memo box has not been added as attributes yet, so closing would drop
         ' it. The prompt is skipped for type 14.
         If Textメモ.Text <> "" Then
-            If s箱.iタイプ <> 14 Then
+            If s箱.iタイプ <> ICATer.ic_概念 Then
                 If MsgBox("編集中のアトリビュートあります" & vbCrLf &
                       "閉じて良いですか？", MsgBoxStyle.YesNo) = MsgBoxResult.No Then
                     Exit Sub
@@ -121,25 +121,25 @@ Public Class Formプロパティ
 
             ' Only type codes 0, 1, 13, 14, 15, 16 and 17 have a radio button. Setting Checked
             ' raises CheckedChanged, which writes the same code back.
-            If s箱.iタイプ = 0 Then
+            If s箱.iタイプ = ICATer.ic_リソース Then
                 Me.Radioリソース.Checked = True
                 Labelタイプ.Text = "リソース"
-            ElseIf s箱.iタイプ = 1 Then
+            ElseIf s箱.iタイプ = ICATer.ic_イベント Then
                 Me.Radioイベント.Checked = True
                 Labelタイプ.Text = "イベント"
-            ElseIf s箱.iタイプ = 13 Then
+            ElseIf s箱.iタイプ = ICATer.ic_ターボ Then
                 Me.Radioターボ.Checked = True
                 Labelタイプ.Text = "導出テーブル"
-            ElseIf s箱.iタイプ = 14 Then
+            ElseIf s箱.iタイプ = ICATer.ic_概念 Then
                 Me.Radio概念.Checked = True
                 Labelタイプ.Text = "クラス"
-            ElseIf s箱.iタイプ = 15 Then
+            ElseIf s箱.iタイプ = ICATer.ic_未分類 Then
                 Me.Radio未分類.Checked = True
                 Labelタイプ.Text = "未分類"
-            ElseIf s箱.iタイプ = 17 Then
+            ElseIf s箱.iタイプ = ICATer.ic_名称 Then
                 Me.Radio名称.Checked = True
                 Labelタイプ.Text = "名称ファイル"
-            ElseIf s箱.iタイプ = 16 Then
+            ElseIf s箱.iタイプ = ICATer.ic_未定義 Then
                 Me.Radio後で.Checked = True
                 Labelタイプ.Text = "未定義"
             Else
@@ -569,49 +569,49 @@ Public Class Formプロパティ
         ' CheckedChanged also fires on the button being unchecked, so the type is written only by
         ' the one that became checked.
         If Radioリソース.Checked Then
-            s箱.iタイプ = 0
+            s箱.iタイプ = ICATer.ic_リソース
         End If
         BtnOK.Enabled = True
     End Sub
 
     Private Sub Radioイベント_CheckedChanged(sender As Object, e As EventArgs) Handles Radioイベント.CheckedChanged
         If Radioイベント.Checked Then
-            s箱.iタイプ = 1
+            s箱.iタイプ = ICATer.ic_イベント
         End If
         BtnOK.Enabled = True
     End Sub
 
     Private Sub Radio名称_CheckedChanged(sender As Object, e As EventArgs) Handles Radio名称.CheckedChanged
         If Radio名称.Checked Then
-            s箱.iタイプ = 17
+            s箱.iタイプ = ICATer.ic_名称
         End If
         BtnOK.Enabled = True
     End Sub
 
     Private Sub Radioターボ_CheckedChanged(sender As Object, e As EventArgs) Handles Radioターボ.CheckedChanged
         If Radioターボ.Checked Then
-            s箱.iタイプ = 13
+            s箱.iタイプ = ICATer.ic_ターボ
         End If
         BtnOK.Enabled = True
     End Sub
 
     Private Sub Radio未分類_CheckedChanged(sender As Object, e As EventArgs) Handles Radio未分類.CheckedChanged
         If Radio未分類.Checked Then
-            s箱.iタイプ = 15
+            s箱.iタイプ = ICATer.ic_未分類
         End If
         BtnOK.Enabled = True
     End Sub
 
     Private Sub Radio後で_CheckedChanged(sender As Object, e As EventArgs) Handles Radio後で.CheckedChanged
         If Radio後で.Checked Then
-            s箱.iタイプ = 16
+            s箱.iタイプ = ICATer.ic_未定義
         End If
         BtnOK.Enabled = True
     End Sub
 
     Private Sub Radio概念_CheckedChanged(sender As Object, e As EventArgs) Handles Radio概念.CheckedChanged
         If Radio概念.Checked Then
-            s箱.iタイプ = 14
+            s箱.iタイプ = ICATer.ic_概念
         End If
         BtnOK.Enabled = True
     End Sub

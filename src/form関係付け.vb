@@ -110,20 +110,20 @@ Public Class form関係付け
         i_タイプ2 = s箱2.iタイプ
         c_タイプ2 = s箱2.c表箱名
         c_nm2 = s箱2.cBox名
-        i_タイプ = 16
+        i_タイプ = ICATer.ic_未定義
 
         ' The default of 16 becomes 2 only when both box types are 0, 2 or 7. A later cardinality
         ' change replaces it through iget_関係タイプ.
-        If (i_タイプ1 = 0) Or (i_タイプ1 = 2) Or (i_タイプ1 = 7) Then
-            If (i_タイプ2 = 0) Or (i_タイプ2 = 2) Or (i_タイプ2 = 7) Then
-                i_タイプ = 2
+        If (i_タイプ1 = ICATer.ic_リソース) Or (i_タイプ1 = ICATer.ic_対照表) Or (i_タイプ1 = ICATer.ic_VER) Then
+            If (i_タイプ2 = ICATer.ic_リソース) Or (i_タイプ2 = ICATer.ic_対照表) Or (i_タイプ2 = ICATer.ic_VER) Then
+                i_タイプ = ICATer.ic_対照表
             End If
         End If
 
         ' Type 16 and unlisted types open with nothing selected and OK disabled. The listed types
         ' preselect the controls from the current field values.
         Select Case i関係タイプ
-            Case 16
+            Case ICATer.ic_未定義
                 Ckサブセット.Visible = False
                 Ckサブセット.Checked = False
                 b_サブセット = False
@@ -136,7 +136,7 @@ Public Class form関係付け
                 ' Unchecking a radio button above raises its handler, which enables OK. OK must
                 ' therefore be disabled after those assignments.
                 BtnOK.Enabled = False
-            Case 2, 3, 5, 7, 8, 9, 12, 30, 31, 32
+            Case ICATer.ic_対照表, ICATer.ic_対応表, ICATer.ic_HDR, ICATer.ic_VER, ICATer.ic_VEE, ICATer.ic_VE, ICATer.ic_MO, ICATer.ic_先行, ICATer.ic_後続, ICATer.ic_関係
                 ' An im_先 other than 9 is treated as one. In that branch, an im_後 other than 1 is
                 ' treated as many.
                 If im_先 = 9 Then
@@ -173,7 +173,7 @@ Public Class form関係付け
                     Ck後.Checked = False
                 End If
                 ' Type 5 hides the optionality boxes but keeps the preset i0 values.
-                If (i関係タイプ = 5) Then
+                If (i関係タイプ = ICATer.ic_HDR) Then
                     Ck先.Visible = False
                     Ck後.Visible = False
                 End If
@@ -233,7 +233,7 @@ Public Class form関係付け
             e.Graphics.DrawLine(pen_線, 210, 60, 290, 60)
             ' For these types, a third box hangs below, linked from the connector midpoint (210 +
             ' 290) / 2 = 250 down to its top at y 160.
-            If (i_タイプ = 2) Or (i_タイプ = 3) Then
+            If (i_タイプ = ICATer.ic_対照表) Or (i_タイプ = ICATer.ic_対応表) Then
                 myBrush1.Dispose()
                 myBrush1 = New SolidBrush(Color.FromArgb(ICATer.i_色(i_タイプ, 0), ICATer.i_色(i_タイプ, 1), ICATer.i_色(i_タイプ, 2)))
                 e.Graphics.FillRectangle(myBrush1, 160, 160, ilh, ilv)

@@ -165,7 +165,7 @@ Partial Public Class ICATer
 				' Types 5, 6, 10, 11 and 18 keep the source category. Every other type marks the
 				' copy as 1, the category that clear_ReUesd removes.
 				Select Case iタイプ
-					Case ic_HDR, ic_DTL, ic_SPセット, 11, ic_R_HDR
+					Case ic_HDR, ic_DTL, ic_SPセット, E関係.e_従属, ic_R_HDR
 						t細属性(nt).i属性区分 = f細属性(i).i属性区分
 					Case Else
 						t細属性(nt).i属性区分 = 1
@@ -452,7 +452,7 @@ Partial Public Class ICATer
 		Select Case w関係.i関係タイプ
 			Case ic_対照表, ic_対応表
 				nobox = w関係.i箱情報(2).Nobox
-			Case 11
+			Case E関係.e_従属
 				Select Case S_箱(w関係.i箱情報(0).Nobox).iタイプ
 					Case ic_対照表, ic_対応表
 						nobox = w関係.i箱情報(1).Nobox

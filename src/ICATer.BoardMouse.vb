@@ -327,7 +327,7 @@ Partial Public Class ICATer
                     '-----------------
                     For Ni = 0 To UBound(Npset)
                         ' Type 11 is also the relation type that edt_線プロパティ handles as a subset.
-                        Call ReUesd_細属性(S_箱(N_選箱A(1)).nL, S_箱(N_選箱A(1)).L_細属性, S_箱(Npset(Ni)).nL, S_箱(Npset(Ni)).L_細属性, 11, True)
+                        Call ReUesd_細属性(S_箱(N_選箱A(1)).nL, S_箱(N_選箱A(1)).L_細属性, S_箱(Npset(Ni)).nL, S_箱(Npset(Ni)).L_細属性, E関係.e_従属, True)
                     Next Ni
                     S_箱(N_選箱A(1)).c区分根拠 = Formサブセット.csb_区分根拠
                     S_箱(N_選箱A(1)).b同違区分 = Formサブセット.bsb_同違
@@ -570,10 +570,10 @@ Partial Public Class ICATer
                                             ' from the first to the second.
                                             If i関係タイプ = ic_先行 Then
                                                 Call ReUesd_細属性(S_箱(N_選箱A(2)).nL, S_箱(N_選箱A(2)).L_細属性, S_箱(N_選箱A(1)).nL, S_箱(N_選箱A(1)).L_細属性, i関係タイプ, False)
-                                                Call ReUesd_継承(N_選箱A(2), N_選箱A(1), 11)
+                                                Call ReUesd_継承(N_選箱A(2), N_選箱A(1), E関係.e_従属)
                                             Else
                                                 Call ReUesd_細属性(S_箱(N_選箱A(1)).nL, S_箱(N_選箱A(1)).L_細属性, S_箱(N_選箱A(2)).nL, S_箱(N_選箱A(2)).L_細属性, i関係タイプ, False)
-                                                Call ReUesd_継承(N_選箱A(1), N_選箱A(2), 11)
+                                                Call ReUesd_継承(N_選箱A(1), N_選箱A(2), E関係.e_従属)
                                             End If
 
 

@@ -266,7 +266,7 @@ Partial Public Class ICATer
                     Select Case .i関係タイプ
                         Case ic_対照表, ic_対応表
                             ni = 2
-                        Case ic_再帰, 11
+                        Case ic_再帰, E関係.e_従属
                             ni = 1
                             Rtyp = 0
                         Case Else
@@ -463,7 +463,7 @@ Partial Public Class ICATer
                                     bF = True
                                     brc = True
                                 End If
-                            Case ic_HDR, ic_VER, ic_VEE, ic_VE, 11, ic_MO, ic_後続
+                            Case ic_HDR, ic_VER, ic_VEE, ic_VE, E関係.e_従属, ic_MO, ic_後続
                                 If nobox = .i箱情報(1).Nobox Then
                                     add_選(i選F, .i箱情報(0).Nobox)
                                     bF = True
@@ -780,7 +780,7 @@ Partial Public Class ICATer
                             ReDim Preserve i選F(i選F(0))
                             i選F(i選F(0)) = .i箱情報(0).Nobox
                             nt = .i箱情報(1).Nobox
-                        Case ic_HDR, ic_VER, ic_VEE, ic_VE, 11, ic_MO, ic_後続
+                        Case ic_HDR, ic_VER, ic_VEE, ic_VE, E関係.e_従属, ic_MO, ic_後続
                             add_選(i選F, .i箱情報(0).Nobox)
                             nt = .i箱情報(1).Nobox
                         Case ic_先行

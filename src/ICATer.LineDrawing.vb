@@ -353,7 +353,7 @@ Partial Public Class ICATer
                 Case ic_再帰
                     Call ReDraw_再帰線(w関係, e)
                     Exit Sub
-                Case ic_SPセット, 11
+                Case ic_SPセット, E関係.e_従属
                     Exit Sub
                 Case Else
 
@@ -395,7 +395,7 @@ Partial Public Class ICATer
                 Case ic_再帰
                     Call Re印刷_再帰線(w関係, e)
                     Exit Sub
-                Case ic_SPセット, 11
+                Case ic_SPセット, E関係.e_従属
                     Exit Sub
                 Case Else
 

@@ -28,7 +28,7 @@ Public Class Formプロパティ
         ' Text still in the memo box has not been added as attributes yet, so closing would drop
         ' it. The prompt is skipped for type 14.
         If Textメモ.Text <> "" Then
-            If s箱.iタイプ <> 14 Then
+            If s箱.iタイプ <> ICATer.ic_概念 Then
                 If MsgBox("編集中のアトリビュートあります" & vbCrLf &
                       "閉じて良いですか？", MsgBoxStyle.YesNo) = MsgBoxResult.No Then
                     Exit Sub
@@ -121,25 +121,25 @@ Public Class Formプロパティ
 
             ' Only type codes 0, 1, 13, 14, 15, 16 and 17 have a radio button. Setting Checked
             ' raises CheckedChanged, which writes the same code back.
-            If s箱.iタイプ = 0 Then
+            If s箱.iタイプ = ICATer.ic_リソース Then
                 Me.Radioリソース.Checked = True
                 Labelタイプ.Text = "リソース"
-            ElseIf s箱.iタイプ = 1 Then
+            ElseIf s箱.iタイプ = ICATer.ic_イベント Then
                 Me.Radioイベント.Checked = True
                 Labelタイプ.Text = "イベント"
-            ElseIf s箱.iタイプ = 13 Then
+            ElseIf s箱.iタイプ = ICATer.ic_ターボ Then
                 Me.Radioターボ.Checked = True
                 Labelタイプ.Text = "導出テーブル"
-            ElseIf s箱.iタイプ = 14 Then
+            ElseIf s箱.iタイプ = ICATer.ic_概念 Then
                 Me.Radio概念.Checked = True
                 Labelタイプ.Text = "クラス"
-            ElseIf s箱.iタイプ = 15 Then
+            ElseIf s箱.iタイプ = ICATer.ic_未分類 Then
                 Me.Radio未分類.Checked = True
                 Labelタイプ.Text = "未分類"
-            ElseIf s箱.iタイプ = 17 Then
+            ElseIf s箱.iタイプ = ICATer.ic_名称 Then
                 Me.Radio名称.Checked = True
                 Labelタイプ.Text = "名称ファイル"
-            ElseIf s箱.iタイプ = 16 Then
+            ElseIf s箱.iタイプ = ICATer.ic_未定義 Then
                 Me.Radio後で.Checked = True
                 Labelタイプ.Text = "未定義"
             Else
@@ -259,9 +259,9 @@ Public Class Formプロパティ
 
                 ' Kind 2 shows D for extended kind 33 and C for 34. Kind 1 shows R.
                 If w細属性(i).i属性区分 = 2 Then
-                    If w細属性(i).i拡張属性 = 33 Then
+                    If w細属性(i).i拡張属性 = ICATer.ic_導出 Then
                         .Items(i).SubItems.Add("D")
-                    ElseIf w細属性(i).i拡張属性 = 34 Then
+                    ElseIf w細属性(i).i拡張属性 = ICATer.ic_複写 Then
                         .Items(i).SubItems.Add("C")
                     Else
                         .Items(i).SubItems.Add("")
@@ -299,9 +299,9 @@ Public Class Formプロパティ
         ' CheckedChanged but not Click, so the Click handlers that write i拡張属性 do not run.
         For Each item As ListViewItem In ListV_R.SelectedItems
 
-            If s箱.R_細属性(item.Index).i拡張属性 = 32 Then
+            If s箱.R_細属性(item.Index).i拡張属性 = ICATer.ic_一般 Then
                 Radio一般項目.Checked = True
-            ElseIf s箱.R_細属性(item.Index).i拡張属性 = 33 Then
+            ElseIf s箱.R_細属性(item.Index).i拡張属性 = ICATer.ic_導出 Then
                 Radio計算項目.Checked = True
             Else
                 Radio重複項目.Checked = True
@@ -569,49 +569,49 @@ Public Class Formプロパティ
         ' CheckedChanged also fires on the button being unchecked, so the type is written only by
         ' the one that became checked.
         If Radioリソース.Checked Then
-            s箱.iタイプ = 0
+            s箱.iタイプ = ICATer.ic_リソース
         End If
         BtnOK.Enabled = True
     End Sub
 
     Private Sub Radioイベント_CheckedChanged(sender As Object, e As EventArgs) Handles Radioイベント.CheckedChanged
         If Radioイベント.Checked Then
-            s箱.iタイプ = 1
+            s箱.iタイプ = ICATer.ic_イベント
         End If
         BtnOK.Enabled = True
     End Sub
 
     Private Sub Radio名称_CheckedChanged(sender As Object, e As EventArgs) Handles Radio名称.CheckedChanged
         If Radio名称.Checked Then
-            s箱.iタイプ = 17
+            s箱.iタイプ = ICATer.ic_名称
         End If
         BtnOK.Enabled = True
     End Sub
 
     Private Sub Radioターボ_CheckedChanged(sender As Object, e As EventArgs) Handles Radioターボ.CheckedChanged
         If Radioターボ.Checked Then
-            s箱.iタイプ = 13
+            s箱.iタイプ = ICATer.ic_ターボ
         End If
         BtnOK.Enabled = True
     End Sub
 
     Private Sub Radio未分類_CheckedChanged(sender As Object, e As EventArgs) Handles Radio未分類.CheckedChanged
         If Radio未分類.Checked Then
-            s箱.iタイプ = 15
+            s箱.iタイプ = ICATer.ic_未分類
         End If
         BtnOK.Enabled = True
     End Sub
 
     Private Sub Radio後で_CheckedChanged(sender As Object, e As EventArgs) Handles Radio後で.CheckedChanged
         If Radio後で.Checked Then
-            s箱.iタイプ = 16
+            s箱.iタイプ = ICATer.ic_未定義
         End If
         BtnOK.Enabled = True
     End Sub
 
     Private Sub Radio概念_CheckedChanged(sender As Object, e As EventArgs) Handles Radio概念.CheckedChanged
         If Radio概念.Checked Then
-            s箱.iタイプ = 14
+            s箱.iタイプ = ICATer.ic_概念
         End If
         BtnOK.Enabled = True
     End Sub
@@ -652,7 +652,7 @@ Public Class Formプロパティ
     Private Sub Radio一般項目_Click(sender As Object, e As EventArgs) Handles Radio一般項目.Click
         If Radio一般項目.Checked = True Then
             For Each item As ListViewItem In ListV_R.SelectedItems
-                s箱.R_細属性(item.Index).i拡張属性 = 32
+                s箱.R_細属性(item.Index).i拡張属性 = ICATer.ic_一般
                 BtnOK.Enabled = True
                 set_listAll()
                 Btn除外.Visible = False
@@ -665,7 +665,7 @@ Public Class Formプロパティ
     Private Sub Radio計算項目_Click(sender As Object, e As EventArgs) Handles Radio計算項目.Click
         If Radio計算項目.Checked = True Then
             For Each item As ListViewItem In ListV_R.SelectedItems
-                s箱.R_細属性(item.Index).i拡張属性 = 33
+                s箱.R_細属性(item.Index).i拡張属性 = ICATer.ic_導出
                 BtnOK.Enabled = True
                 set_listAll()
                 Btn除外.Visible = False
@@ -677,7 +677,7 @@ Public Class Formプロパティ
     Private Sub Radio重複項目_Click(sender As Object, e As EventArgs) Handles Radio重複項目.Click
         If Radio重複項目.Checked = True Then
             For Each item As ListViewItem In ListV_R.SelectedItems
-                s箱.R_細属性(item.Index).i拡張属性 = 34
+                s箱.R_細属性(item.Index).i拡張属性 = ICATer.ic_複写
                 BtnOK.Enabled = True
                 set_listAll()
                 Btn除外.Visible = False

@@ -663,12 +663,12 @@ Partial Public Class ICATer
    ByVal i強制Flg As Integer, ByVal iUix As Integer, ByVal bReuse As Boolean, _
    ByRef i属性 As Integer, ByRef iタイプ As Integer, Optional ByVal Nochk As Boolean = False)
         Dim iret As Integer
-        Dim i拡張属性 As Integer = 32
+        Dim i拡張属性 As Integer = ic_一般
         Call get_属性(cname, i属性)
         If i属性 = -1 Then
             Call set_属性(cname, i属性, i属性区分)
         ElseIf (i属性区分 = ic_AT And bchk_Uesd(i属性)) Then
-            If (iタイプ = 15) Then
+            If (iタイプ = ic_未分類) Then
                 i拡張属性 = ic_複写
             Else
                 If (Nochk = False) Then

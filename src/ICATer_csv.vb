@@ -524,14 +524,14 @@ Partial Public Class ICATer		'2.13
 		Dim c_行, c_wd As String
 		Dim r As Integer = 0
 
-		ReDim csv_data(j_clik空, r)
+		ReDim csv_data(21, r)
 		Omax = cdt.Length()		'vb.6
 		Oidx = 0 '2.18
 		Do While Oidx < Omax
 			c_行 = get_CSVF_1Uint(cdt, c_改行, Oidx)
 			' ReDim Preserve can only resize the last dimension, so rows go in the second index
-			' and the column count (0 to j_clik空) stays fixed.
-			ReDim Preserve csv_data(j_clik空, r)
+			' and the column count (0 to 21) stays fixed.
+			ReDim Preserve csv_data(21, r)
 
 			Cidx = 0
 			xkey = 0

@@ -10,26 +10,3 @@ Public Enum E関係
     e_従属 = 11
     e_不定 = 16
 End Enum
-
-''' <summary>
-''' Box types, as held in S箱.iタイプ: e_SUB is the subset box (ic_SBセット).
-''' </summary>
-Public Enum E箱
-    e_SUB = 11
-End Enum
-
-''' <summary>
-''' Node kinds, as held in Sノード.i点区分: e_無し is the unused slot (in_未使).
-''' </summary>
-Public Enum E点区分
-    e_無し = 0
-End Enum
-
-''' <summary>
-''' The selection modes of i_Comモード that an edit leaves as they are: several items selected
-''' (j_複選択) and a box selected (j_箱選択).
-''' </summary>
-Public Enum Ｎ操作モード
-    Ｎ選択 = 9
-    Ｎ選択_一括解除 = 10
-End Enum

@@ -388,7 +388,7 @@ Partial Public Class ICATer
 				delete_選箱()
 				i_Comモード = j_フリー
 				i処理_PUSH(True)
-			Case 9
+			Case j_複選択
 				delete_選箱()
 				delete_メモ()
 				i_Comモード = j_フリー
@@ -629,7 +629,7 @@ Partial Public Class ICATer
 						' also carry the sNode route.
 						For j = 1 To 13
 							get_線座標(.Node, lp(0), lp(1), j)
-							If .Node(j).i点区分 <> 0 Then
+							If .Node(j).i点区分 <> in_未使 Then
 								For k = 0 To 1
 									lmnP(k) = Min(lmnP(k), lp(k))
 									lmxP(k) = Max(lmxP(k), lp(k))
@@ -640,7 +640,7 @@ Partial Public Class ICATer
 							Case ic_対照表, ic_対応表, ic_再帰
 								For j = 1 To 13
 									get_線座標(.sNode, lp(0), lp(1), j)
-									If .sNode(j).i点区分 <> 0 Then
+									If .sNode(j).i点区分 <> in_未使 Then
 										For k = 0 To 1
 											lmnP(k) = Min(lmnP(k), lp(k))
 											lmxP(k) = Max(lmxP(k), lp(k))
@@ -695,13 +695,13 @@ Partial Public Class ICATer
 					If .b有効 Then
 						For j = 1 To 13
 							get_線座標(.Node, lp(0), lp(1), j)
-							If .Node(j).i点区分 <> 0 Then set_範囲(lp)
+							If .Node(j).i点区分 <> in_未使 Then set_範囲(lp)
 						Next j
 						Select Case .i関係タイプ
 							Case ic_対照表, ic_対応表, ic_再帰
 								For j = 1 To 13
 									get_線座標(.sNode, lp(0), lp(1), j)
-									If .sNode(j).i点区分 <> 0 Then set_範囲(lp)
+									If .sNode(j).i点区分 <> in_未使 Then set_範囲(lp)
 								Next j
 							Case Else
 						End Select

@@ -41,7 +41,7 @@ Partial Public Class ICATer
 					Case j_箱選択, j_複移動, j_図移動, j_clik箱, j_clik名
 						Draw_移動etc()
 
-					Case 9
+					Case j_複選択
 						
 						' Grabbing the selection by edge 0, 3 or 10 switches to mode 20, so later
 						' moves draw the reshape frame and the click runs Drop_変形箱. Any other edge
@@ -186,7 +186,7 @@ Partial Public Class ICATer
                 Exit Sub
             Case j_箱名修, j_属性修
                 Call upd_属性()
-            Case 9
+            Case j_複選択
                 If L_NO > 0 AndAlso bchk_箱選択(L_NO) Then
                     ID_選辺 = L_loc
                     Exit Sub
@@ -194,7 +194,7 @@ Partial Public Class ICATer
         End Select
         If L_NO > 0 AndAlso bkey_Ctl AndAlso (i_Comモード = j_複選択 Or i_Comモード = j_clik箱) AndAlso Not bchk_箱選択(L_NO) Then
             Call add_箱(L_NO)
-            i_Comモード = 9
+            i_Comモード = j_複選択
             Exit Sub
         End If
         If L_NO > 0 Then
@@ -252,13 +252,13 @@ Partial Public Class ICATer
                     ' The selection stays active only while more than one box or memo remains
                     ' selected.
                     If N_選箱A(0) > 1 Or N_選メA(0) > 1 Then
-                        i_Comモード = 9
+                        i_Comモード = j_複選択
                         Picture箱.Refresh()
                     Else
                         i_Comモード = j_フリー
                     End If
 
-                Case 10
+                Case j_箱選択
 
 
                 Case j_AA移動
@@ -295,7 +295,7 @@ Partial Public Class ICATer
                 Case j_clik空
                     Call get_範囲内図形()
                     If N_選箱A(0) > 0 Or N_選メA(0) > 0 Then
-                        i_Comモード = 9
+                        i_Comモード = j_複選択
                         i_属 = -1
                         Picture箱.Refresh()
                     Else
@@ -409,7 +409,7 @@ Partial Public Class ICATer
                         Call clear_モード()
                     End If
 
-                Case 9
+                Case j_複選択
                     Picture箱.Refresh()
 
                 Case Else
@@ -428,7 +428,7 @@ Partial Public Class ICATer
                 End Select
             Else
                 Select Case i_Comモード
-                    Case 9
+                    Case j_複選択
                         ' Boxes take precedence over memos for the right-click menu.
                         If N_選箱A(0) > 0 Then
                             Call PopUp_箱右click()

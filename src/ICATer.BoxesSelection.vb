@@ -477,7 +477,7 @@ Partial Public Class ICATer
                 End With
             Next i
             ' Mode 9 is set whenever boxes exist, even if none is valid.
-            i_Comモード = Ｎ操作モード.Ｎ選択
+            i_Comモード = j_複選択
         End If
     End Sub
     Private Sub get_メモALL()
@@ -491,7 +491,7 @@ Partial Public Class ICATer
                     End If
                 End With
             Next i
-            i_Comモード = Ｎ操作モード.Ｎ選択
+            i_Comモード = j_複選択
         End If
     End Sub
     Private Sub get_範囲内図形()

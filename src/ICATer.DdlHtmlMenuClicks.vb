@@ -669,7 +669,7 @@ Partial Public Class ICATer
                         ' The loop covers nodes 0 to 14. A node whose i点区分 is 0 is unused and
                         ' is left as it is.
                         For j = 0 To 14
-                            If .Node(j).i点区分 <> E点区分.e_無し Then
+                            If .Node(j).i点区分 <> in_未使 Then
                                 If .Node(j).Nobox = N_選箱A(2) Then
                                     .Node(j).Nobox = N_選箱A(3)
                                 End If

@@ -567,7 +567,7 @@ Partial Public Class ICATer
         bchk_直線 = False
         Dim ixe As Integer, iJ As Integer
         Dim w1 As Long, w2 As Long, qxs As Long, qys As Long, w3 As Long, w4 As Long
-        If node(ixs).i点区分 <> 0 Then     '足連続の箱が指定のとき
+        If node(ixs).i点区分 <> in_未使 Then     '足連続の箱が指定のとき
             get_線座標(node, qxs, qys, ixs)
             If ih = 1 Then      'ipは後続の方向
                 iJ = 0 : ixe = 14
@@ -578,7 +578,7 @@ Partial Public Class ICATer
             ' node and forward to node 14 for the next; -1 reverses both.
             For ibd = ixs - ih To iJ Step -ih
 
-                If node(ibd).i点区分 <> 0 Then
+                If node(ibd).i点区分 <> in_未使 Then
                     get_線座標(node, w1, w2, ibd)
                     Exit For
                 End If
@@ -588,7 +588,7 @@ Partial Public Class ICATer
             ' when ih is 1) and that side's coordinates stay 0.
             For ind = ixs + ih To ixe Step ih
 
-                If node(ind).i点区分 <> 0 Then
+                If node(ind).i点区分 <> in_未使 Then
                     get_線座標(node, w3, w4, ind)
                     Exit For
                 End If

@@ -228,7 +228,7 @@ Partial Public Class ICATer
             End If
         Next i
         If N_選箱A(0) > 0 Or N_選メA(0) > 0 Then
-            i_Comモード = Ｎ操作モード.Ｎ選択
+            i_Comモード = j_複選択
             i_属 = -1
         End If
         Call i処理_PUSH(True)

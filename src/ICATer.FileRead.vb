@@ -154,7 +154,7 @@ Partial Public Class ICATer
         ' must match the writer exactly.
         If ((iVer * 100 + iRev) >= 3) Then
             node.i点区分 = get_buf_i(ibuf, ip, 4)
-            If node.i点区分 <> E点区分.e_無し Then
+            If node.i点区分 <> in_未使 Then
                 node.lP(0) = get_buf_i(ibuf, ip, 8)
                 node.lP(1) = get_buf_i(ibuf, ip, 8)
                 node.i算法 = get_buf_i(ibuf, ip, 4)

@@ -142,7 +142,7 @@ Partial Public Class ICATer
                         ' A dependent relation whose end-0 box is not a SUB box marks both end
                         ' boxes for drawing.
                         Case E関係.e_従属
-                            If S_箱(S_関係(irel).i箱情報(0).Nobox).iタイプ = E箱.e_SUB Then
+                            If S_箱(S_関係(irel).i箱情報(0).Nobox).iタイプ = ic_SBセット Then
                             Else
                                 S_箱(S_関係(irel).i箱情報(0).Nobox).bSpset = True ' 図形表示エラー対策
                                 S_箱(S_関係(irel).i箱情報(1).Nobox).bSbset = True
@@ -170,7 +170,7 @@ Partial Public Class ICATer
                 If S_メモ(i).b有効 Then add_選(N_選メA, i)
             Next
             If N_選箱A(0) > 0 Or N_選メA(0) > 0 Then
-                i_Comモード = Ｎ操作モード.Ｎ選択
+                i_Comモード = j_複選択
                 i_属 = -1
                 Picture箱.Refresh()
             End If
@@ -234,7 +234,7 @@ Partial Public Class ICATer
 
         ' Any mode other than selection is reset after an edit.
         Select Case i_Comモード
-            Case Ｎ操作モード.Ｎ選択, Ｎ操作モード.Ｎ選択_一括解除
+            Case j_複選択, j_箱選択
             Case Else
                 i_Comモード = j_フリー
         End Select
@@ -421,7 +421,7 @@ Partial Public Class ICATer
         For i = 0 To 14
             add_buf_i(ibuf, node(i).i点区分, 4)
 
-            If node(i).i点区分 <> E点区分.e_無し Then
+            If node(i).i点区分 <> in_未使 Then
                 add_buf_i(ibuf, node(i).lP(0), 8)
                 add_buf_i(ibuf, node(i).lP(1), 8)
                 add_buf_i(ibuf, node(i).i算法, 4)

@@ -140,7 +140,7 @@ nxt_i:
 		End If
 
 		i処理_PUSH(True)
-		i_Comモード = Ｎ操作モード.Ｎ選択
+		i_Comモード = j_複選択
 		Picture箱.Refresh()
 	End Sub
 
@@ -185,7 +185,7 @@ nxt_i:
 
 		set_タイプ(ic_ターボ)
 		i処理_PUSH(True)
-		i_Comモード = Ｎ操作モード.Ｎ選択
+		i_Comモード = j_複選択
 		Picture箱.Refresh()
 	End Sub
 
@@ -825,7 +825,7 @@ nxt_i:
 			j = 0
 			K = 0
 			get_線座標(Node, j, K, i)
-			If (i < 2 Or i > 12) And Node(i).i点区分 = 0 Then
+			If (i < 2 Or i > 12) And Node(i).i点区分 = in_未使 Then
 				System.Diagnostics.Debug.Print("★☆★☆★☆★☆★☆★☆★☆")
 			End If
 			System.Diagnostics.Debug.Print(i & ", 新箱= ," & Node(i).b新箱 &

@@ -688,16 +688,16 @@ Partial Public Class ICATer
                             If ix0 = 1 Then
                                 Exit Do
                             Else
-                                Node(ix0).i点区分 = 0
+                                Node(ix0).i点区分 = in_未使
                             End If
                         ElseIf i = 7 Then
                             If ix0 = 1 Then
-                                Node(i).i点区分 = 0
+                                Node(i).i点区分 = in_未使
                             Else
-                                Node(ix0).i点区分 = 0
+                                Node(ix0).i点区分 = in_未使
                             End If
                         Else
-                            Node(i).i点区分 = 0
+                            Node(i).i点区分 = in_未使
                         End If
                         onx = onx + 1
                     Else
@@ -721,7 +721,7 @@ Partial Public Class ICATer
                     onx = onx + 1
                 Case Else
                     If bchk_直線(Node, i, 1, ixs, ix0, True) Then
-                        Node(i).i点区分 = 0
+                        Node(i).i点区分 = in_未使
                         onx = onx + 1
                     End If
             End Select
@@ -744,11 +744,11 @@ Partial Public Class ICATer
         Dim n2 As Integer
 
         For n1 = i始点 To i終点 - i増分 Step i増分
-            If Node(n1).i点区分 = 0 Then
+            If Node(n1).i点区分 = in_未使 Then
                 For n2 = n1 + i増分 To i終点 Step i増分
                     If Node(n2).i点区分 Then
                         Call set_ノード(Node(n1), Node(n2).lP(0), Node(n2).lP(1), Node(n2).i点区分, Node(n2).i算法, Node(n2).Nobox, Node(n2).b新箱)
-                        Node(n2).i点区分 = 0
+                        Node(n2).i点区分 = in_未使
                         Exit For
                     End If
                 Next
@@ -760,7 +760,7 @@ Partial Public Class ICATer
         Dim i As Integer
         n = 0
         For i = ifs To ife
-            If Node(i).i点区分 = 0 Then n = n + 1
+            If Node(i).i点区分 = in_未使 Then n = n + 1
         Next
     End Sub
 
@@ -774,7 +774,7 @@ Partial Public Class ICATer
         onx = 0
         i = 2
         Do
-            If Node(i).i点区分 = 0 Then
+            If Node(i).i点区分 = in_未使 Then
                 If Node(i).b新箱 Then
                     onx = i
                     Node(i).b新箱 = False

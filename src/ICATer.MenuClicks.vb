@@ -59,7 +59,7 @@ Partial Public Class ICATer
                 add_buf_csv(csvbuf, CStr(Node(Nod).i点区分) + ",")
                 ' A node with i点区分 0 writes only its number and category. Its line coordinates are
                 ' neither computed nor written.
-                If Node(Nod).i点区分 <> 0 Then
+                If Node(Nod).i点区分 <> in_未使 Then
                     get_線座標(Node, idX, idY, Nod)
                     add_buf_csv(csvbuf, CStr(Node(Nod).lP(0)) + ",")
                     add_buf_csv(csvbuf, CStr(Node(Nod).lP(1)) + ",")

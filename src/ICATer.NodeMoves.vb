@@ -133,7 +133,7 @@ Partial Public Class ICATer
                 .Node(i開始).lP(1) += id変Y * i_足方向(.i箱情報(i選箱).i辺, i辺方向4)
                 '.Node(1).Nobox 2は外箱だから基本的に移動ない
                 For i先後 = 2 To 12
-                    If nd各点(0).Nobox = .Node(i先後).Nobox And .Node(i先後).i点区分 <> 0 Then
+                    If nd各点(0).Nobox = .Node(i先後).Nobox And .Node(i先後).i点区分 <> in_未使 Then
                         .Node(i先後).lP(0) -= id変X
                         .Node(i先後).lP(1) -= id変Y
                     End If
@@ -251,7 +251,7 @@ Partial Public Class ICATer
             i隣点 = i箱情報(i先後).n未使nd + 1
             ' An unused Node(7) means the line has no middle corner yet, so one is inserted first
             ' and counted as an added point.
-            If Node(7).i点区分 = 0 Then
+            If Node(7).i点区分 = in_未使 Then
                 add_中点ノード(Node, i箱情報, 1, i先後)
                 i新nd = 7
                 i隣点 = i新nd - 1 'これは本当の隣点
@@ -266,7 +266,7 @@ Partial Public Class ICATer
         Else
             i方向 = iget_線方向(Node, 14)
             i隣点 = 14 - (i箱情報(i先後).n未使nd + 1)
-            If Node(7).i点区分 = 0 Then
+            If Node(7).i点区分 = in_未使 Then
                 add_中点ノード(Node, i箱情報, 13, i先後)
                 i新nd = i隣点    'これは中点nd
                 i隣点 += 1
@@ -283,12 +283,12 @@ Partial Public Class ICATer
         '追加point移動
         '移動した方向確認   nd(14 - (i箱情報(i先後).n未使nd + 1))
         If i新nd > 0 Then
-            If Node(i新nd).i点区分 = 0 Then
+            If Node(i新nd).i点区分 = in_未使 Then
                 add_ノード(Node, i箱情報, i先後, i新nd)
                 i追加点数 += 1
             End If
         End If
-        If Node(i隣点).i点区分 = 0 Then
+        If Node(i隣点).i点区分 = in_未使 Then
             add_ノード(Node, i箱情報, i先後, i隣点)
             i追加点数 += 1
         End If
@@ -319,7 +319,7 @@ Partial Public Class ICATer
         For i点 = i起点 To i終点
             ' Only used points of the same box as the edge node (0 or 14) in the range follow the
             ' move.
-            If Node(i辺端).Nobox = Node(i点).Nobox And Node(i点).i点区分 <> 0 Then
+            If Node(i辺端).Nobox = Node(i点).Nobox And Node(i点).i点区分 <> in_未使 Then
                 Node(i点).lP(0) -= idX
                 Node(i点).lP(1) -= idY
             End If
@@ -352,7 +352,7 @@ Partial Public Class ICATer
         End If
         ' Without a middle corner, the direction is rotated a quarter turn, the same as
         ' iget_方向90度回転.
-        If Node(7).i点区分 = 0 Then
+        If Node(7).i点区分 = in_未使 Then
             Select Case i方向
                 Case 0
                     i方向 = 1
@@ -364,7 +364,7 @@ Partial Public Class ICATer
                     i方向 = 0
             End Select
         End If
-        If Node(i隣点).i点区分 = 0 Then
+        If Node(i隣点).i点区分 = in_未使 Then
             add_ノード(Node, i箱情報, i先後, i隣点)
         End If
         If Node(i辺端).Nobox = Node(i隣点).Nobox Then
@@ -375,7 +375,7 @@ Partial Public Class ICATer
             Node(i隣点).lP(1) += id_変Y * i_足方向(i方向, 5)
         End If
         For i点 = i起点 To i終点
-            If Node(i辺端).Nobox = Node(i点).Nobox And Node(i点).i点区分 <> 0 Then
+            If Node(i辺端).Nobox = Node(i点).Nobox And Node(i点).i点区分 <> in_未使 Then
                 Node(i点).lP(0) -= id_変X
                 Node(i点).lP(1) -= id_変Y
             End If
@@ -384,7 +384,7 @@ Partial Public Class ICATer
     Private Sub reset_ノード02箱移動chk(ByRef i関係 As S関係, ByVal i先後 As Integer, ByVal jp As Integer)
 
         For jp = 2 To 14
-            If i関係.i箱情報(i先後).Nobox = i関係.sNode(jp).Nobox And i関係.sNode(jp).i点区分 <> 0 Then
+            If i関係.i箱情報(i先後).Nobox = i関係.sNode(jp).Nobox And i関係.sNode(jp).i点区分 <> in_未使 Then
                 i関係.sNode(jp).lP(0) -= id_変X
                 i関係.sNode(jp).lP(1) -= id_変Y
             End If
@@ -446,17 +446,17 @@ Partial Public Class ICATer
         End If
         ' Missing points at ib, i開始 and i遠点AB are created first, because the moves below only
         ' touch used points.
-        If i関係.Node(ib).i点区分 = 0 Then
+        If i関係.Node(ib).i点区分 = in_未使 Then
             add_ノード(i関係.Node, i関係.i箱情報, i先後, ib)
         End If
-        If i関係.Node(i開始).i点区分 = 0 Then
+        If i関係.Node(i開始).i点区分 = in_未使 Then
             add_ノード(i関係.Node, i関係.i箱情報, i先後, i開始)
         End If
-        If i関係.Node(i遠点AB).i点区分 = 0 Then
+        If i関係.Node(i遠点AB).i点区分 = in_未使 Then
             add_ノード(i関係.Node, i関係.i箱情報, i先後, i遠点AB)
         End If
         For i点 = i点 To ia
-            If i関係.Node(i点).i点区分 <> 0 And Nobox = i関係.Node(i点).Nobox Then
+            If i関係.Node(i点).i点区分 <> in_未使 And Nobox = i関係.Node(i点).Nobox Then
                 i関係.Node(i点).lP(0) += id_変X
                 i関係.Node(i点).lP(1) += id_変Y
             End If
@@ -470,7 +470,7 @@ Partial Public Class ICATer
             i関係.Node(ib).lP(1) += id_変Y * i_足方向(i辺方向, 4)
         End If
         For i点 = i起点 To i終点
-            If i関係.Node(i辺端).Nobox = i関係.Node(i点).Nobox And i関係.Node(i点).i点区分 <> 0 Then
+            If i関係.Node(i辺端).Nobox = i関係.Node(i点).Nobox And i関係.Node(i点).i点区分 <> in_未使 Then
                 i関係.Node(i点).lP(0) -= id_変X
                 i関係.Node(i点).lP(1) -= id_変Y
             End If
@@ -478,7 +478,7 @@ Partial Public Class ICATer
 
         ' Branch legs belonging to the moved box are shifted the same way in sNode.
         For i点 = 2 To 14
-            If Nobox = i関係.sNode(i点).Nobox And i関係.sNode(i点).i点区分 <> 0 Then
+            If Nobox = i関係.sNode(i点).Nobox And i関係.sNode(i点).i点区分 <> in_未使 Then
                 i関係.sNode(i点).lP(0) += id_変X
                 i関係.sNode(i点).lP(1) += id_変Y
             End If
@@ -501,7 +501,7 @@ Partial Public Class ICATer
             ix = -1
         End If
         iret = inode + ix
-        Do While node(iret).i点区分 = 0
+        Do While node(iret).i点区分 = in_未使
             iret += ix
         Loop
         If bexc = True Then
@@ -519,7 +519,7 @@ Partial Public Class ICATer
     Private Function iget_次ノードkrl(ByVal node() As Sノード, ByVal inode As Integer, ByVal ix As Integer) As Integer
         Dim iret As Integer
         iret = inode + ix
-        Do While node(iret).i点区分 = 0
+        Do While node(iret).i点区分 = in_未使
 
             iret += ix
         Loop
@@ -553,7 +553,7 @@ Partial Public Class ICATer
 
         If i箱情報.inode > 1 Then
             If i先後 = 0 Then
-                If Node(i隣点).i点区分 = 0 Then
+                If Node(i隣点).i点区分 = in_未使 Then
                     i隣点 += 1
                 End If
                 i方向 = iget_線方向(Node, i隣点) '足隣辺方向
@@ -575,7 +575,7 @@ Partial Public Class ICATer
 
             ElseIf i先後 = 1 Then
 
-                If Node(i隣点).i点区分 = 0 Then
+                If Node(i隣点).i点区分 = in_未使 Then
                     i隣点 -= 1
                 End If
                 i方向 = iget_線方向(Node, 13)
@@ -589,7 +589,7 @@ Partial Public Class ICATer
                     i隣点 = i隣点 + 1
                     i次点 = 0
                 Else
-                    If Node(i隣点).i点区分 = 0 Then
+                    If Node(i隣点).i点区分 = in_未使 Then
                         i隣点 = iget_次ノードkrl(Node, i隣点, -1)
                     End If
                     i次点 = iget_次ノードkrl(Node, i隣点, -1)
@@ -597,7 +597,7 @@ Partial Public Class ICATer
 
             Else
 
-                If Node(i隣点).i点区分 = 0 Then
+                If Node(i隣点).i点区分 = in_未使 Then
                     If i先後 = 0 Or i先後 = 2 Then
                         i隣点 += 1
                         i方向 = iget_線方向(Node, i隣点)
@@ -609,7 +609,7 @@ Partial Public Class ICATer
                 i次点 = 0 '無意味だが一応
             End If
         Else
-            If Node(i隣点).i点区分 = 0 Then
+            If Node(i隣点).i点区分 = in_未使 Then
                 If i先後 = 0 Or i先後 = 2 Then
                     i隣点 += 1
                     i方向 = iget_線方向(Node, i隣点)
@@ -677,7 +677,7 @@ Partial Public Class ICATer
                 Case Else
             End Select
 
-            If Node(i1nd).i点区分 <> 0 Then
+            If Node(i1nd).i点区分 <> in_未使 Then
                 iL0x = i0x
                 iL0y = i0y
             End If
@@ -806,7 +806,7 @@ Partial Public Class ICATer
 
         ' The middle corner is inserted first, because the neighbour index below assumes it
         ' exists.
-        If Node(7).i点区分 = 0 Then
+        If Node(7).i点区分 = in_未使 Then
 
 
             If i先後 = 0 Then

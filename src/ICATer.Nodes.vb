@@ -254,7 +254,7 @@ Partial Public Class ICATer
         For i = iPs To iPe Step i向き
             ' Only used slots are collected, in route order or reversed. set_仮ノード fills the
             ' cleared array front to back, so that order is kept.
-            If node(i).i点区分 <> 0 Then
+            If node(i).i点区分 <> in_未使 Then
                 get_線座標(node, lP(0), lP(1), i)
                 set_仮ノード(lpa, lP, node(i).Nobox)
                 np += 1
@@ -694,7 +694,7 @@ Partial Public Class ICATer
         Dim j As Integer
         For j = 0 To 14
             ' Only this box's leg nodes (i算法 7, as set by create_足) move.
-            If Node(j).i点区分 <> 0 And Node(j).i算法 = 7 And Node(j).Nobox = Nobox Then
+            If Node(j).i点区分 <> in_未使 And Node(j).i算法 = 7 And Node(j).Nobox = Nobox Then
                 Node(j).lP(ip) += id
             End If
         Next

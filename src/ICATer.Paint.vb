@@ -116,7 +116,7 @@ Partial Public Class ICATer
 		id = i箱情報(L_選箱).n未使nd
 		' An unused preceding node (i点区分 = 0) is consumed to make a new bend, and the unused-node
 		' count of the box drops by one.
-		If Node(L_選線 - 1).i点区分 = 0 Then
+		If Node(L_選線 - 1).i点区分 = in_未使 Then
 			'呪文!!
 			set_ノード(Node(L_選線 - id), Node(L_選線).lP(0) + id_変X, Node(L_選線).lP(1) + id_変Y, 2, 6, Node(L_選線).Nobox, False)
 			w_n = L_選線 - id
@@ -144,7 +144,7 @@ Partial Public Class ICATer
 	Private Sub mv_前線(ByRef Node() As Sノード, ByRef sNode() As Sノード, ByRef i箱情報() As S箱情報)
 		' An unused preceding node is filled with the moved position of node 1, turning the drag
 		' into a new bend.
-		If Node(L_選線 - 1).i点区分 = 0 Then
+		If Node(L_選線 - 1).i点区分 = in_未使 Then
 			set_ノード(Node(L_選線 - 1), Node(1).lP(0) + id_変X, Node(1).lP(1) + id_変Y, 2, 6, Node(1).Nobox, False)
 			i箱情報(L_選箱).n未使nd -= 1
 		Else
@@ -173,7 +173,7 @@ Partial Public Class ICATer
 		End If
 		' Node 7 unused means the middle node still has to be inserted. Otherwise, a straight
 		' neighbour is shifted only along the axis chosen by i_足方向 columns 4 and 5.
-		If Node(7).i点区分 = 0 Then
+		If Node(7).i点区分 = in_未使 Then
 			add_中点ノード(Node, i箱情報, i_E, L_選箱)
 		Else
 			If bchk_直線(Node, i_E, i_E - i_S, i_中間sn, i_isn, True) = True Then
@@ -267,13 +267,13 @@ Partial Public Class ICATer
 		' A grab on segment 2 or 13 is promoted to the adjacent leg (1 or 14) when that part runs
 		' straight. i順番 is changed for the caller.
 		If 1 < i順番 And i順番 < 7 Then
-			If Node(i順番 - 1).i点区分 <> 0 Then
+			If Node(i順番 - 1).i点区分 <> in_未使 Then
 				If i順番 = 2 Then
 					If bchk_直線(Node, 1, 1, i_中間sn, i_isn, True) = True Then i順番 = 1
 				End If
 			End If
 		ElseIf 7 <= i順番 And i順番 < 14 Then
-			If Node(i順番 - 1).i点区分 <> 0 Then
+			If Node(i順番 - 1).i点区分 <> in_未使 Then
 				If i順番 = 13 Then
 					If bchk_直線(Node, i順番, -1, i_中間sn, i_isn, True) = True Then i順番 = 14
 				End If
@@ -325,7 +325,7 @@ Partial Public Class ICATer
         id_変幅 = 0
         id_変高 = 0
         If N_選箱A(0) > 1 Then
-            i_Comモード = Ｎ操作モード.Ｎ選択
+            i_Comモード = j_複選択
             Picture箱.Refresh()
         End If
     End Sub

@@ -296,7 +296,7 @@ Partial Public Class ICATer
         For i = 0 To 14
             clp_ec_add_buf(ibuf, node(i).i点区分)
             ' A node with point type 0 writes only that field.
-            If node(i).i点区分 <> E点区分.e_無し Then
+            If node(i).i点区分 <> in_未使 Then
                 clp_ec_add_buf(ibuf, node(i).lP(0))
                 clp_ec_add_buf(ibuf, node(i).lP(1))
                 clp_ec_add_buf(ibuf, node(i).i算法)
@@ -468,7 +468,7 @@ Partial Public Class ICATer
     Private Sub clp_dc_1Node(cbuf As String, ByRef ip As Integer, ByRef node As Sノード)
         With node
             .i点区分 = clp_dc_buf(cbuf, ip)
-            If .i点区分 <> E点区分.e_無し Then
+            If .i点区分 <> in_未使 Then
                 .lP(0) = clp_dc_buf(cbuf, ip)
                 .lP(1) = clp_dc_buf(cbuf, ip)
                 .i算法 = clp_dc_buf(cbuf, ip)

@@ -841,7 +841,7 @@ Partial Public Class ICATer
         ' The corner node moves only when the line leaves in a direction other than the side. It
         ' is added first when its i点区分 is 0, so that there is a node to move.
         If i方向 <> i辺 Then
-            If Node(ic辺).i点区分 = 0 Then add_ノード(Node, i箱情報, i先後, ic辺)
+            If Node(ic辺).i点区分 = in_未使 Then add_ノード(Node, i箱情報, i先後, ic辺)
             Node(ic辺).lP(0) += id変幅
             Node(ic辺).lP(1) += id変高
         End If
